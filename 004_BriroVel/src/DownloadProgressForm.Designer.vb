@@ -1,0 +1,6 @@
+Partial Class DownloadProgressForm
+    Inherits System.Windows.Forms.Form
+
+    Private ReadOnly _bar As ProgressBar
+
+End Class

@@ -1,0 +1,54 @@
+Partial Class MibeDor
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents RootLayout As TableLayoutPanel
+    Friend WithEvents LabelTitle As Label
+    Friend WithEvents CardRepair As Panel
+    Friend WithEvents FlowRepair As FlowLayoutPanel
+    Friend WithEvents LabelRepairTitle As Label
+    Friend WithEvents ButtonRunSfc As Button
+    Friend WithEvents ButtonRunDism As Button
+    Friend WithEvents ButtonCheckDisk As Button
+    Friend WithEvents ButtonStoreRepair As Button
+    Friend WithEvents ButtonRepairUpdates As Button
+    Friend WithEvents ButtonMalwareTool As Button
+    Friend WithEvents CardSecurity As Panel
+    Friend WithEvents FlowSecurity As FlowLayoutPanel
+    Friend WithEvents LabelSecurityTitle As Label
+    Friend WithEvents ButtonWindowsSecurity As Button
+    Friend WithEvents ButtonSecurityHint As Button
+    Friend WithEvents CardBitLocker As Panel
+    Friend WithEvents FlowBitLocker As FlowLayoutPanel
+    Friend WithEvents LabelBitLockerTitle As Label
+    Friend WithEvents ButtonBitLockerSettings As Button
+    Friend WithEvents ButtonBitLockerSuspend As Button
+    Friend WithEvents ButtonBitLockerEnable As Button
+    Friend WithEvents ButtonBootShutdownYes As Button
+    Friend WithEvents ButtonBootShutdownNo As Button
+    Friend WithEvents ButtonDisableLockScreen As Button
+    Friend WithEvents ButtonEnableLockScreen As Button
+    Friend WithEvents CardCleanup As Panel
+    Friend WithEvents FlowCleanup As FlowLayoutPanel
+    Friend WithEvents LabelCleanupTitle As Label
+    Friend WithEvents ButtonDiskCleanup As Button
+    Friend WithEvents ButtonStorageSettings As Button
+    Friend WithEvents ButtonCleanupHint As Button
+    Friend WithEvents ButtonDefragTool As Button
+    Friend WithEvents ButtonDefragHint As Button
+    Friend WithEvents ButtonDriveCleaner As Button
+    Friend WithEvents ButtonRefreshWinsat As Button
+    Friend WithEvents CardPower As Panel
+    Friend WithEvents FlowPower As FlowLayoutPanel
+    Friend WithEvents LabelPowerTitle As Label
+    Friend WithEvents ButtonPowerOptions As Button
+    Friend WithEvents ButtonUltimatePlan As Button
+    Friend WithEvents ButtonRestorePlans As Button
+    Friend WithEvents CardUpdates As Panel
+    Friend WithEvents FlowUpdates As FlowLayoutPanel
+    Friend WithEvents LabelUpdatesTitle As Label
+    Friend WithEvents ButtonWindowsUpdate As Button
+    Friend WithEvents ButtonWindowsUpdateHint As Button
+    Friend WithEvents ButtonMicrosoftStore As Button
+    Friend WithEvents ButtonStoreHint As Button
+    Friend WithEvents ButtonWinGetUpdates As Button
+End Class

@@ -1,0 +1,4 @@
+Partial Friend Class UpdateWhenForm
+    Inherits Form
+
+End Class
