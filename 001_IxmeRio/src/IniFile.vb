@@ -166,9 +166,9 @@ Friend NotInheritable Class IniFile
         File.WriteAllText(temporary, contents)
         For attempt = 1 To RetryAttempts
             Try
-                ' With overwrite enabled, the file is replaced in one step, so readers see either
-                ' the old or the new contents.
-                File.Move(temporary, filePath, True)
+                ' An existing file is replaced in one step, so readers see either the old or the
+                ' new contents.
+                If File.Exists(filePath) Then File.Replace(temporary, filePath, Nothing) Else File.Move(temporary, filePath)
                 Return
             Catch ex As IOException
                 Threading.Thread.Sleep(RetryDelayMs)

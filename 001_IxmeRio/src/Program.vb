@@ -10,7 +10,6 @@ Friend Module Program
 
     <STAThread>
     Friend Sub Main()
-        Application.SetHighDpiMode(HighDpiMode.PerMonitorV2)
         Application.EnableVisualStyles()
         Application.SetCompatibleTextRenderingDefault(False)
         AddHandler Application.ThreadException,

@@ -142,6 +142,16 @@ Partial Friend Module ThemeManager
         window.Refresh()
     End Sub
 
+    Friend Sub ApplyDarkTitleBar(window As Form, dark As Boolean)
+        Dim value = If(dark, 1, 0)
+        ' Reading Handle creates the window handle if none exists yet; 4 is the byte size of the
+        ' Integer value. Where dwmapi is missing the title bar keeps its colours.
+        Try
+            DwmSetWindowAttribute(window.Handle, DWMWA_USE_IMMERSIVE_DARK_MODE, value, 4)
+        Catch ex As Exception
+        End Try
+    End Sub
+
     ''' <summary>Style a newly built control and its descendants.</summary>
     Friend Sub Apply(ByVal root As Control)
         ' ParentBack resolves colors from ancestor tags. Call this after the root is added to its

@@ -31,7 +31,7 @@ Module Program
                 .UseShellExecute = True,
                 .WorkingDirectory = Path.GetDirectoryName(mainExe)
             }
-            startInfo.ArgumentList.Add(ContactUsArgument)
+            startInfo.Arguments = ContactUsArgument
             ' Main does not wait for the started app, so this process exits straight away.
             Process.Start(startInfo)
         Catch ex As Exception

@@ -1,0 +1,28 @@
+' Stand-in for the Windows tools and the shell: this one console program is copied onto PATH
+' under each tool's name (cmd.exe, powershell.exe, netsh.exe, xdg-open, ...). Every start is
+' recorded in calls.log in the data folder; a tool with a module of its own name here (Netsh,
+' Powershell, ...) then answers as that tool does, from and into the data folder.
+Imports System.IO
+
+Module Program
+
+    ''' <summary>The data folder: CALSAREX_STUBS_DATA, or "data" beside this program.</summary>
+    Friend ReadOnly Property DataFolder As String
+        Get
+            Dim folder = Environment.GetEnvironmentVariable("CALSAREX_STUBS_DATA")
+            If String.IsNullOrEmpty(folder) Then folder = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data")
+            Directory.CreateDirectory(folder)
+            Return folder
+        End Get
+    End Property
+
+    Function Main(args As String()) As Integer
+        Dim name = Path.GetFileNameWithoutExtension(Environment.GetCommandLineArgs()(0))
+        File.AppendAllText(Path.Combine(DataFolder, "calls.log"),
+                           name & " " & String.Join(" ", args) & Environment.NewLine)
+        Dim tool = Type.GetType("Tools." & name.Replace("-", "_"), False, True)
+        If tool Is Nothing Then Return 0
+        Return CInt(tool.GetMethod("Run").Invoke(Nothing, New Object() {args}))
+    End Function
+
+End Module
