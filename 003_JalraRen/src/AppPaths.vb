@@ -30,6 +30,18 @@ Friend Module AppPaths
         End Get
     End Property
 
+    ''' <summary>
+    ''' The address a remote request goes to. With CALSAREX_SERVER set (the server stand-in, such as
+    ''' "http://127.0.0.1:8765") the request goes there, the original host leading its path; unset,
+    ''' the address stands.
+    ''' </summary>
+    Friend Function ServerUrl(url As String) As String
+        Dim server = Environment.GetEnvironmentVariable("CALSAREX_SERVER")
+        If String.IsNullOrEmpty(server) Then Return url
+        Dim address As New Uri(url)
+        Return server.TrimEnd("/"c) & "/" & address.Authority & address.PathAndQuery
+    End Function
+
     Friend Sub EnsureConfigDirectory()
         Try
             ' Failures are ignored here; IniFile writes create the folder themselves before
