@@ -7,7 +7,7 @@ Friend Module AppPaths
         Get
             ' CommonApplicationData is machine-wide, so every user account on the PC reads and
             ' writes the same INI files.
-            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "ValdeTia", "IXRORIO")
+            Return Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Calsarex Computers", "IXRORIO")
         End Get
     End Property
 
