@@ -324,12 +324,12 @@ Friend NotInheritable Class ContentScan
                         Loop
                         ' Latin-1 maps each byte to exactly one char, so literal bytes reach
                         ' AppendLiterals unchanged.
-                        Return Encoding.Latin1.GetString(inflated.ToArray())
+                        Return Encoding.GetEncoding(28591).GetString(inflated.ToArray())
                     End Using
                 End Using
             End Using
         Catch
-            Return Encoding.Latin1.GetString(raw, offset, count)
+            Return Encoding.GetEncoding(28591).GetString(raw, offset, count)
         End Try
     End Function
 

@@ -186,7 +186,7 @@ Friend NotInheritable Class IniFile
             Try
                 ' Overwrite is allowed because the target normally exists. Both an I/O error and
                 ' access denied are retried.
-                File.Move(temporary, filePath, True)
+                If File.Exists(filePath) Then File.Replace(temporary, filePath, Nothing) Else File.Move(temporary, filePath)
                 SweepStaleTemporaries(filePath)
                 Return
             Catch ex As IOException

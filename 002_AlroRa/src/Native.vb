@@ -30,6 +30,8 @@ Friend NotInheritable Class Native
     Friend Const WmNcActivate As Integer = &H86
     Friend Const WmEnterSizeMove As Integer = &H231
     Friend Const WmExitSizeMove As Integer = &H232
+    Friend Const WmDpiChanged As Integer = &H2E0
+    Friend Const HitNowhere As Integer = 0
     Friend Const HitCaption As Integer = 2
     Friend Const HitLeft As Integer = 10
     Friend Const HitRight As Integer = 11
@@ -52,18 +54,33 @@ Friend NotInheritable Class Native
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The control's DeviceDpi where the framework has it (4.7 and later), otherwise the standard 96.
+    ''' </summary>
+    Friend Shared Function DpiOf(control As Control) As Integer
+        Return If(DeviceDpiProperty Is Nothing, 96, CInt(DeviceDpiProperty.GetValue(control)))
+    End Function
+
+    Private Shared ReadOnly DeviceDpiProperty As Reflection.PropertyInfo = GetType(Control).GetProperty("DeviceDpi")
+
     Friend Shared Sub DragWindow(window As Form)
         ' Capture is released first so the system can take over the held button; the faked caption
         ' press then runs the normal move loop until release.
-        ReleaseCapture()
-        SendMessageW(window.Handle, WmNcLeftButtonDown, New IntPtr(HitCaption), IntPtr.Zero)
+        Try
+            ReleaseCapture()
+            SendMessageW(window.Handle, WmNcLeftButtonDown, New IntPtr(HitCaption), IntPtr.Zero)
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>
     ''' edge is expected to be one of the Hit constants, such as HitBottomRight for a corner grip.
     ''' </summary>
     Friend Shared Sub BeginResize(window As Form, edge As Integer)
-        ReleaseCapture()
-        SendMessageW(window.Handle, WmNcLeftButtonDown, New IntPtr(edge), IntPtr.Zero)
+        Try
+            ReleaseCapture()
+            SendMessageW(window.Handle, WmNcLeftButtonDown, New IntPtr(edge), IntPtr.Zero)
+        Catch ex As Exception
+        End Try
     End Sub
 End Class

@@ -6,10 +6,6 @@ Module Program
     ' WinForms entry point.
     <STAThread>
     Friend Sub Main()
-        ' Must run before any window is created, because DPI mode cannot be changed once a window
-        ' exists.
-        Application.SetHighDpiMode(HighDpiMode.PerMonitorV2)
-
         ' Enables OS-level visual styling (modern Win10/11 look) and tells WinForms
         ' to use the newer text rendering engine.
         Application.EnableVisualStyles()

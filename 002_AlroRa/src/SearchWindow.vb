@@ -20,7 +20,7 @@ Friend Class SearchWindow
     Private Function Scaled(ByVal value As Integer) As Integer
         ' Rounds to the nearest whole pixel. For example, 86 at 120 dpi is 107.5 and becomes 108,
         ' and 86 at 144 dpi becomes 129.
-        Return CInt(value * DeviceDpi / 96.0)
+        Return CInt(value * Native.DpiOf(Me) / 96.0)
     End Function
 
     Private ReadOnly Property BarHeight() As Integer
@@ -262,7 +262,7 @@ Friend Class SearchWindow
     Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
         MyBase.OnHandleCreated(e)
         Native.RoundCorners(Me.Handle)
-        _appliedDpi = DeviceDpi
+        _appliedDpi = Native.DpiOf(Me)
         ApplyDisplayScale()
         ' The constructor sized the bar before the handle's DPI applied. This repeats the sizing
         ' for the real display.
@@ -277,14 +277,15 @@ Friend Class SearchWindow
     ''' is posted so it runs after that, and the settle timer catches any layout that arrives later
     ''' still.
     ''' </summary>
-    Protected Overrides Sub OnDpiChanged(ByVal e As DpiChangedEventArgs)
-        MyBase.OnDpiChanged(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> Native.WmDpiChanged Then Return
         If IsHandleCreated Then BeginInvoke(New Action(AddressOf EnsureDisplayScale))
         SettleAfterDisplayChange()
     End Sub
 
     ''' <summary>
-    ''' Reached from OnResize, OnActivated and OnDpiChanged. It does nothing while a move is in
+    ''' Reached from OnResize, OnActivated and WM_DPICHANGED. It does nothing while a move is in
     ''' progress or while a scale pass is already running.
     ''' </summary>
     Private Sub EnsureDisplayScale()
@@ -294,7 +295,7 @@ Friend Class SearchWindow
         ' Nothing to do unless the DPI differs from the one the layout was last
         ' built for.
         Dim appliedScale As Integer = _appliedDpi
-        If DeviceDpi = appliedScale Then
+        If Native.DpiOf(Me) = appliedScale Then
             Return
         End If
 
@@ -302,7 +303,7 @@ Friend Class SearchWindow
         ' here. The flag turns that nested call into a no-op.
         _scaling = True
         Try
-            _appliedDpi = DeviceDpi
+            _appliedDpi = Native.DpiOf(Me)
             ApplyDisplayScale()
             PlaceCaption()
             FitToResults()
@@ -553,15 +554,15 @@ Friend Class SearchWindow
         Dim onBottom As Boolean = spot.Y >= Height - Grip
 
         ' Corners are tested first so a point inside two strips gets the diagonal resize.
-        If onTop AndAlso onLeft Then Return Native.HTTOPLEFT
-        If onTop AndAlso onRight Then Return Native.HTTOPRIGHT
-        If onBottom AndAlso onLeft Then Return Native.HTBOTTOMLEFT
-        If onBottom AndAlso onRight Then Return Native.HTBOTTOMRIGHT
-        If onLeft Then Return Native.HTLEFT
-        If onRight Then Return Native.HTRIGHT
-        If onTop Then Return Native.HTTOP
-        If onBottom Then Return Native.HTBOTTOM
-        Return Native.HTNOWHERE
+        If onTop AndAlso onLeft Then Return Native.HitTopLeft
+        If onTop AndAlso onRight Then Return Native.HitTopRight
+        If onBottom AndAlso onLeft Then Return Native.HitBottomLeft
+        If onBottom AndAlso onRight Then Return Native.HitBottomRight
+        If onLeft Then Return Native.HitLeft
+        If onRight Then Return Native.HitRight
+        If onTop Then Return Native.HitTop
+        If onBottom Then Return Native.HitBottom
+        Return Native.HitNowhere
     End Function
 
     ' The resize hit test under the pointer, given where it sits in some other
@@ -575,14 +576,14 @@ Friend Class SearchWindow
 
     Private Shared Function CursorFor(ByVal edge As Integer) As System.Windows.Forms.Cursor
         Select Case edge
-            Case Native.HTLEFT, Native.HTRIGHT
+            Case Native.HitLeft, Native.HitRight
                 Return Cursors.SizeWE
-            Case Native.HTTOP, Native.HTBOTTOM
+            Case Native.HitTop, Native.HitBottom
                 Return Cursors.SizeNS
             ' Opposite corners resize along the same diagonal, so they share a cursor.
-            Case Native.HTTOPLEFT, Native.HTBOTTOMRIGHT
+            Case Native.HitTopLeft, Native.HitBottomRight
                 Return Cursors.SizeNWSE
-            Case Native.HTTOPRIGHT, Native.HTBOTTOMLEFT
+            Case Native.HitTopRight, Native.HitBottomLeft
                 Return Cursors.SizeNESW
             Case Else
                 Return Cursors.Default
@@ -609,7 +610,7 @@ Friend Class SearchWindow
         Dim edge As Integer = EdgeUnder(source, e)
         ' Away from the edges the whole caption moves the bar. Within the grip, the same press
         ' resizes instead.
-        If edge = Native.HTNOWHERE Then
+        If edge = Native.HitNowhere Then
             Native.DragWindow(Me)
         Else
             Native.BeginResize(Me, edge)
@@ -622,7 +623,7 @@ Friend Class SearchWindow
         Dim source As Control = TryCast(sender, Control)
         If source Is Nothing Then Return
         Dim edge As Integer = EdgeUnder(source, e)
-        If edge <> Native.HTNOWHERE Then Native.BeginResize(Me, edge)
+        If edge <> Native.HitNowhere Then Native.BeginResize(Me, edge)
     End Sub
 
     ' The status strip exists to carry a message, so it follows the message:
@@ -1655,7 +1656,7 @@ Friend Class SearchWindow
         Try
             ' /select, makes Explorer open the parent folder with the item highlighted, without
             ' opening the item itself.
-            Process.Start(New ProcessStartInfo("explorer.exe", "/select,""" & target & """") With {.UseShellExecute = True})
+            Process.Start(New ProcessStartInfo("explorer.exe", "/select,""" & target & """") With {.UseShellExecute = False})
         Catch ex As Exception
             _status.Text = "Could not open that location: " & ex.Message
         End Try
@@ -1694,7 +1695,7 @@ Friend Class SearchWindow
                     Environment.GetFolderPath(Environment.SpecialFolder.System), "cmd.exe")))
 
             info.WorkingDirectory = folder
-            info.UseShellExecute = True
+            info.UseShellExecute = False
             Process.Start(info)
 
             _status.Text = "Console opened in " & folder & If(_elevated, " as administrator", String.Empty)
@@ -2043,10 +2044,7 @@ Friend Class SearchWindow
 
             If total > 0 Then
                 _status.Text = String.Format("Showing {0:N0} match", total) & If(total = 1, "", "es") & If(stillReading, " — apps only, still reading the file table…", "")
-                Return
-            End If
-
-            If stillReading Then
+            ElseIf stillReading Then
                 _status.Text = "Still reading the file table — files will appear when it is ready…"
             ElseIf Not appsOnly AndAlso _index.PathUnresolved Then
                 _status.Text = "That folder is not in the index."
@@ -2118,11 +2116,11 @@ Friend Class SearchWindow
 
             Try
                 If wantsAdmin Then
-                    Process.Start(New ProcessStartInfo(app.ElevatedFile, app.ElevatedArguments) With {.UseShellExecute = True})
+                    Process.Start(New ProcessStartInfo(app.ElevatedFile, app.ElevatedArguments) With {.UseShellExecute = True, .Verb = "runas"})
                 Else
                     ' Launch strings go to Explorer quoted, so paths with spaces and shell names
                     ' both reach it as one argument.
-                    Process.Start(New ProcessStartInfo("explorer.exe", """" & app.Launch & """") With {.UseShellExecute = True})
+                    Process.Start(New ProcessStartInfo("explorer.exe", """" & app.Launch & """") With {.UseShellExecute = False})
                 End If
 
                 If wantsAdmin Then
@@ -2147,8 +2145,8 @@ Friend Class SearchWindow
         ' Explorer.
         If elevated AndAlso IsRunnable(target) Then
             Try
-                ' UseShellExecute routes the exe through User Account Control.
-                Process.Start(New ProcessStartInfo(target) With {.UseShellExecute = True, .WorkingDirectory = FolderForRow(tag)})
+                ' UseShellExecute with the runas verb routes the exe through User Account Control.
+                Process.Start(New ProcessStartInfo(target) With {.UseShellExecute = True, .Verb = "runas", .WorkingDirectory = FolderForRow(tag)})
                 _status.Text = "Started " & Path.GetFileName(target) & " as administrator"
             Catch ex As Exception
                 _status.Text = "Could not start that: " & ex.Message

@@ -7,7 +7,7 @@ Imports Microsoft.Win32
 Friend Module Autostart
 
     Private Const RunKeyPath As String = "Software\Microsoft\Windows\CurrentVersion\Run"
-    Private Const ValueName As String = "Calsarex Computers Active"
+    Private Const ValueName As String = "ValdeTia Active"
 
     ' Names from earlier releases (renamed across versions), removed when the name changes.
     Private ReadOnly FormerValueNames As String() = {"JalraRen"}

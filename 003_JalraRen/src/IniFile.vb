@@ -165,7 +165,7 @@ Friend NotInheritable Class IniFile
                     Using reader As New StreamReader(stream)
                         ' CRLF becomes LF before splitting. A stray CR left on a line is
                         ' removed by the Trim in Load.
-                        Return reader.ReadToEnd().Replace(vbCrLf, vbLf).Split(ControlChars.Lf, StringSplitOptions.None)
+                        Return reader.ReadToEnd().Replace(vbCrLf, vbLf).Split({ControlChars.Lf}, StringSplitOptions.None)
                     End Using
                 End Using
             Catch ex As IOException
@@ -188,7 +188,7 @@ Friend NotInheritable Class IniFile
         File.WriteAllText(tempPath, contents)
         For attempt As Integer = 1 To RetryAttempts
             Try
-                File.Move(tempPath, filePath, True)
+                If File.Exists(filePath) Then File.Replace(tempPath, filePath, Nothing) Else File.Move(tempPath, filePath)
                 Return
             Catch ex As IOException
                 System.Threading.Thread.Sleep(RetryDelayMs)

@@ -6,11 +6,9 @@ Friend Module ProcessRunner
         Dim info As New ProcessStartInfo(fileName) With {
             .UseShellExecute = True
         }
-        ' ArgumentList quotes each argument itself, so callers pass arguments unquoted, spaces
-        ' included.
-        For Each argument As String In arguments
-            info.ArgumentList.Add(argument)
-        Next
+        ' JoinArguments quotes each argument that holds a space or backslash, so callers pass
+        ' arguments unquoted, spaces included.
+        info.Arguments = JoinArguments(arguments)
         Return StartIgnoringUserCancel(info)
     End Function
 
@@ -21,9 +19,7 @@ Friend Module ProcessRunner
             .UseShellExecute = True,
             .Verb = "runas"
         }
-        For Each argument As String In arguments
-            info.ArgumentList.Add(argument)
-        Next
+        info.Arguments = JoinArguments(arguments)
         Return StartIgnoringUserCancel(info)
     End Function
 
@@ -33,10 +29,12 @@ Friend Module ProcessRunner
             .Verb = "runas",
             .WindowStyle = ProcessWindowStyle.Hidden
         }
-        For Each argument As String In arguments
-            info.ArgumentList.Add(argument)
-        Next
+        info.Arguments = JoinArguments(arguments)
         Return StartIgnoringUserCancel(info)
+    End Function
+
+    Private Function JoinArguments(arguments() As String) As String
+        Return String.Join(" ", arguments.Select(Function(argument) If(argument.IndexOfAny({" "c, "\"c}) >= 0, """" & argument & """", argument)))
     End Function
 
     Friend Function OpenShellItem(target As String) As Process
@@ -78,6 +76,8 @@ Friend Module ProcessRunner
     End Sub
 
     Private Function StartIgnoringUserCancel(info As ProcessStartInfo) As Process
+        ' A bare program name is found on PATH when started directly, as the shell finds it.
+        If info.FileName.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) AndAlso IO.Path.GetFileName(info.FileName) = info.FileName Then info.UseShellExecute = False
         Try
             ' Other Win32Exceptions, such as a missing file, reach the caller. With shell
             ' execution, Process.Start can also return Nothing when an existing process takes
@@ -86,6 +86,9 @@ Friend Module ProcessRunner
         Catch ex As Win32Exception When ex.NativeErrorCode = 1223
             ' ERROR_CANCELLED: the user declined the elevation prompt.
             Return Nothing
+        Catch ex As Win32Exception When info.FileName.Contains(":"c) AndAlso Not IO.File.Exists(info.FileName)
+            ' A URI or shell item with no handler of its own opens through explorer, as on Windows.
+            Return Process.Start(New ProcessStartInfo("explorer.exe", """" & info.FileName & """") With {.UseShellExecute = False})
         End Try
     End Function
 

@@ -37,12 +37,11 @@ Module Program
         Try
             ' These settings must run before any window or control is created.
             ' SetCompatibleTextRenderingDefault throws once a control exists.
-            Application.SetHighDpiMode(HighDpiMode.PerMonitorV2)
             Application.EnableVisualStyles()
             Application.SetCompatibleTextRenderingDefault(False)
             ThemeManager.Initialize()
             Autostart.MigrateFormerEntry()
-            Application.Run(New TrayContext())
+            Application.Run(New TrayContext(silent))
         Finally
             Try
                 ' Main's thread took ownership, and it is the thread that reaches this point after
@@ -146,6 +145,11 @@ Module ObteRiaService
         Catch ex As Exception
             Return "Tech 2"
         End Try
+    End Function
+
+    ''' <summary>Whether either technician's SOS client is still running.</summary>
+    Friend Function IsSosClientRunning() As Boolean
+        Return {Tech1Exe, Tech2Exe}.Any(Function(exe) Diagnostics.Process.GetProcessesByName(IO.Path.GetFileNameWithoutExtension(exe)).Length > 0)
     End Function
 
     ''' <summary>
@@ -271,7 +275,7 @@ Module ObteRiaService
     Friend Async Function IsOnlineAsync() As Task(Of Boolean)
         Try
             Using response As Net.Http.HttpResponseMessage = Await Probe.GetAsync(
-                "https://www.servicedesk.example", Net.Http.HttpCompletionOption.ResponseHeadersRead)
+                AppPaths.ServerUrl("https://www.servicedesk.example"), Net.Http.HttpCompletionOption.ResponseHeadersRead)
                 ' ResponseHeadersRead completes as soon as headers arrive, without reading the
                 ' body. Any status below 400 counts as online; an HTTP error, DNS failure or
                 ' timeout counts as offline.

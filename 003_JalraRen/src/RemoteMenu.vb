@@ -68,8 +68,8 @@ Friend NotInheritable Class RemoteMenu
         page.Buttons.Add(tech2)
         page.Buttons.Add(TaskDialogButton.Cancel)
         Dim choice = Dialogs.ShowTaskDialog(page)
-        If choice Is tech1 Then Return "Calsarex Remote SOS.exe"
-        If choice Is tech2 Then Return "Calsarex Remote SOS_T.exe"
+        If choice Is tech1 Then Return ObteRiaService.Tech1Exe
+        If choice Is tech2 Then Return ObteRiaService.Tech2Exe
         Return Nothing
     End Function
 

@@ -308,8 +308,11 @@ Friend Module ThemeManager
     Private Sub ApplyDarkTitleBar(window As Form, dark As Boolean)
         Dim value = If(dark, 1, 0)
         ' Reading Handle creates the window handle if none exists yet; 4 is the byte size of the
-        ' Integer value.
-        DwmSetWindowAttribute(window.Handle, DWMWA_USE_IMMERSIVE_DARK_MODE, value, 4)
+        ' Integer value. Where dwmapi is missing the title bar keeps its colours.
+        Try
+            DwmSetWindowAttribute(window.Handle, DWMWA_USE_IMMERSIVE_DARK_MODE, value, 4)
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private NotInheritable Class ThemeMenuColors

@@ -35,6 +35,38 @@ Friend NotInheritable Class TrayContext
     Private _ticks As Integer
     Private _exiting As Boolean
 
+    ''' <summary>
+    ''' Starts the tracker, the tray icon with its menu and the timer; the window opens unless the
+    ''' launch was silent (/tray).
+    ''' </summary>
+    Friend Sub New(silent As Boolean)
+        ' The tracker comes first, because it writes the running flag and counts this boot.
+        _tracker = New UptimeTracker()
+        _menu = New ContextMenuStrip()
+        ' The first control created installs the UI thread's context, so it is read after the menu.
+        _ui = System.Threading.SynchronizationContext.Current
+        _menuOpenIxrorio = New ToolStripMenuItem("Open ValdeTia Support")
+        _menuShow = New ToolStripMenuItem("Show Up Time")
+        _menuOpenSearch = New ToolStripMenuItem("Open Search")
+        _upkeepMenu = New UpkeepMenu()
+        _remoteMenu = New RemoteMenu()
+        _menuReset = New ToolStripMenuItem("Reset Counts…")
+        _menuAutostart = New ToolStripMenuItem("Start with Windows")
+        _menuExit = New ToolStripMenuItem("Exit")
+        BuildMenu()
+
+        _notifyIcon = New NotifyIcon() With {.Icon = AppIcons.Tray, .ContextMenuStrip = _menu, .Visible = True}
+        AddHandler _notifyIcon.MouseDoubleClick, AddressOf NotifyIcon_MouseDoubleClick
+        UpdateTooltip()
+
+        AddHandler SystemEvents.SessionEnding, AddressOf SystemEvents_SessionEnding
+        AddHandler SystemEvents.PowerModeChanged, AddressOf SystemEvents_PowerModeChanged
+        Ticker = New Timer() With {.Interval = TickIntervalMs}
+        Ticker.Start()
+
+        If Not silent Then ShowWindow()
+    End Sub
+
     Private Sub BuildMenu()
         AddHandler _menuShow.Click, Sub() ShowWindow()
         AddHandler _menuReset.Click, AddressOf MenuReset_Click

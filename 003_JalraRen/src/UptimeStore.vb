@@ -111,6 +111,17 @@ Friend Module UptimeStore
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Empties the problem log, so that after a reset it lists only problems counted since.
+    ''' </summary>
+    Friend Sub ClearProblemLog()
+        Try
+            IO.File.Delete(AppPaths.LogFile)
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
     Friend Function ReadProblemLog() As List(Of String)
         Dim items As New List(Of String)
         Try

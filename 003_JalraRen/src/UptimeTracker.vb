@@ -8,13 +8,14 @@ Friend NotInheritable Class UptimeTracker
     Private _baseline As TimeSpan
     Private _lastFlushTicks As Long
     Private _stopped As Boolean
+    Private Shared ReadOnly Clock As Stopwatch = Stopwatch.StartNew()
 
     Friend Sub New()
         AppPaths.EnsureConfigDirectory()
         _state = UptimeStore.Load()
         _baseline = _state.Accumulated
-        ' TickCount64 does not change when the wall clock is adjusted.
-        _sessionStartTicks = Environment.TickCount64
+        ' The stopwatch does not change when the wall clock is adjusted.
+        _sessionStartTicks = Clock.ElapsedMilliseconds
         _lastFlushTicks = _sessionStartTicks
 
         ' On first run no crash is counted. Otherwise an unclean previous exit adds one problem
@@ -62,7 +63,7 @@ Friend NotInheritable Class UptimeTracker
         ' After Finish the baseline already includes this session, so returning zero avoids
         ' counting it twice.
         If _stopped Then Return TimeSpan.Zero
-        Dim ms = Environment.TickCount64 - _sessionStartTicks
+        Dim ms = Clock.ElapsedMilliseconds - _sessionStartTicks
         If ms < 0 Then Return TimeSpan.Zero
         Return TimeSpan.FromMilliseconds(ms)
     End Function
@@ -72,7 +73,7 @@ Friend NotInheritable Class UptimeTracker
     Friend Sub FlushIfDue()
         If _stopped Then Return
         ' At most one save every 30 seconds, so a crash loses up to about that much time.
-        If Environment.TickCount64 - _lastFlushTicks < FlushIntervalMs Then Return
+        If Clock.ElapsedMilliseconds - _lastFlushTicks < FlushIntervalMs Then Return
         Flush()
     End Sub
 
@@ -80,7 +81,7 @@ Friend NotInheritable Class UptimeTracker
         If _stopped Then Return
         _state.Accumulated = Accumulated
         UptimeStore.Save(_state, True)
-        _lastFlushTicks = Environment.TickCount64
+        _lastFlushTicks = Clock.ElapsedMilliseconds
     End Sub
 
     Friend Sub Finish()
@@ -99,8 +100,9 @@ Friend NotInheritable Class UptimeTracker
         _state.ProblemCount = 0
         _state.StartDate = Date.Today
         _baseline = TimeSpan.Zero
-        _sessionStartTicks = Environment.TickCount64
+        _sessionStartTicks = Clock.ElapsedMilliseconds
         _lastFlushTicks = _sessionStartTicks
+        UptimeStore.ClearProblemLog()
         ' Keeps the clean flag consistent with whether the session is still running.
         UptimeStore.Save(_state, Not _stopped)
     End Sub

@@ -89,7 +89,7 @@ Friend Partial Class UptimeWindow
 
         ' Colour the problem count by what it means - nothing to be amber about on
         ' a machine sitting at zero problems
-        ThemeManager.SetTextStatus(LabelProblemValue, If(tracker.ProblemCount > 0, ThemeManager.StatusKind.Problem, ThemeManager.StatusKind.Online))
+        ThemeManager.SetTextStatus(LabelProblemValue, If(tracker.ProblemCount > 0, ThemeManager.StatusKind.Warning, ThemeManager.StatusKind.Success))
 
         ' Remember whether there's anything to open, and let the pointer say as much -
         ' otherwise the click doesn't feel like it did anything

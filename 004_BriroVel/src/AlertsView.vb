@@ -24,8 +24,9 @@ Friend Class AlertsView
         SyncLayout()
     End Sub
 
-    Protected Overrides Sub OnDpiChangedAfterParent(e As EventArgs)
-        MyBase.OnDpiChangedAfterParent(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         ' Dp values change with the DPI, so the card is laid out again.
         SyncLayout()
     End Sub

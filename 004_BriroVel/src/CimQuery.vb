@@ -118,7 +118,7 @@ Friend Module CimQuery
         Dim run = Await ProcessRunner.RunPowerShellAsync(script).ConfigureAwait(False)
 
         ' Failure returns an empty list, the same as finding no instances.
-        If run Is Nothing OrElse Not run.Ran OrElse run.ExitCode <> 0 Then Return result
+        If run Is Nothing OrElse Not run.Succeeded OrElse run.ExitCode <> 0 Then Return result
 
         Dim text As String = run.StandardOutput.Trim()
         If text.Length = 0 Then Return result

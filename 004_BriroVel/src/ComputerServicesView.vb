@@ -280,8 +280,9 @@ Friend Class ComputerServicesView
         Remeasure()
     End Sub
 
-    Protected Overrides Sub OnDpiChangedAfterParent(e As EventArgs)
-        MyBase.OnDpiChangedAfterParent(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         ' A DPI change changes every Dp() value, so all the cards are measured and placed again.
         Remeasure()
     End Sub

@@ -396,8 +396,9 @@ Friend Class ContactUsView
         ProcessRunner.OpenUrl("https://www.dropbox.com/request/YOUR_REQUEST_ID")
     End Sub
 
-    Protected Overrides Sub OnDpiChangedAfterParent(e As EventArgs)
-        MyBase.OnDpiChangedAfterParent(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         ' Every scaled distance is reprogrammed from the Classic baseline; the
         ' guard and post-pass loop in SyncLayout keep the settled result
         ' independent of delivery order.

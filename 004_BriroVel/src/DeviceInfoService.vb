@@ -753,7 +753,7 @@ Friend Module DeviceInfoService
     ''' partition, or -1 when the letter has none.
     ''' </summary>
     Private Function DiskNumberOf(letter As String, partitions As List(Of Dictionary(Of String, String))) As Integer
-        For Each partition In partitions
+        For Each partition As Dictionary(Of String, String) In partitions
             If NormalizeDriveLetter(Value(partition, "DriveLetter")).Equals(letter, StringComparison.OrdinalIgnoreCase) Then
                 Dim number As Integer
                 ' The first partition carrying this letter decides. A non-numeric DiskNumber
@@ -780,7 +780,7 @@ Friend Module DeviceInfoService
     ''' </summary>
     Private Function FindPhysicalDisk(letter As String, partitions As List(Of Dictionary(Of String, String)), physicalDisks As List(Of Dictionary(Of String, String))) As Dictionary(Of String, String)
         Dim number = ""
-        For Each partition In partitions
+        For Each partition As Dictionary(Of String, String) In partitions
             If NormalizeDriveLetter(Value(partition, "DriveLetter")).Equals(letter, StringComparison.OrdinalIgnoreCase) Then
                 number = Value(partition, "DiskNumber").Trim()
                 Exit For

@@ -1163,8 +1163,9 @@ Partial Friend Class DeviceInfoView
         If link.Exists Then ProcessRunner.OpenUrl(link.Url)
     End Sub
 
-    Protected Overrides Sub OnDpiChangedAfterParent(ByVal e As EventArgs)
-        MyBase.OnDpiChangedAfterParent(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         SyncLayout()
     End Sub
 End Class

@@ -55,7 +55,7 @@ Friend Module DownloadVerifier
     Friend Function FileHash(filePath As String) As String
         Try
             Using stream As New FileStream(filePath, FileMode.Open, FileAccess.Read, FileShare.Read), sha As SHA256 = SHA256.Create()
-                Return Convert.ToHexString(sha.ComputeHash(stream))
+                Return BitConverter.ToString(sha.ComputeHash(stream)).Replace("-", "")
             End Using
         Catch ex As Exception
             Return ""

@@ -120,7 +120,7 @@ Module DriveWipeService
                 Do While written < target AndAlso info.AvailableFreeSpace > SafetyMarginBytes
                     cancellation.ThrowIfCancellationRequested()
                     RandomNumberGenerator.Fill(buffer)
-                    Await fs.WriteAsync(buffer.AsMemory(), cancellation).ConfigureAwait(False)
+                    Await fs.WriteAsync(buffer, 0, buffer.Length, cancellation).ConfigureAwait(False)
                     ' Whole buffers are counted, so written can pass target by under 1 MiB, and
                     ' the percentage is clamped for that reason. Example: a 2.5 MiB target takes
                     ' three passes (3 MiB) and reports 100, not 120.

@@ -52,7 +52,6 @@ Friend Class DriverBackupForm
     Private Sub ButtonBrowse_Click(sender As Object, e As EventArgs) Handles ButtonBrowse.Click
         Using dlg As New FolderBrowserDialog With {
             .Description = "Choose the folder to save the driver backup in",
-            .UseDescriptionForTitle = True,
             .ShowNewFolderButton = True}
 
             Dim current As String = TextDestination.Text.Trim()

@@ -38,13 +38,14 @@ Friend Module Elevation
                 .Verb = "runas",
                 .WorkingDirectory = AppContext.BaseDirectory
             }
-            startInfo.ArgumentList.Add(RestartArgument)
+            Dim arguments As New List(Of String) From {RestartArgument}
 
             For Each argument In Environment.GetCommandLineArgs().Skip(1)
                 If Not String.Equals(argument, RestartArgument, StringComparison.OrdinalIgnoreCase) Then
-                    startInfo.ArgumentList.Add(argument)
+                    arguments.Add(argument)
                 End If
             Next
+            startInfo.Arguments = ProcessRunner.JoinArguments(arguments)
 
             Process.Start(startInfo)
             Return True

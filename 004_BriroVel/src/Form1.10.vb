@@ -15,12 +15,6 @@ Imports System.Net.NetworkInformation
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Writes one key=value pair under a section of the INI file at lpFileName. Date arguments
-    ''' passed here are converted to text in the current culture's short date format.
-    ''' </summary>
-    Private Declare Ansi Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-
     Private Sub Timer17_Tick(sender As Object, e As EventArgs) Handles Timer17.Tick
         ' Polls until the progress bar reaches 100. The timer is then switched off so the
         ' downloaded tool is started only once.

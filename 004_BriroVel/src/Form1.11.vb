@@ -517,4 +517,41 @@ Partial Public Class Form1
         End Try
 
     End Sub
+
+    ''' <summary>
+    ''' Returns the first file in the subfolders of the roots whose name is in names, or "" when
+    ''' there is none. A folder that cannot be read is skipped.
+    ''' </summary>
+    Private Function FindExecutable(names As HashSet(Of String), roots As String()) As String
+        For Each root In roots.Where(AddressOf IO.Directory.Exists)
+            For Each folder In IO.Directory.GetDirectories(root)
+                Try
+                    For Each candidate In IO.Directory.EnumerateFiles(folder, "*.exe", IO.SearchOption.AllDirectories)
+                        If names.Contains(IO.Path.GetFileName(candidate)) Then Return candidate
+                    Next
+                Catch
+                End Try
+            Next
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>
+    ''' Refresh on the Wi-Fi Password Viewer: lists the Wi-Fi profiles saved on this PC, as netsh
+    ''' reports them ("All User Profile : name"), in ListBox2.
+    ''' </summary>
+    Private Sub Button161_Click(sender As Object, e As EventArgs) Handles Button161.Click
+        ListBox2.Items.Clear()
+        Dim Prophet As New Process
+        Prophet.StartInfo.FileName = "netsh.exe"
+        Prophet.StartInfo.Arguments = "wlan show profiles"
+        Prophet.StartInfo.UseShellExecute = False
+        Prophet.StartInfo.RedirectStandardOutput = True
+        Prophet.StartInfo.CreateNoWindow = True
+        Prophet.Start()
+        For Each line In Prophet.StandardOutput.ReadToEnd().Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+            If line.Contains("All User Profile") Then ListBox2.Items.Add(line.Substring(line.IndexOf(":"c) + 1).Trim())
+        Next
+        Prophet.WaitForExit()
+    End Sub
 End Class

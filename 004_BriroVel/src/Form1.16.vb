@@ -1,12 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' The ANSI entry point is used, so section, key, value and path are converted to the system
-    ''' code page before writing.
-    ''' </summary>
-    Private Declare Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Int32
-
     Private Sub Button111_Click(sender As Object, e As EventArgs) Handles Button111.Click
         Try
             MessageBox.Show("You are leaving BriroVel and opening www.amd.com.", "BriroVel")

@@ -22,8 +22,6 @@ Imports Microsoft.WindowsAPICodePack.Taskbar
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Private Declare Function WritePrivateProfileString Lib "kernel32.dll" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
-
     Private Sub Timer55_Tick(sender As Object, e As EventArgs) Handles Timer55.Tick
         Dim scdfile As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Contoso Downloads\CrystalDiskInfo.zip"
         Dim scdextractPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Contoso Downloads\CrystalDiskInfo\" ' Specify the directory to extract files
@@ -263,7 +261,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub Button141_MouseDown(sender As Object, e As MouseEventArgs) Handles Button141.MouseDown
-        If e.Button = Windows.Forms.MouseButtons.Right Then
+        If e.Button = System.Windows.Forms.MouseButtons.Right Then
             Dim link1 As String = "https://dotnet.microsoft.com/en-us/download/dotnet/8.0"
             Process.Start(link1)
             Timer58.Enabled = True

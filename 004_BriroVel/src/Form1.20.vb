@@ -255,8 +255,8 @@ Partial Public Class Form1
             Form8.Close()
             Form12.Close()
             Me.WindowState = FormWindowState.Minimized
-            Form15.Show()
-            Form15.Activate()
+            WinGetUpdatesForm.Show()
+            WinGetUpdatesForm.Activate()
         End If
 
         If e.Button = MouseButtons.Right Then
@@ -407,8 +407,8 @@ Partial Public Class Form1
 
         If e.Button = MouseButtons.Right Then
             Me.WindowState = FormWindowState.Minimized
-            Form14.Show()
-            Form14.Activate()
+            DefragForm.Show()
+            DefragForm.Activate()
         End If
     End Sub
 
@@ -459,8 +459,8 @@ Partial Public Class Form1
 
         If e.Button = MouseButtons.Right Then
             Me.WindowState = FormWindowState.Minimized
-            Form14.Show()
-            Form14.Activate()
+            DefragForm.Show()
+            DefragForm.Activate()
         End If
     End Sub
 
@@ -516,8 +516,8 @@ Partial Public Class Form1
 
             If P.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator) Then
                 Me.WindowState = FormWindowState.Minimized
-                Form10.Show()
-                Form10.Activate()
+                SmbSharingForm.Show()
+                SmbSharingForm.Activate()
             Else
                 MessageBox.Show("The features in the Share (SMB) module require Administrator Privileges. Calsarex Tools will close and ask for permission to run with Administrator Privileges. Click yes when prompted or Calsarex Tools | Share (SMB) Module will not work correctly.", "BriroVel")
                 ' These keys go to the INI file named in TextBox2 before the helper starts. If

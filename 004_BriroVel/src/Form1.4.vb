@@ -140,7 +140,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Label4_MouseClick(sender As Object, e As MouseEventArgs) Handles Label4.MouseClick
         On Error Resume Next
-        If e.Button = Windows.Forms.MouseButtons.Left Then
+        If e.Button = System.Windows.Forms.MouseButtons.Left Then
             If Panel12.Visible = True Then
             Else
                 On Error Resume Next
@@ -247,7 +247,7 @@ Partial Public Class Form1
                 Panel12.Size = New System.Drawing.Size(636, 545)
             End If
 
-        ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
+        ElseIf e.Button = System.Windows.Forms.MouseButtons.Right Then
             ' A right-click acknowledges the alert. Storing the current message as MESSAGERELEASE
             ' makes the next check find the stored and downloaded texts equal, so the red state is
             ' not raised again.

@@ -182,15 +182,15 @@ Partial Public Class Form1
 
         ' Each key holds the last run date of one task as text. An empty value or the literal
         ' "None" means the task has not been run.
-        Dim SDD1 As String = ReadINI("MAIN", "MSUD", Form1.TextBox2.Text)
+        Dim SDD1 As String = ReadINI("MAIN", "MSUD", Me.TextBox2.Text)
         Dim LDD1 As String
-        Dim SDD2 As String = ReadINI("MAIN", "SOFTWAREUPGRADE", Form1.TextBox2.Text)
+        Dim SDD2 As String = ReadINI("MAIN", "SOFTWAREUPGRADE", Me.TextBox2.Text)
         Dim LDD2 As String
-        Dim SDD3 As String = ReadINI("MAIN", "CLEANER", Form1.TextBox2.Text)
+        Dim SDD3 As String = ReadINI("MAIN", "CLEANER", Me.TextBox2.Text)
         Dim LDD3 As String
-        Dim SDD4 As String = ReadINI("MAIN", "DEFRAG", Form1.TextBox2.Text)
+        Dim SDD4 As String = ReadINI("MAIN", "DEFRAG", Me.TextBox2.Text)
         Dim LDD4 As String
-        Dim SDD5 As String = ReadINI("MAIN", "SECURITY", Form1.TextBox2.Text)
+        Dim SDD5 As String = ReadINI("MAIN", "SECURITY", Me.TextBox2.Text)
         Dim LDD5 As String
 
         Try
@@ -204,69 +204,69 @@ Partial Public Class Form1
             ' Updates turn red at 8 days or more. For example, a date 10 days back gives "Last
             ' Run: 10 days ago" on red, and 3 days back gives green.
             If LDD1 >= 8 Then
-                Form1.Button43.FlatStyle = FlatStyle.Flat
-                Form1.Button43.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button43.ForeColor = Color.Black
-                Form1.Button43.FlatAppearance.BorderColor = Color.Red
-                Form1.Panel33.BackColor = Color.Red
-                Form1.Label210.BackColor = Color.Red
-                Form1.Label216.BackColor = Color.Red
-                Form1.Label210.ForeColor = Color.White
-                Form1.Label216.ForeColor = Color.White
-                Form1.Label216.Text = "Last Run: " & LDD1 & " days ago"
-                Form1.Label216.TextAlign = ContentAlignment.MiddleRight
+                Me.Button43.FlatStyle = FlatStyle.Flat
+                Me.Button43.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button43.ForeColor = Color.Black
+                Me.Button43.FlatAppearance.BorderColor = Color.Red
+                Me.Panel33.BackColor = Color.Red
+                Me.Label210.BackColor = Color.Red
+                Me.Label216.BackColor = Color.Red
+                Me.Label210.ForeColor = Color.White
+                Me.Label216.ForeColor = Color.White
+                Me.Label216.Text = "Last Run: " & LDD1 & " days ago"
+                Me.Label216.TextAlign = ContentAlignment.MiddleRight
             Else
                 ' From 1 to 7 days the row is green and shows the count.
                 If LDD1 >= 1 Then
-                    Form1.Button43.FlatStyle = FlatStyle.Flat
-                    Form1.Button43.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button43.ForeColor = Color.Black
-                    Form1.Button43.FlatAppearance.BorderColor = Color.Green
-                    Form1.Panel33.BackColor = Color.Green
-                    Form1.Label210.BackColor = Color.Green
-                    Form1.Label216.BackColor = Color.Green
-                    Form1.Label210.ForeColor = Color.White
-                    Form1.Label216.ForeColor = Color.White
-                    Form1.Label216.Text = "Last Run: " & LDD1 & " days ago"
-                    Form1.Label216.TextAlign = ContentAlignment.MiddleRight
+                    Me.Button43.FlatStyle = FlatStyle.Flat
+                    Me.Button43.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button43.ForeColor = Color.Black
+                    Me.Button43.FlatAppearance.BorderColor = Color.Green
+                    Me.Panel33.BackColor = Color.Green
+                    Me.Label210.BackColor = Color.Green
+                    Me.Label216.BackColor = Color.Green
+                    Me.Label210.ForeColor = Color.White
+                    Me.Label216.ForeColor = Color.White
+                    Me.Label216.Text = "Last Run: " & LDD1 & " days ago"
+                    Me.Label216.TextAlign = ContentAlignment.MiddleRight
                 Else
                     ' Counts below 1 arrive here, that is, today's date or a date in the
                     ' future. Unless the value is empty or "None", they show green "Today".
                     If SDD1 = "" Then
-                        Form1.Button43.FlatStyle = FlatStyle.System
-                        Form1.Button43.ForeColor = Color.Black
-                        Form1.Button43.BackColor = SystemColors.Control
-                        Form1.Panel33.BackColor = SystemColors.Control
-                        Form1.Label210.BackColor = SystemColors.Control
-                        Form1.Label216.BackColor = SystemColors.Control
-                        Form1.Label210.ForeColor = Color.Black
-                        Form1.Label216.ForeColor = Color.Black
-                        Form1.Label216.Text = "Last Run: Never"
-                        Form1.Label216.TextAlign = ContentAlignment.MiddleRight
+                        Me.Button43.FlatStyle = FlatStyle.System
+                        Me.Button43.ForeColor = Color.Black
+                        Me.Button43.BackColor = SystemColors.Control
+                        Me.Panel33.BackColor = SystemColors.Control
+                        Me.Label210.BackColor = SystemColors.Control
+                        Me.Label216.BackColor = SystemColors.Control
+                        Me.Label210.ForeColor = Color.Black
+                        Me.Label216.ForeColor = Color.Black
+                        Me.Label216.Text = "Last Run: Never"
+                        Me.Label216.TextAlign = ContentAlignment.MiddleRight
                     Else
                         If SDD1 = "None" Then
-                            Form1.Button43.FlatStyle = FlatStyle.System
-                            Form1.Button43.ForeColor = Color.Black
-                            Form1.Button43.BackColor = SystemColors.Control
-                            Form1.Panel33.BackColor = SystemColors.Control
-                            Form1.Label210.BackColor = SystemColors.Control
-                            Form1.Label216.BackColor = SystemColors.Control
-                            Form1.Label210.ForeColor = Color.Black
-                            Form1.Label216.ForeColor = Color.Black
-                            Form1.Label216.Text = "Last Run: Never"
-                            Form1.Label216.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button43.FlatStyle = FlatStyle.System
+                            Me.Button43.ForeColor = Color.Black
+                            Me.Button43.BackColor = SystemColors.Control
+                            Me.Panel33.BackColor = SystemColors.Control
+                            Me.Label210.BackColor = SystemColors.Control
+                            Me.Label216.BackColor = SystemColors.Control
+                            Me.Label210.ForeColor = Color.Black
+                            Me.Label216.ForeColor = Color.Black
+                            Me.Label216.Text = "Last Run: Never"
+                            Me.Label216.TextAlign = ContentAlignment.MiddleRight
                         Else
-                            Form1.Button43.FlatStyle = FlatStyle.Flat
-                            Form1.Button43.BackColor = Color.FromArgb(196, 232, 212)
-                            Form1.Button43.ForeColor = Color.Black
-                            Form1.Button43.FlatAppearance.BorderColor = Color.Green
-                            Form1.Panel33.BackColor = Color.Green
-                            Form1.Label210.BackColor = Color.Green
-                            Form1.Label216.BackColor = Color.Green
-                            Form1.Label210.ForeColor = Color.White
-                            Form1.Label216.ForeColor = Color.White
-                            Form1.Label216.Text = "Last Run: Today"
-                            Form1.Label216.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button43.FlatStyle = FlatStyle.Flat
+                            Me.Button43.BackColor = Color.FromArgb(196, 232, 212)
+                            Me.Button43.ForeColor = Color.Black
+                            Me.Button43.FlatAppearance.BorderColor = Color.Green
+                            Me.Panel33.BackColor = Color.Green
+                            Me.Label210.BackColor = Color.Green
+                            Me.Label216.BackColor = Color.Green
+                            Me.Label210.ForeColor = Color.White
+                            Me.Label216.ForeColor = Color.White
+                            Me.Label216.Text = "Last Run: Today"
+                            Me.Label216.TextAlign = ContentAlignment.MiddleRight
                         End If
                     End If
                 End If
@@ -274,16 +274,16 @@ Partial Public Class Form1
         Catch ex As Exception
             ' Any failure to read or compare the date resets the row to the neutral system
             ' colours with "Never". The row never stays red because of a bad value.
-            Form1.Button43.FlatStyle = FlatStyle.System
-            Form1.Button43.ForeColor = Color.Black
-            Form1.Button43.BackColor = SystemColors.Control
-            Form1.Panel33.BackColor = SystemColors.Control
-            Form1.Label210.BackColor = SystemColors.Control
-            Form1.Label216.BackColor = SystemColors.Control
-            Form1.Label210.ForeColor = Color.Black
-            Form1.Label216.ForeColor = Color.Black
-            Form1.Label216.Text = "Last Run: Never"
-            Form1.Label216.TextAlign = ContentAlignment.MiddleRight
+            Me.Button43.FlatStyle = FlatStyle.System
+            Me.Button43.ForeColor = Color.Black
+            Me.Button43.BackColor = SystemColors.Control
+            Me.Panel33.BackColor = SystemColors.Control
+            Me.Label210.BackColor = SystemColors.Control
+            Me.Label216.BackColor = SystemColors.Control
+            Me.Label210.ForeColor = Color.Black
+            Me.Label216.ForeColor = Color.Black
+            Me.Label216.Text = "Last Run: Never"
+            Me.Label216.TextAlign = ContentAlignment.MiddleRight
         End Try
 
         Try
@@ -293,96 +293,96 @@ Partial Public Class Form1
             LDD2 = CDbl(LDD2).ToString("N0")
 
             If LDD2 >= 8 Then
-                Form1.Button59.FlatStyle = FlatStyle.Flat
-                Form1.Button59.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button59.ForeColor = Color.Black
-                Form1.Button59.FlatAppearance.BorderColor = Color.Blue
-                Form1.Panel34.BackColor = Color.Red
-                Form1.Label206.BackColor = Color.Red
-                Form1.Label211.BackColor = Color.Red
-                Form1.Label217.BackColor = Color.Red
-                Form1.Label206.ForeColor = Color.White
-                Form1.Label211.ForeColor = Color.White
-                Form1.Label217.ForeColor = Color.White
-                Form1.Label217.Text = "Last Run: " & LDD2 & " days ago"
-                Form1.Label217.TextAlign = ContentAlignment.MiddleRight
+                Me.Button59.FlatStyle = FlatStyle.Flat
+                Me.Button59.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button59.ForeColor = Color.Black
+                Me.Button59.FlatAppearance.BorderColor = Color.Blue
+                Me.Panel34.BackColor = Color.Red
+                Me.Label206.BackColor = Color.Red
+                Me.Label211.BackColor = Color.Red
+                Me.Label217.BackColor = Color.Red
+                Me.Label206.ForeColor = Color.White
+                Me.Label211.ForeColor = Color.White
+                Me.Label217.ForeColor = Color.White
+                Me.Label217.Text = "Last Run: " & LDD2 & " days ago"
+                Me.Label217.TextAlign = ContentAlignment.MiddleRight
             Else
                 If LDD2 >= 1 Then
-                    Form1.Button59.FlatStyle = FlatStyle.Flat
-                    Form1.Button59.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button59.ForeColor = Color.Black
-                    Form1.Button59.FlatAppearance.BorderColor = Color.Blue
-                    Form1.Panel34.BackColor = Color.Green
-                    Form1.Label206.BackColor = Color.Green
-                    Form1.Label211.BackColor = Color.Green
-                    Form1.Label217.BackColor = Color.Green
-                    Form1.Label206.ForeColor = Color.White
-                    Form1.Label211.ForeColor = Color.White
-                    Form1.Label217.ForeColor = Color.White
-                    Form1.Label217.Text = "Last Run: " & LDD2 & " days ago"
-                    Form1.Label217.TextAlign = ContentAlignment.MiddleRight
+                    Me.Button59.FlatStyle = FlatStyle.Flat
+                    Me.Button59.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button59.ForeColor = Color.Black
+                    Me.Button59.FlatAppearance.BorderColor = Color.Blue
+                    Me.Panel34.BackColor = Color.Green
+                    Me.Label206.BackColor = Color.Green
+                    Me.Label211.BackColor = Color.Green
+                    Me.Label217.BackColor = Color.Green
+                    Me.Label206.ForeColor = Color.White
+                    Me.Label211.ForeColor = Color.White
+                    Me.Label217.ForeColor = Color.White
+                    Me.Label217.Text = "Last Run: " & LDD2 & " days ago"
+                    Me.Label217.TextAlign = ContentAlignment.MiddleRight
                 Else
                     If SDD2 = "" Then
-                        Form1.Button59.FlatStyle = FlatStyle.System
-                        Form1.Button59.ForeColor = Color.Black
-                        Form1.Button59.BackColor = SystemColors.Control
-                        Form1.Button59.FlatAppearance.BorderColor = Color.Blue
-                        Form1.Panel34.BackColor = SystemColors.Control
-                        Form1.Label206.BackColor = SystemColors.Control
-                        Form1.Label211.BackColor = SystemColors.Control
-                        Form1.Label217.BackColor = SystemColors.Control
-                        Form1.Label206.ForeColor = Color.Black
-                        Form1.Label211.ForeColor = Color.Black
-                        Form1.Label217.ForeColor = Color.Black
-                        Form1.Label217.Text = "Last Run: Never"
-                        Form1.Label217.TextAlign = ContentAlignment.MiddleRight
+                        Me.Button59.FlatStyle = FlatStyle.System
+                        Me.Button59.ForeColor = Color.Black
+                        Me.Button59.BackColor = SystemColors.Control
+                        Me.Button59.FlatAppearance.BorderColor = Color.Blue
+                        Me.Panel34.BackColor = SystemColors.Control
+                        Me.Label206.BackColor = SystemColors.Control
+                        Me.Label211.BackColor = SystemColors.Control
+                        Me.Label217.BackColor = SystemColors.Control
+                        Me.Label206.ForeColor = Color.Black
+                        Me.Label211.ForeColor = Color.Black
+                        Me.Label217.ForeColor = Color.Black
+                        Me.Label217.Text = "Last Run: Never"
+                        Me.Label217.TextAlign = ContentAlignment.MiddleRight
                     Else
                         If SDD2 = "None" Then
-                            Form1.Button59.FlatStyle = FlatStyle.System
-                            Form1.Button59.ForeColor = Color.Black
-                            Form1.Button59.BackColor = SystemColors.Control
-                            Form1.Button59.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Panel34.BackColor = SystemColors.Control
-                            Form1.Label206.BackColor = SystemColors.Control
-                            Form1.Label211.BackColor = SystemColors.Control
-                            Form1.Label217.BackColor = SystemColors.Control
-                            Form1.Label206.ForeColor = Color.Black
-                            Form1.Label211.ForeColor = Color.Black
-                            Form1.Label217.ForeColor = Color.Black
-                            Form1.Label217.Text = "Last Run: Never"
-                            Form1.Label217.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button59.FlatStyle = FlatStyle.System
+                            Me.Button59.ForeColor = Color.Black
+                            Me.Button59.BackColor = SystemColors.Control
+                            Me.Button59.FlatAppearance.BorderColor = Color.Blue
+                            Me.Panel34.BackColor = SystemColors.Control
+                            Me.Label206.BackColor = SystemColors.Control
+                            Me.Label211.BackColor = SystemColors.Control
+                            Me.Label217.BackColor = SystemColors.Control
+                            Me.Label206.ForeColor = Color.Black
+                            Me.Label211.ForeColor = Color.Black
+                            Me.Label217.ForeColor = Color.Black
+                            Me.Label217.Text = "Last Run: Never"
+                            Me.Label217.TextAlign = ContentAlignment.MiddleRight
                         Else
-                            Form1.Button59.FlatStyle = FlatStyle.Flat
-                            Form1.Button59.BackColor = Color.FromArgb(196, 232, 212)
-                            Form1.Button59.ForeColor = Color.Black
-                            Form1.Button59.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Panel34.BackColor = Color.Green
-                            Form1.Label206.BackColor = Color.Green
-                            Form1.Label211.BackColor = Color.Green
-                            Form1.Label217.BackColor = Color.Green
-                            Form1.Label206.ForeColor = Color.White
-                            Form1.Label211.ForeColor = Color.White
-                            Form1.Label217.ForeColor = Color.White
-                            Form1.Label217.Text = "Last Run: Today"
-                            Form1.Label217.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button59.FlatStyle = FlatStyle.Flat
+                            Me.Button59.BackColor = Color.FromArgb(196, 232, 212)
+                            Me.Button59.ForeColor = Color.Black
+                            Me.Button59.FlatAppearance.BorderColor = Color.Blue
+                            Me.Panel34.BackColor = Color.Green
+                            Me.Label206.BackColor = Color.Green
+                            Me.Label211.BackColor = Color.Green
+                            Me.Label217.BackColor = Color.Green
+                            Me.Label206.ForeColor = Color.White
+                            Me.Label211.ForeColor = Color.White
+                            Me.Label217.ForeColor = Color.White
+                            Me.Label217.Text = "Last Run: Today"
+                            Me.Label217.TextAlign = ContentAlignment.MiddleRight
                         End If
                     End If
                 End If
             End If
         Catch ex As Exception
-            Form1.Button59.FlatStyle = FlatStyle.System
-            Form1.Button59.ForeColor = Color.Black
-            Form1.Button59.BackColor = SystemColors.Control
-            Form1.Button59.FlatAppearance.BorderColor = Color.Blue
-            Form1.Panel34.BackColor = SystemColors.Control
-            Form1.Label206.BackColor = SystemColors.Control
-            Form1.Label211.BackColor = SystemColors.Control
-            Form1.Label217.BackColor = SystemColors.Control
-            Form1.Label206.ForeColor = Color.Black
-            Form1.Label211.ForeColor = Color.Black
-            Form1.Label217.ForeColor = Color.Black
-            Form1.Label217.Text = "Last Run: Never"
-            Form1.Label217.TextAlign = ContentAlignment.MiddleRight
+            Me.Button59.FlatStyle = FlatStyle.System
+            Me.Button59.ForeColor = Color.Black
+            Me.Button59.BackColor = SystemColors.Control
+            Me.Button59.FlatAppearance.BorderColor = Color.Blue
+            Me.Panel34.BackColor = SystemColors.Control
+            Me.Label206.BackColor = SystemColors.Control
+            Me.Label211.BackColor = SystemColors.Control
+            Me.Label217.BackColor = SystemColors.Control
+            Me.Label206.ForeColor = Color.Black
+            Me.Label211.ForeColor = Color.Black
+            Me.Label217.ForeColor = Color.Black
+            Me.Label217.Text = "Last Run: Never"
+            Me.Label217.TextAlign = ContentAlignment.MiddleRight
         End Try
 
         Try
@@ -393,105 +393,105 @@ Partial Public Class Form1
 
             If LDD3 >= 16 Then
 
-                Form1.Button60.FlatStyle = FlatStyle.Flat
-                Form1.Button60.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button60.ForeColor = Color.Black
-                Form1.Button60.FlatAppearance.BorderColor = Color.Blue
-                Form1.Button64.FlatStyle = FlatStyle.Flat
-                Form1.Button64.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button64.ForeColor = Color.Black
-                Form1.Button64.FlatAppearance.BorderColor = Color.Red
-                Form1.Panel35.BackColor = Color.Red
-                Form1.Label212.BackColor = Color.Red
-                Form1.Label218.BackColor = Color.Red
-                Form1.Label212.ForeColor = Color.White
-                Form1.Label218.ForeColor = Color.White
-                Form1.Label218.Text = "Last Run: " & LDD3 & " days ago"
-                Form1.Label218.TextAlign = ContentAlignment.MiddleRight
+                Me.Button60.FlatStyle = FlatStyle.Flat
+                Me.Button60.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button60.ForeColor = Color.Black
+                Me.Button60.FlatAppearance.BorderColor = Color.Blue
+                Me.Button64.FlatStyle = FlatStyle.Flat
+                Me.Button64.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button64.ForeColor = Color.Black
+                Me.Button64.FlatAppearance.BorderColor = Color.Red
+                Me.Panel35.BackColor = Color.Red
+                Me.Label212.BackColor = Color.Red
+                Me.Label218.BackColor = Color.Red
+                Me.Label212.ForeColor = Color.White
+                Me.Label218.ForeColor = Color.White
+                Me.Label218.Text = "Last Run: " & LDD3 & " days ago"
+                Me.Label218.TextAlign = ContentAlignment.MiddleRight
             Else
                 If LDD3 >= 1 Then
-                    Form1.Button60.FlatStyle = FlatStyle.Flat
-                    Form1.Button60.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button60.ForeColor = Color.Black
-                    Form1.Button60.FlatAppearance.BorderColor = Color.Blue
-                    Form1.Button64.FlatStyle = FlatStyle.Flat
-                    Form1.Button64.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button64.ForeColor = Color.Black
-                    Form1.Button64.FlatAppearance.BorderColor = Color.Green
-                    Form1.Panel35.BackColor = Color.Green
-                    Form1.Label212.BackColor = Color.Green
-                    Form1.Label218.BackColor = Color.Green
-                    Form1.Label212.ForeColor = Color.White
-                    Form1.Label218.ForeColor = Color.White
-                    Form1.Label218.Text = "Last Run: " & LDD3 & " days ago"
-                    Form1.Label218.TextAlign = ContentAlignment.MiddleRight
+                    Me.Button60.FlatStyle = FlatStyle.Flat
+                    Me.Button60.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button60.ForeColor = Color.Black
+                    Me.Button60.FlatAppearance.BorderColor = Color.Blue
+                    Me.Button64.FlatStyle = FlatStyle.Flat
+                    Me.Button64.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button64.ForeColor = Color.Black
+                    Me.Button64.FlatAppearance.BorderColor = Color.Green
+                    Me.Panel35.BackColor = Color.Green
+                    Me.Label212.BackColor = Color.Green
+                    Me.Label218.BackColor = Color.Green
+                    Me.Label212.ForeColor = Color.White
+                    Me.Label218.ForeColor = Color.White
+                    Me.Label218.Text = "Last Run: " & LDD3 & " days ago"
+                    Me.Label218.TextAlign = ContentAlignment.MiddleRight
                 Else
                     If SDD3 = "" Then
-                        Form1.Button60.FlatStyle = FlatStyle.System
-                        Form1.Button60.ForeColor = Color.Black
-                        Form1.Button60.BackColor = SystemColors.Control
-                        Form1.Button60.FlatAppearance.BorderColor = Color.Blue
-                        Form1.Button64.FlatStyle = FlatStyle.System
-                        Form1.Button64.ForeColor = Color.Black
-                        Form1.Button64.BackColor = SystemColors.Control
-                        Form1.Panel35.BackColor = SystemColors.Control
-                        Form1.Label212.BackColor = SystemColors.Control
-                        Form1.Label218.BackColor = SystemColors.Control
-                        Form1.Label212.ForeColor = Color.Black
-                        Form1.Label218.ForeColor = Color.Black
-                        Form1.Label218.Text = "Last Run: Never"
-                        Form1.Label218.TextAlign = ContentAlignment.MiddleRight
+                        Me.Button60.FlatStyle = FlatStyle.System
+                        Me.Button60.ForeColor = Color.Black
+                        Me.Button60.BackColor = SystemColors.Control
+                        Me.Button60.FlatAppearance.BorderColor = Color.Blue
+                        Me.Button64.FlatStyle = FlatStyle.System
+                        Me.Button64.ForeColor = Color.Black
+                        Me.Button64.BackColor = SystemColors.Control
+                        Me.Panel35.BackColor = SystemColors.Control
+                        Me.Label212.BackColor = SystemColors.Control
+                        Me.Label218.BackColor = SystemColors.Control
+                        Me.Label212.ForeColor = Color.Black
+                        Me.Label218.ForeColor = Color.Black
+                        Me.Label218.Text = "Last Run: Never"
+                        Me.Label218.TextAlign = ContentAlignment.MiddleRight
                     Else
                         If SDD3 = "None" Then
-                            Form1.Button60.FlatStyle = FlatStyle.System
-                            Form1.Button60.ForeColor = Color.Black
-                            Form1.Button60.BackColor = SystemColors.Control
-                            Form1.Button60.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Button64.FlatStyle = FlatStyle.System
-                            Form1.Button64.ForeColor = Color.Black
-                            Form1.Button64.BackColor = SystemColors.Control
-                            Form1.Panel35.BackColor = SystemColors.Control
-                            Form1.Label212.BackColor = SystemColors.Control
-                            Form1.Label218.BackColor = SystemColors.Control
-                            Form1.Label212.ForeColor = Color.Black
-                            Form1.Label218.ForeColor = Color.Black
-                            Form1.Label218.Text = "Last Run: Never"
-                            Form1.Label218.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button60.FlatStyle = FlatStyle.System
+                            Me.Button60.ForeColor = Color.Black
+                            Me.Button60.BackColor = SystemColors.Control
+                            Me.Button60.FlatAppearance.BorderColor = Color.Blue
+                            Me.Button64.FlatStyle = FlatStyle.System
+                            Me.Button64.ForeColor = Color.Black
+                            Me.Button64.BackColor = SystemColors.Control
+                            Me.Panel35.BackColor = SystemColors.Control
+                            Me.Label212.BackColor = SystemColors.Control
+                            Me.Label218.BackColor = SystemColors.Control
+                            Me.Label212.ForeColor = Color.Black
+                            Me.Label218.ForeColor = Color.Black
+                            Me.Label218.Text = "Last Run: Never"
+                            Me.Label218.TextAlign = ContentAlignment.MiddleRight
                         Else
-                            Form1.Button60.FlatStyle = FlatStyle.Flat
-                            Form1.Button60.BackColor = Color.FromArgb(196, 232, 212)
-                            Form1.Button60.ForeColor = Color.Black
-                            Form1.Button60.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Button64.FlatStyle = FlatStyle.Flat
-                            Form1.Button64.BackColor = Color.FromArgb(196, 232, 212)
-                            Form1.Button64.ForeColor = Color.Black
-                            Form1.Button64.FlatAppearance.BorderColor = Color.Green
-                            Form1.Panel35.BackColor = Color.Green
-                            Form1.Label212.BackColor = Color.Green
-                            Form1.Label218.BackColor = Color.Green
-                            Form1.Label212.ForeColor = Color.White
-                            Form1.Label218.ForeColor = Color.White
-                            Form1.Label218.Text = "Last Run: Today"
-                            Form1.Label218.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button60.FlatStyle = FlatStyle.Flat
+                            Me.Button60.BackColor = Color.FromArgb(196, 232, 212)
+                            Me.Button60.ForeColor = Color.Black
+                            Me.Button60.FlatAppearance.BorderColor = Color.Blue
+                            Me.Button64.FlatStyle = FlatStyle.Flat
+                            Me.Button64.BackColor = Color.FromArgb(196, 232, 212)
+                            Me.Button64.ForeColor = Color.Black
+                            Me.Button64.FlatAppearance.BorderColor = Color.Green
+                            Me.Panel35.BackColor = Color.Green
+                            Me.Label212.BackColor = Color.Green
+                            Me.Label218.BackColor = Color.Green
+                            Me.Label212.ForeColor = Color.White
+                            Me.Label218.ForeColor = Color.White
+                            Me.Label218.Text = "Last Run: Today"
+                            Me.Label218.TextAlign = ContentAlignment.MiddleRight
                         End If
                     End If
                 End If
             End If
         Catch ex As Exception
-            Form1.Button60.FlatStyle = FlatStyle.System
-            Form1.Button60.ForeColor = Color.Black
-            Form1.Button60.BackColor = SystemColors.Control
-            Form1.Button60.FlatAppearance.BorderColor = Color.Blue
-            Form1.Button64.FlatStyle = FlatStyle.System
-            Form1.Button64.ForeColor = Color.Black
-            Form1.Button64.BackColor = SystemColors.Control
-            Form1.Panel35.BackColor = SystemColors.Control
-            Form1.Label212.BackColor = SystemColors.Control
-            Form1.Label218.BackColor = SystemColors.Control
-            Form1.Label212.ForeColor = Color.Black
-            Form1.Label218.ForeColor = Color.Black
-            Form1.Label218.Text = "Last Run: Never"
-            Form1.Label218.TextAlign = ContentAlignment.MiddleRight
+            Me.Button60.FlatStyle = FlatStyle.System
+            Me.Button60.ForeColor = Color.Black
+            Me.Button60.BackColor = SystemColors.Control
+            Me.Button60.FlatAppearance.BorderColor = Color.Blue
+            Me.Button64.FlatStyle = FlatStyle.System
+            Me.Button64.ForeColor = Color.Black
+            Me.Button64.BackColor = SystemColors.Control
+            Me.Panel35.BackColor = SystemColors.Control
+            Me.Label212.BackColor = SystemColors.Control
+            Me.Label218.BackColor = SystemColors.Control
+            Me.Label212.ForeColor = Color.Black
+            Me.Label218.ForeColor = Color.Black
+            Me.Label218.Text = "Last Run: Never"
+            Me.Label218.TextAlign = ContentAlignment.MiddleRight
         End Try
 
         Try
@@ -502,108 +502,108 @@ Partial Public Class Form1
 
             If LDD4 >= 16 Then
 
-                Form1.Button61.FlatStyle = FlatStyle.Flat
-                Form1.Button61.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button61.ForeColor = Color.Black
-                Form1.Button61.FlatAppearance.BorderColor = Color.Blue
-                Form1.Button114.FlatStyle = FlatStyle.Flat
-                Form1.Button114.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button114.ForeColor = Color.Black
-                Form1.Button114.FlatAppearance.BorderColor = Color.Blue
-                Form1.Panel36.BackColor = Color.Red
-                Form1.Label213.BackColor = Color.Red
-                Form1.Label219.BackColor = Color.Red
-                Form1.Label213.ForeColor = Color.White
-                Form1.Label219.ForeColor = Color.White
-                Form1.Label219.Text = "Last Run: " & LDD4 & " days ago"
-                Form1.Label219.TextAlign = ContentAlignment.MiddleRight
+                Me.Button61.FlatStyle = FlatStyle.Flat
+                Me.Button61.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button61.ForeColor = Color.Black
+                Me.Button61.FlatAppearance.BorderColor = Color.Blue
+                Me.Button114.FlatStyle = FlatStyle.Flat
+                Me.Button114.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button114.ForeColor = Color.Black
+                Me.Button114.FlatAppearance.BorderColor = Color.Blue
+                Me.Panel36.BackColor = Color.Red
+                Me.Label213.BackColor = Color.Red
+                Me.Label219.BackColor = Color.Red
+                Me.Label213.ForeColor = Color.White
+                Me.Label219.ForeColor = Color.White
+                Me.Label219.Text = "Last Run: " & LDD4 & " days ago"
+                Me.Label219.TextAlign = ContentAlignment.MiddleRight
             Else
                 If LDD4 >= 1 Then
-                    Form1.Button61.FlatStyle = FlatStyle.Flat
-                    Form1.Button61.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button61.ForeColor = Color.Black
-                    Form1.Button61.FlatAppearance.BorderColor = Color.Blue
-                    Form1.Button114.FlatStyle = FlatStyle.Flat
-                    Form1.Button114.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button114.ForeColor = Color.Black
-                    Form1.Button114.FlatAppearance.BorderColor = Color.Blue
-                    Form1.Panel36.BackColor = Color.Green
-                    Form1.Label213.BackColor = Color.Green
-                    Form1.Label219.BackColor = Color.Green
-                    Form1.Label213.ForeColor = Color.White
-                    Form1.Label219.ForeColor = Color.White
-                    Form1.Label219.Text = "Last Run: " & LDD4 & " days ago"
-                    Form1.Label219.TextAlign = ContentAlignment.MiddleRight
+                    Me.Button61.FlatStyle = FlatStyle.Flat
+                    Me.Button61.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button61.ForeColor = Color.Black
+                    Me.Button61.FlatAppearance.BorderColor = Color.Blue
+                    Me.Button114.FlatStyle = FlatStyle.Flat
+                    Me.Button114.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button114.ForeColor = Color.Black
+                    Me.Button114.FlatAppearance.BorderColor = Color.Blue
+                    Me.Panel36.BackColor = Color.Green
+                    Me.Label213.BackColor = Color.Green
+                    Me.Label219.BackColor = Color.Green
+                    Me.Label213.ForeColor = Color.White
+                    Me.Label219.ForeColor = Color.White
+                    Me.Label219.Text = "Last Run: " & LDD4 & " days ago"
+                    Me.Label219.TextAlign = ContentAlignment.MiddleRight
                 Else
                     If SDD4 = "" Then
-                        Form1.Button61.FlatStyle = FlatStyle.System
-                        Form1.Button61.ForeColor = Color.Black
-                        Form1.Button61.BackColor = SystemColors.Control
-                        Form1.Button61.FlatAppearance.BorderColor = Color.Blue
-                        Form1.Button114.FlatStyle = FlatStyle.System
-                        Form1.Button114.ForeColor = Color.Black
-                        Form1.Button114.BackColor = SystemColors.Control
-                        Form1.Button114.FlatAppearance.BorderColor = Color.Blue
-                        Form1.Panel36.BackColor = SystemColors.Control
-                        Form1.Label213.BackColor = SystemColors.Control
-                        Form1.Label219.BackColor = SystemColors.Control
-                        Form1.Label213.ForeColor = Color.Black
-                        Form1.Label219.ForeColor = Color.Black
-                        Form1.Label219.Text = "Last Run: Never"
-                        Form1.Label219.TextAlign = ContentAlignment.MiddleRight
+                        Me.Button61.FlatStyle = FlatStyle.System
+                        Me.Button61.ForeColor = Color.Black
+                        Me.Button61.BackColor = SystemColors.Control
+                        Me.Button61.FlatAppearance.BorderColor = Color.Blue
+                        Me.Button114.FlatStyle = FlatStyle.System
+                        Me.Button114.ForeColor = Color.Black
+                        Me.Button114.BackColor = SystemColors.Control
+                        Me.Button114.FlatAppearance.BorderColor = Color.Blue
+                        Me.Panel36.BackColor = SystemColors.Control
+                        Me.Label213.BackColor = SystemColors.Control
+                        Me.Label219.BackColor = SystemColors.Control
+                        Me.Label213.ForeColor = Color.Black
+                        Me.Label219.ForeColor = Color.Black
+                        Me.Label219.Text = "Last Run: Never"
+                        Me.Label219.TextAlign = ContentAlignment.MiddleRight
                     Else
                         If SDD4 = "None" Then
-                            Form1.Button61.FlatStyle = FlatStyle.System
-                            Form1.Button61.ForeColor = Color.Black
-                            Form1.Button61.BackColor = SystemColors.Control
-                            Form1.Button61.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Button114.FlatStyle = FlatStyle.System
-                            Form1.Button114.ForeColor = Color.Black
-                            Form1.Button114.BackColor = SystemColors.Control
-                            Form1.Button114.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Panel36.BackColor = SystemColors.Control
-                            Form1.Label213.BackColor = SystemColors.Control
-                            Form1.Label219.BackColor = SystemColors.Control
-                            Form1.Label213.ForeColor = Color.Black
-                            Form1.Label219.ForeColor = Color.Black
-                            Form1.Label219.Text = "Last Run: Never"
-                            Form1.Label219.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button61.FlatStyle = FlatStyle.System
+                            Me.Button61.ForeColor = Color.Black
+                            Me.Button61.BackColor = SystemColors.Control
+                            Me.Button61.FlatAppearance.BorderColor = Color.Blue
+                            Me.Button114.FlatStyle = FlatStyle.System
+                            Me.Button114.ForeColor = Color.Black
+                            Me.Button114.BackColor = SystemColors.Control
+                            Me.Button114.FlatAppearance.BorderColor = Color.Blue
+                            Me.Panel36.BackColor = SystemColors.Control
+                            Me.Label213.BackColor = SystemColors.Control
+                            Me.Label219.BackColor = SystemColors.Control
+                            Me.Label213.ForeColor = Color.Black
+                            Me.Label219.ForeColor = Color.Black
+                            Me.Label219.Text = "Last Run: Never"
+                            Me.Label219.TextAlign = ContentAlignment.MiddleRight
                         Else
-                            Form1.Button61.FlatStyle = FlatStyle.Flat
-                            Form1.Button61.BackColor = Color.FromArgb(196, 232, 212)
-                            Form1.Button61.ForeColor = Color.Black
-                            Form1.Button61.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Button114.FlatStyle = FlatStyle.Flat
-                            Form1.Button114.BackColor = Color.FromArgb(196, 232, 212)
-                            Form1.Button114.ForeColor = Color.Black
-                            Form1.Button114.FlatAppearance.BorderColor = Color.Blue
-                            Form1.Panel36.BackColor = Color.Green
-                            Form1.Label213.BackColor = Color.Green
-                            Form1.Label219.BackColor = Color.Green
-                            Form1.Label213.ForeColor = Color.White
-                            Form1.Label219.ForeColor = Color.White
-                            Form1.Label219.Text = "Last Run: Today"
-                            Form1.Label219.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button61.FlatStyle = FlatStyle.Flat
+                            Me.Button61.BackColor = Color.FromArgb(196, 232, 212)
+                            Me.Button61.ForeColor = Color.Black
+                            Me.Button61.FlatAppearance.BorderColor = Color.Blue
+                            Me.Button114.FlatStyle = FlatStyle.Flat
+                            Me.Button114.BackColor = Color.FromArgb(196, 232, 212)
+                            Me.Button114.ForeColor = Color.Black
+                            Me.Button114.FlatAppearance.BorderColor = Color.Blue
+                            Me.Panel36.BackColor = Color.Green
+                            Me.Label213.BackColor = Color.Green
+                            Me.Label219.BackColor = Color.Green
+                            Me.Label213.ForeColor = Color.White
+                            Me.Label219.ForeColor = Color.White
+                            Me.Label219.Text = "Last Run: Today"
+                            Me.Label219.TextAlign = ContentAlignment.MiddleRight
                         End If
                     End If
                 End If
             End If
         Catch ex As Exception
-            Form1.Button61.FlatStyle = FlatStyle.System
-            Form1.Button61.ForeColor = Color.Black
-            Form1.Button61.BackColor = SystemColors.Control
-            Form1.Button61.FlatAppearance.BorderColor = Color.Blue
-            Form1.Button114.FlatStyle = FlatStyle.System
-            Form1.Button114.ForeColor = Color.Black
-            Form1.Button114.BackColor = SystemColors.Control
-            Form1.Button114.FlatAppearance.BorderColor = Color.Blue
-            Form1.Panel36.BackColor = SystemColors.Control
-            Form1.Label213.BackColor = SystemColors.Control
-            Form1.Label219.BackColor = SystemColors.Control
-            Form1.Label213.ForeColor = Color.Black
-            Form1.Label219.ForeColor = Color.Black
-            Form1.Label219.Text = "Last Run: Never"
-            Form1.Label219.TextAlign = ContentAlignment.MiddleRight
+            Me.Button61.FlatStyle = FlatStyle.System
+            Me.Button61.ForeColor = Color.Black
+            Me.Button61.BackColor = SystemColors.Control
+            Me.Button61.FlatAppearance.BorderColor = Color.Blue
+            Me.Button114.FlatStyle = FlatStyle.System
+            Me.Button114.ForeColor = Color.Black
+            Me.Button114.BackColor = SystemColors.Control
+            Me.Button114.FlatAppearance.BorderColor = Color.Blue
+            Me.Panel36.BackColor = SystemColors.Control
+            Me.Label213.BackColor = SystemColors.Control
+            Me.Label219.BackColor = SystemColors.Control
+            Me.Label213.ForeColor = Color.Black
+            Me.Label219.ForeColor = Color.Black
+            Me.Label219.Text = "Last Run: Never"
+            Me.Label219.TextAlign = ContentAlignment.MiddleRight
         End Try
 
         Try
@@ -612,95 +612,95 @@ Partial Public Class Form1
             LDD5 = CDbl(LDD5).ToString("N0")
 
             If LDD5 >= 8 Then
-                Form1.Button62.FlatStyle = FlatStyle.Flat
-                Form1.Button62.BackColor = Color.FromArgb(255, 178, 178)
-                Form1.Button62.ForeColor = Color.Black
-                Form1.Button62.FlatAppearance.BorderColor = Color.Red
-                Form1.Panel37.BackColor = Color.Red
-                Form1.Label215.BackColor = Color.Red
-                Form1.Label220.BackColor = Color.Red
-                Form1.Label215.ForeColor = Color.White
-                Form1.Label220.ForeColor = Color.White
-                Form1.Label220.Text = "Last Run: " & LDD5 & " days ago"
-                Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+                Me.Button62.FlatStyle = FlatStyle.Flat
+                Me.Button62.BackColor = Color.FromArgb(255, 178, 178)
+                Me.Button62.ForeColor = Color.Black
+                Me.Button62.FlatAppearance.BorderColor = Color.Red
+                Me.Panel37.BackColor = Color.Red
+                Me.Label215.BackColor = Color.Red
+                Me.Label220.BackColor = Color.Red
+                Me.Label215.ForeColor = Color.White
+                Me.Label220.ForeColor = Color.White
+                Me.Label220.Text = "Last Run: " & LDD5 & " days ago"
+                Me.Label220.TextAlign = ContentAlignment.MiddleRight
             Else
                 If LDD5 >= 1 Then
-                    Form1.Button62.FlatStyle = FlatStyle.Flat
-                    Form1.Button62.BackColor = Color.FromArgb(196, 232, 212)
-                    Form1.Button62.ForeColor = Color.Black
-                    Form1.Button62.FlatAppearance.BorderColor = Color.Green
-                    Form1.Panel37.BackColor = Color.Green
-                    Form1.Label215.BackColor = Color.Green
-                    Form1.Label220.BackColor = Color.Green
-                    Form1.Label215.ForeColor = Color.White
-                    Form1.Label220.ForeColor = Color.White
-                    Form1.Label220.Text = "Last Run: " & LDD5 & " days ago"
-                    Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+                    Me.Button62.FlatStyle = FlatStyle.Flat
+                    Me.Button62.BackColor = Color.FromArgb(196, 232, 212)
+                    Me.Button62.ForeColor = Color.Black
+                    Me.Button62.FlatAppearance.BorderColor = Color.Green
+                    Me.Panel37.BackColor = Color.Green
+                    Me.Label215.BackColor = Color.Green
+                    Me.Label220.BackColor = Color.Green
+                    Me.Label215.ForeColor = Color.White
+                    Me.Label220.ForeColor = Color.White
+                    Me.Label220.Text = "Last Run: " & LDD5 & " days ago"
+                    Me.Label220.TextAlign = ContentAlignment.MiddleRight
                 Else
                     If LDD5 >= 8 Then
-                        Form1.Button62.FlatStyle = FlatStyle.Flat
-                        Form1.Button62.BackColor = Color.FromArgb(196, 232, 212)
-                        Form1.Button62.ForeColor = Color.Black
-                        Form1.Button62.FlatAppearance.BorderColor = Color.Green
-                        Form1.Panel37.BackColor = Color.Green
-                        Form1.Label215.BackColor = Color.Green
-                        Form1.Label220.BackColor = Color.Green
-                        Form1.Label215.ForeColor = Color.White
-                        Form1.Label220.ForeColor = Color.White
-                        Form1.Label220.Text = "Last Run: " & LDD5 & " days ago"
-                        Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+                        Me.Button62.FlatStyle = FlatStyle.Flat
+                        Me.Button62.BackColor = Color.FromArgb(196, 232, 212)
+                        Me.Button62.ForeColor = Color.Black
+                        Me.Button62.FlatAppearance.BorderColor = Color.Green
+                        Me.Panel37.BackColor = Color.Green
+                        Me.Label215.BackColor = Color.Green
+                        Me.Label220.BackColor = Color.Green
+                        Me.Label215.ForeColor = Color.White
+                        Me.Label220.ForeColor = Color.White
+                        Me.Label220.Text = "Last Run: " & LDD5 & " days ago"
+                        Me.Label220.TextAlign = ContentAlignment.MiddleRight
                     Else
                         If SDD5 = "" Then
-                            Form1.Button62.FlatStyle = FlatStyle.System
-                            Form1.Button62.ForeColor = Color.Black
-                            Form1.Button62.BackColor = SystemColors.Control
-                            Form1.Panel37.BackColor = SystemColors.Control
-                            Form1.Label215.BackColor = SystemColors.Control
-                            Form1.Label220.BackColor = SystemColors.Control
-                            Form1.Label215.ForeColor = Color.Black
-                            Form1.Label220.ForeColor = Color.Black
-                            Form1.Label220.Text = "Last Run: Never"
-                            Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+                            Me.Button62.FlatStyle = FlatStyle.System
+                            Me.Button62.ForeColor = Color.Black
+                            Me.Button62.BackColor = SystemColors.Control
+                            Me.Panel37.BackColor = SystemColors.Control
+                            Me.Label215.BackColor = SystemColors.Control
+                            Me.Label220.BackColor = SystemColors.Control
+                            Me.Label215.ForeColor = Color.Black
+                            Me.Label220.ForeColor = Color.Black
+                            Me.Label220.Text = "Last Run: Never"
+                            Me.Label220.TextAlign = ContentAlignment.MiddleRight
                         Else
                             If SDD5 = "None" Then
-                                Form1.Button62.FlatStyle = FlatStyle.System
-                                Form1.Button62.ForeColor = Color.Black
-                                Form1.Button62.BackColor = SystemColors.Control
-                                Form1.Panel37.BackColor = SystemColors.Control
-                                Form1.Label215.BackColor = SystemColors.Control
-                                Form1.Label220.BackColor = SystemColors.Control
-                                Form1.Label215.ForeColor = Color.Black
-                                Form1.Label220.ForeColor = Color.Black
-                                Form1.Label220.Text = "Last Run: Never"
-                                Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+                                Me.Button62.FlatStyle = FlatStyle.System
+                                Me.Button62.ForeColor = Color.Black
+                                Me.Button62.BackColor = SystemColors.Control
+                                Me.Panel37.BackColor = SystemColors.Control
+                                Me.Label215.BackColor = SystemColors.Control
+                                Me.Label220.BackColor = SystemColors.Control
+                                Me.Label215.ForeColor = Color.Black
+                                Me.Label220.ForeColor = Color.Black
+                                Me.Label220.Text = "Last Run: Never"
+                                Me.Label220.TextAlign = ContentAlignment.MiddleRight
                             Else
-                                Form1.Button62.FlatStyle = FlatStyle.Flat
-                                Form1.Button62.BackColor = Color.FromArgb(196, 232, 212)
-                                Form1.Button62.ForeColor = Color.Black
-                                Form1.Button62.FlatAppearance.BorderColor = Color.Green
-                                Form1.Panel37.BackColor = Color.Green
-                                Form1.Label215.BackColor = Color.Green
-                                Form1.Label220.BackColor = Color.Green
-                                Form1.Label215.ForeColor = Color.White
-                                Form1.Label220.ForeColor = Color.White
-                                Form1.Label220.Text = "Last Run: Today"
-                                Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+                                Me.Button62.FlatStyle = FlatStyle.Flat
+                                Me.Button62.BackColor = Color.FromArgb(196, 232, 212)
+                                Me.Button62.ForeColor = Color.Black
+                                Me.Button62.FlatAppearance.BorderColor = Color.Green
+                                Me.Panel37.BackColor = Color.Green
+                                Me.Label215.BackColor = Color.Green
+                                Me.Label220.BackColor = Color.Green
+                                Me.Label215.ForeColor = Color.White
+                                Me.Label220.ForeColor = Color.White
+                                Me.Label220.Text = "Last Run: Today"
+                                Me.Label220.TextAlign = ContentAlignment.MiddleRight
                             End If
                         End If
                     End If
                 End If
             End If
         Catch ex As Exception
-            Form1.Button62.FlatStyle = FlatStyle.System
-            Form1.Button62.ForeColor = Color.Black
-            Form1.Button62.BackColor = SystemColors.Control
-            Form1.Panel37.BackColor = SystemColors.Control
-            Form1.Label215.BackColor = SystemColors.Control
-            Form1.Label220.BackColor = SystemColors.Control
-            Form1.Label215.ForeColor = Color.Black
-            Form1.Label220.ForeColor = Color.Black
-            Form1.Label220.Text = "Last Run: Never"
-            Form1.Label220.TextAlign = ContentAlignment.MiddleRight
+            Me.Button62.FlatStyle = FlatStyle.System
+            Me.Button62.ForeColor = Color.Black
+            Me.Button62.BackColor = SystemColors.Control
+            Me.Panel37.BackColor = SystemColors.Control
+            Me.Label215.BackColor = SystemColors.Control
+            Me.Label220.BackColor = SystemColors.Control
+            Me.Label215.ForeColor = Color.Black
+            Me.Label220.ForeColor = Color.Black
+            Me.Label220.Text = "Last Run: Never"
+            Me.Label220.TextAlign = ContentAlignment.MiddleRight
         End Try
 
         ' Panel21 is placed at x 182, y 57 with size 636 by 545, so it spans x 182 to 818 and
@@ -710,40 +710,40 @@ Partial Public Class Form1
 
         ' These three keys hold the tool paths that the cleaner, defrag and security buttons
         ' depend on.
-        Dim DUL2 As String = ReadINI("MAIN", "DUL2", Form1.TextBox2.Text)
+        Dim DUL2 As String = ReadINI("MAIN", "DUL2", Me.TextBox2.Text)
 
-        Dim DSL2 As String = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
+        Dim DSL2 As String = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
 
-        Dim AVL2 As String = ReadINI("MAIN", "AVL2", Form1.TextBox2.Text)
+        Dim AVL2 As String = ReadINI("MAIN", "AVL2", Me.TextBox2.Text)
 
         ' If any of the three paths is empty or "None", Panel21 and Buttons 60 to 62 are
         ' disabled. Panel23 is then shown over the tab so the paths can be entered.
         If DUL2 = "" Then
             Panel21.Enabled = False
-            Form1.Button60.Enabled = False
-            Form1.Button61.Enabled = False
-            Form1.Button62.Enabled = False
-            Form1.TextBox33.Text = ReadINI("MAIN", "DUL2", Form1.TextBox2.Text)
-            Form1.TextBox34.Text = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
-            Form1.TextBox35.Text = ReadINI("MAIN", "AVL2", Form1.TextBox2.Text)
-            Form1.Panel23.Visible = True
-            Form1.Panel23.Location = New Point(174, 257)
-            Form1.Panel23.Size = New Size(652, 354)
+            Me.Button60.Enabled = False
+            Me.Button61.Enabled = False
+            Me.Button62.Enabled = False
+            Me.TextBox33.Text = ReadINI("MAIN", "DUL2", Me.TextBox2.Text)
+            Me.TextBox34.Text = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
+            Me.TextBox35.Text = ReadINI("MAIN", "AVL2", Me.TextBox2.Text)
+            Me.Panel23.Visible = True
+            Me.Panel23.Location = New Point(174, 257)
+            Me.Panel23.Size = New Size(652, 354)
         End If
 
         ' Only a DUL2 of "None" clears the three text boxes. The later checks refill them with
         ' the raw stored values whenever they match.
         If DUL2 = "None" Then
             Panel21.Enabled = False
-            Form1.Button60.Enabled = False
-            Form1.Button61.Enabled = False
-            Form1.Button62.Enabled = False
-            Form1.TextBox33.Text = ""
-            Form1.TextBox34.Text = ""
-            Form1.TextBox35.Text = ""
-            Form1.Panel23.Visible = True
-            Form1.Panel23.Location = New Point(174, 257)
-            Form1.Panel23.Size = New Size(652, 354)
+            Me.Button60.Enabled = False
+            Me.Button61.Enabled = False
+            Me.Button62.Enabled = False
+            Me.TextBox33.Text = ""
+            Me.TextBox34.Text = ""
+            Me.TextBox35.Text = ""
+            Me.Panel23.Visible = True
+            Me.Panel23.Location = New Point(174, 257)
+            Me.Panel23.Size = New Size(652, 354)
         End If
 
         ' These checks run in order and all write the same fields, so the last match decides
@@ -751,58 +751,58 @@ Partial Public Class Form1
         ' showing "None".
         If DSL2 = "" Then
             Panel21.Enabled = False
-            Form1.Button60.Enabled = False
-            Form1.Button61.Enabled = False
-            Form1.Button62.Enabled = False
-            Form1.TextBox33.Text = ReadINI("MAIN", "DUL2", Form1.TextBox2.Text)
-            Form1.TextBox34.Text = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
-            Form1.TextBox35.Text = ReadINI("MAIN", "AVL2", Form1.TextBox2.Text)
-            Form1.Panel23.Visible = True
-            Form1.Panel23.Location = New Point(174, 257)
-            Form1.Panel23.Size = New Size(652, 354)
+            Me.Button60.Enabled = False
+            Me.Button61.Enabled = False
+            Me.Button62.Enabled = False
+            Me.TextBox33.Text = ReadINI("MAIN", "DUL2", Me.TextBox2.Text)
+            Me.TextBox34.Text = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
+            Me.TextBox35.Text = ReadINI("MAIN", "AVL2", Me.TextBox2.Text)
+            Me.Panel23.Visible = True
+            Me.Panel23.Location = New Point(174, 257)
+            Me.Panel23.Size = New Size(652, 354)
         End If
 
         If DSL2 = "None" Then
             Panel21.Enabled = False
-            Form1.Button60.Enabled = False
-            Form1.Button61.Enabled = False
-            Form1.Button62.Enabled = False
-            Form1.TextBox33.Text = ReadINI("MAIN", "DUL2", Form1.TextBox2.Text)
-            Form1.TextBox34.Text = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
-            Form1.TextBox35.Text = ReadINI("MAIN", "AVL2", Form1.TextBox2.Text)
-            Form1.Panel23.Visible = True
-            Form1.Panel23.Location = New Point(174, 257)
-            Form1.Panel23.Size = New Size(652, 354)
+            Me.Button60.Enabled = False
+            Me.Button61.Enabled = False
+            Me.Button62.Enabled = False
+            Me.TextBox33.Text = ReadINI("MAIN", "DUL2", Me.TextBox2.Text)
+            Me.TextBox34.Text = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
+            Me.TextBox35.Text = ReadINI("MAIN", "AVL2", Me.TextBox2.Text)
+            Me.Panel23.Visible = True
+            Me.Panel23.Location = New Point(174, 257)
+            Me.Panel23.Size = New Size(652, 354)
         End If
 
         If AVL2 = "" Then
             Panel21.Enabled = False
-            Form1.Button60.Enabled = False
-            Form1.Button61.Enabled = False
-            Form1.Button62.Enabled = False
-            Form1.TextBox33.Text = ReadINI("MAIN", "DUL2", Form1.TextBox2.Text)
-            Form1.TextBox34.Text = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
-            Form1.TextBox35.Text = ReadINI("MAIN", "AVL2", Form1.TextBox2.Text)
-            Form1.Panel23.Visible = True
-            Form1.Panel23.Location = New Point(174, 257)
-            Form1.Panel23.Size = New Size(652, 354)
+            Me.Button60.Enabled = False
+            Me.Button61.Enabled = False
+            Me.Button62.Enabled = False
+            Me.TextBox33.Text = ReadINI("MAIN", "DUL2", Me.TextBox2.Text)
+            Me.TextBox34.Text = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
+            Me.TextBox35.Text = ReadINI("MAIN", "AVL2", Me.TextBox2.Text)
+            Me.Panel23.Visible = True
+            Me.Panel23.Location = New Point(174, 257)
+            Me.Panel23.Size = New Size(652, 354)
         End If
 
         If AVL2 = "None" Then
             Panel21.Enabled = False
-            Form1.Button60.Enabled = False
-            Form1.Button61.Enabled = False
-            Form1.Button62.Enabled = False
-            Form1.TextBox33.Text = ReadINI("MAIN", "DUL2", Form1.TextBox2.Text)
-            Form1.TextBox34.Text = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
-            Form1.TextBox35.Text = ReadINI("MAIN", "AVL2", Form1.TextBox2.Text)
-            Form1.Panel23.Visible = True
-            Form1.Panel23.Location = New Point(174, 257)
-            Form1.Panel23.Size = New Size(652, 354)
+            Me.Button60.Enabled = False
+            Me.Button61.Enabled = False
+            Me.Button62.Enabled = False
+            Me.TextBox33.Text = ReadINI("MAIN", "DUL2", Me.TextBox2.Text)
+            Me.TextBox34.Text = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
+            Me.TextBox35.Text = ReadINI("MAIN", "AVL2", Me.TextBox2.Text)
+            Me.Panel23.Visible = True
+            Me.Panel23.Location = New Point(174, 257)
+            Me.Panel23.Size = New Size(652, 354)
         End If
 
         ' EXE2 is the DSL2 path read again. It decides whether Button114 has a row of its own.
-        Dim EXE2 As String = ReadINI("MAIN", "DSL2", Form1.TextBox2.Text)
+        Dim EXE2 As String = ReadINI("MAIN", "DSL2", Me.TextBox2.Text)
 
         ' The built-in defrag tool, given as one of the listed paths or as the bare file name,
         ' and an empty path get the compact layout. That layout is 51 pixels high with the
@@ -810,41 +810,41 @@ Partial Public Class Form1
         ' default binary comparison, a path with any other capitalisation falls through to the
         ' tall layout.
         If EXE2 = "c:\windows\system32\dfrgui.exe" Then
-            Form1.Panel36.Size = New Size(615, 51)
-            Form1.Label213.Location = New Point(215, 15)
-            Form1.Label219.Location = New Point(403, 15)
-            Form1.Button114.Visible = False
+            Me.Panel36.Size = New Size(615, 51)
+            Me.Label213.Location = New Point(215, 15)
+            Me.Label219.Location = New Point(403, 15)
+            Me.Button114.Visible = False
         Else
             If EXE2 = "C:\WINDOWS\system32\dfrgui.exe" Then
-                Form1.Panel36.Size = New Size(615, 51)
-                Form1.Label213.Location = New Point(215, 15)
-                Form1.Label219.Location = New Point(403, 15)
-                Form1.Button114.Visible = False
+                Me.Panel36.Size = New Size(615, 51)
+                Me.Label213.Location = New Point(215, 15)
+                Me.Label219.Location = New Point(403, 15)
+                Me.Button114.Visible = False
             Else
                 If EXE2 = "C:\Windows\system32\dfrgui.exe" Then
-                    Form1.Panel36.Size = New Size(615, 51)
-                    Form1.Label213.Location = New Point(215, 15)
-                    Form1.Label219.Location = New Point(403, 15)
-                    Form1.Button114.Visible = False
+                    Me.Panel36.Size = New Size(615, 51)
+                    Me.Label213.Location = New Point(215, 15)
+                    Me.Label219.Location = New Point(403, 15)
+                    Me.Button114.Visible = False
                 Else
                     If EXE2 = "dfrgui.exe" Then
-                        Form1.Panel36.Size = New Size(615, 51)
-                        Form1.Label213.Location = New Point(215, 15)
-                        Form1.Label219.Location = New Point(403, 15)
-                        Form1.Button114.Visible = False
+                        Me.Panel36.Size = New Size(615, 51)
+                        Me.Label213.Location = New Point(215, 15)
+                        Me.Label219.Location = New Point(403, 15)
+                        Me.Button114.Visible = False
                     Else
                         If EXE2 = "" Then
-                            Form1.Panel36.Size = New Size(615, 51)
-                            Form1.Label213.Location = New Point(215, 15)
-                            Form1.Label219.Location = New Point(403, 15)
-                            Form1.Button114.Visible = False
+                            Me.Panel36.Size = New Size(615, 51)
+                            Me.Label213.Location = New Point(215, 15)
+                            Me.Label219.Location = New Point(403, 15)
+                            Me.Button114.Visible = False
                         Else
                             ' Any other defrag path gets the taller 90 pixel row. The labels
                             ' drop to y 35 and Button114 is shown.
-                            Form1.Panel36.Size = New Size(615, 90)
-                            Form1.Label213.Location = New Point(215, 35)
-                            Form1.Label219.Location = New Point(403, 35)
-                            Form1.Button114.Visible = True
+                            Me.Panel36.Size = New Size(615, 90)
+                            Me.Label213.Location = New Point(215, 35)
+                            Me.Label219.Location = New Point(403, 35)
+                            Me.Button114.Visible = True
                         End If
                     End If
                 End If
@@ -852,15 +852,31 @@ Partial Public Class Form1
         End If
 
         ' Focus goes to the updates button, the first status row.
-        Form1.Button43.Select()
+        Me.Button43.Select()
         ' Panel44 is moved to x 1994, well to the right of the x 182 to 818 range used by
         ' Panel21.
-        Form1.Panel44.Location = New Point(1994, 342)
-        Form1.Button146.TabStop = False
-        Form1.Button162.TabStop = False
-        Form1.Button155.TabStop = False
-        Form1.Button168.TabStop = False
+        Me.Panel44.Location = New Point(1994, 342)
+        Me.Button146.TabStop = False
+        Me.Button162.TabStop = False
+        Me.Button155.TabStop = False
+        Me.Button168.TabStop = False
         ' Timer19 is started at the end, after all status rows and layouts have been set.
-        Form1.Timer19.Enabled = True
+        Me.Timer19.Enabled = True
     End Sub
+
+    ''' <summary>
+    ''' The three maker-tool checks ask the vendor tool scan (VendorToolsService) whether the maker's
+    ''' app is installed. They block, so Label3_Click runs them on a pool thread.
+    ''' </summary>
+    Private Function IsVantageInstalled() As Boolean
+        Return VendorToolsService.InstalledAsync().Result.Any(Function(t) t.Name = "Lenovo Vantage")
+    End Function
+
+    Private Function IsHPSupportAssistantInstalled() As Boolean
+        Return VendorToolsService.InstalledAsync().Result.Any(Function(t) t.Name = "HP Support Assistant")
+    End Function
+
+    Private Function IsASUSInstalled() As Boolean
+        Return VendorToolsService.InstalledAsync().Result.Any(Function(t) t.Name = "MyASUS")
+    End Function
 End Class

@@ -390,4 +390,14 @@ Partial Public Class Form1
         If Label174.Text = "" Then Label174.Text = "Not Detected"
         If Label175.Text = "" Then Label175.Text = "Not Detected"
     End Sub
+
+    ''' <summary>
+    ''' Dell keeps the service tag in the BIOS serial number.
+    ''' </summary>
+    Private Function GetDellServiceTag() As String
+        For Each bios As ManagementObject In New ManagementObjectSearcher("SELECT SerialNumber FROM Win32_BIOS").Get()
+            Return bios("SerialNumber").ToString().Trim()
+        Next
+        Return ""
+    End Function
 End Class

@@ -829,7 +829,7 @@ Friend Partial Class HelpInfoView
     ' Creates a BriroVel icon on the desktop, then offers a Calsarex Search
     ' icon too.
     Private Async Sub ButtonCreateIxrorioIcon_Click(sender As Object, e As EventArgs) Handles ButtonCreateIxrorioIcon.Click
-        Dim created = Await CreateShortcutFor("Calsarex Computers", Environment.ProcessPath, "BriroVel")
+        Dim created = Await CreateShortcutFor("Calsarex Computers", Application.ExecutablePath, "BriroVel")
         If created AndAlso Not IsDisposed Then
             Await OfferSearchShortcut()
         End If

@@ -83,7 +83,7 @@ Partial Friend Class HomeView
     ''' <summary>
     ''' Shared by every instance of the view.
     ''' </summary>
-    Private Shared ReadOnly InternetProbe As New System.Net.Http.HttpClient() With {.Timeout = TimeSpan.FromSeconds(5)}
+    Friend Shared ReadOnly InternetProbe As New System.Net.Http.HttpClient() With {.Timeout = TimeSpan.FromSeconds(5)}
     ''' <summary>
     ''' How long after FocusFirstCard a reorder moves focus to the new first chevron.
     ''' </summary>

@@ -106,8 +106,9 @@ Friend Class InfoRow
 
     ' Widths and gaps are authored for the monitor in use, so a move between
     ' displays repaints at the new scale.
-    Protected Overrides Sub OnDpiChangedAfterParent(e As EventArgs)
-        MyBase.OnDpiChangedAfterParent(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         Invalidate()
     End Sub
 

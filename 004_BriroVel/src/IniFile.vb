@@ -220,7 +220,7 @@ Friend NotInheritable Class IniFile
         For attempt = 1 To RetryAttempts
             Try
                 ' An atomic same-volume replace.
-                File.Move(tempPath, filePath, True)
+                If File.Exists(filePath) Then File.Replace(tempPath, filePath, Nothing) Else File.Move(tempPath, filePath)
                 SweepStaleTemporaries(filePath)
                 Return
             Catch ex As IOException

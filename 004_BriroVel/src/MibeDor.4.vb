@@ -222,10 +222,11 @@ Partial Friend Class MibeDor
         End Using
     End Sub
 
-    Protected Overrides Sub OnDpiChangedAfterParent(e As EventArgs)
+    Protected Overrides Sub WndProc(ByRef m As Message)
         ' The row layout uses fixed pixel offsets, so the rows are resized again after the base
         ' class has handled the DPI change.
-        MyBase.OnDpiChangedAfterParent(e)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         ResizeRows()
     End Sub
 

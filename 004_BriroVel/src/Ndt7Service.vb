@@ -198,7 +198,7 @@ Module Ndt7Service
                     Using cts = CancellationTokenSource.CreateLinkedTokenSource(token, timeout.Token)
                         ' Only the TCP connect to port 443 is timed. No TLS or WebSocket handshake
                         ' takes place.
-                        Await tcp.ConnectAsync(host, 443, cts.Token).ConfigureAwait(False)
+                        Await Await Task.WhenAny(tcp.ConnectAsync(host, 443), Task.Delay(Threading.Timeout.Infinite, cts.Token))
                     End Using
                 End Using
                 sw.Stop()
@@ -214,7 +214,7 @@ Module Ndt7Service
         Using http As New HttpClient()
             http.Timeout = TimeSpan.FromSeconds(15)
             http.DefaultRequestHeaders.UserAgent.ParseAdd("BriroVel/" & AppInfo.VersionNumber & " (Windows)")
-            Dim json = Await http.GetStringAsync(LocateUrl, token).ConfigureAwait(False)
+            Dim json = Await (Await http.GetAsync(LocateUrl, token).ConfigureAwait(False)).EnsureSuccessStatusCode().Content.ReadAsStringAsync().ConfigureAwait(False)
             Using doc = JsonDocument.Parse(json)
                 Dim results As JsonElement = Nothing
                 If Not doc.RootElement.TryGetProperty("results", results) Then Return candidates

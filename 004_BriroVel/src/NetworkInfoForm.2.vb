@@ -9,7 +9,7 @@ Partial Friend Class NetworkInfoForm
     ''' The live countdown starts at the full interval.
     ''' </summary>
     Private _liveCountdown As Integer = LiveUsageSeconds
-    Private ReadOnly _pastUsageRows As New List(Of NetworkInfoService.AppUsage)
+    Private _pastUsageRows As New List(Of NetworkInfoService.AppUsage)
 
     Public Sub New()
         InitializeComponent()

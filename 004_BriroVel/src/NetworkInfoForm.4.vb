@@ -76,7 +76,7 @@ Partial Class NetworkInfoForm
                 Sub(report)
                     If report.stage = "Complete" Then
                         ' The bar has run its course: pin it full.
-                        Me.ButtonSpeedTest.SetProgress(1)
+                        Me.ButtonSpeedTest.ReportProgress(100)
                         Return
                     End If
                     If report.stage = "Cancelling" Then
@@ -84,7 +84,7 @@ Partial Class NetworkInfoForm
                         Me.ButtonSpeedTest.Invalidate()
                     End If
                     Me.LabelSpeedStage.Text = report.stage
-                    Me.ButtonSpeedTest.SetProgress(report.value)
+                    Me.ButtonSpeedTest.ReportProgress(CInt(report.value * 100))
                 End Sub)
             result = Await SpeedTestService.RunAsync(TryCast(Me.ComboSpeedServer.SelectedItem, SpeedTestService.SpeedServer), progress, Me._speedCts.Token)
         Catch ex As Exception
@@ -210,7 +210,7 @@ Partial Class NetworkInfoForm
             Try
                 ' ResponseHeadersRead completes once the headers arrive, so no body is downloaded,
                 ' and the Using block releases the response.
-                Using response As Net.Http.HttpResponseMessage = Await InternetProbe.GetAsync("https://www.helpdesk-site.example", Net.Http.HttpCompletionOption.ResponseHeadersRead)
+                Using response As Net.Http.HttpResponseMessage = Await HomeView.InternetProbe.GetAsync("https://www.helpdesk-site.example", Net.Http.HttpCompletionOption.ResponseHeadersRead)
                     online = True
                 End Using
             Catch ex As Exception
@@ -219,7 +219,7 @@ Partial Class NetworkInfoForm
 
             If Me.IsDisposed Then Return
             Me.LabelOnlineStatus.Text = If(online, "Your device is online", "Your device is offline")
-            ThemeManager.SetStatus(Me.LabelOnlineStatus, If(online, ThemeManager.StatusKind.Good, ThemeManager.StatusKind.Bad))
+            ThemeManager.SetStatus(Me.LabelOnlineStatus, If(online, ThemeManager.StatusKind.Success, ThemeManager.StatusKind.Danger))
 
 
         Finally

@@ -58,10 +58,6 @@ Partial Friend Class NetworkInfoForm
     ''' </summary>
     Private _onlineCheckBusy As Boolean
     ''' <summary>
-    ''' Public, but the class is Friend, so only code in the same assembly can set it.
-    ''' </summary>
-    Public Property CenterOn As Form
-    ''' <summary>
     ''' This stays Nothing until it is first assigned, so code that cancels through it or reads its
     ''' token must allow for no test having started.
     ''' </summary>

@@ -112,11 +112,9 @@ Friend Module ProcessRunner
         Dim info As New ProcessStartInfo(fileName) With {
             .UseShellExecute = False, .CreateNoWindow = True, .RedirectStandardOutput = True, .RedirectStandardError = True,
             .StandardOutputEncoding = Encoding.UTF8, .StandardErrorEncoding = Encoding.UTF8}
-        For Each a In arguments
-            ' ArgumentList quotes each token on its own and no shell is involved. Spaces or quotes
-            ' inside an argument cannot split it or start another command.
-            info.ArgumentList.Add(a)
-        Next
+        ' JoinArguments quotes each token on its own and no shell is involved. Spaces or quotes
+        ' inside an argument cannot split it or start another command.
+        info.Arguments = JoinArguments(arguments)
         Using p As New Process With {.StartInfo = info}
             ' Start the asynchronous readers before waiting so a full pipe buffer cannot block the exit
             p.Start()
@@ -137,9 +135,7 @@ Friend Module ProcessRunner
         CrashLog.Breadcrumb("Run: " & fileName & " " & String.Join(" ", arguments))
         Dim info As New ProcessStartInfo(fileName) With {
             .UseShellExecute = False, .CreateNoWindow = True, .RedirectStandardOutput = True, .RedirectStandardError = True}
-        For Each a In arguments
-            info.ArgumentList.Add(a)
-        Next
+        info.Arguments = JoinArguments(arguments)
         Using p As New Process With {.StartInfo = info}
             p.Start()
             Dim output As String = p.StandardOutput.ReadToEnd()
@@ -169,9 +165,7 @@ Friend Module ProcessRunner
     Friend Function LaunchTool(fileName As String, ParamArray arguments As String()) As Process
         CrashLog.Breadcrumb("Launch: " & fileName)
         Dim info As New ProcessStartInfo(fileName) With {.UseShellExecute = True}
-        For Each a In arguments
-            info.ArgumentList.Add(a)
-        Next
+        info.Arguments = JoinArguments(arguments)
         Return StartIgnoringUserCancel(info)
     End Function
 
@@ -180,9 +174,7 @@ Friend Module ProcessRunner
         CrashLog.Breadcrumb("Launch elevated: " & fileName)
         ' The started process is discarded. Callers cannot wait on or inspect it.
         Dim info As New ProcessStartInfo(fileName) With {.UseShellExecute = True, .Verb = "runas"}
-        For Each a In arguments
-            info.ArgumentList.Add(a)
-        Next
+        info.Arguments = JoinArguments(arguments)
         StartIgnoringUserCancel(info)
     End Sub
 
@@ -277,7 +269,20 @@ Friend Module ProcessRunner
             Return Process.Start(info)
         Catch ex As ComponentModel.Win32Exception When ex.NativeErrorCode = 1223 ' ERROR_CANCELLED
             Return Nothing
+        Catch ex As ComponentModel.Win32Exception When info.FileName.Contains(":"c) AndAlso Not IO.File.Exists(info.FileName)
+            ' A URI or shell item with no handler of its own opens through explorer, as on Windows.
+            Return Process.Start("explorer.exe", """" & info.FileName & """")
         End Try
+    End Function
+
+    ''' <summary>
+    ''' One command line from discrete tokens, each split back out whole by the program: a token
+    ''' holding a space, tab or quote is quoted, its quotes escaped and the backslashes before a
+    ''' quote doubled.
+    ''' </summary>
+    Friend Function JoinArguments(arguments As IEnumerable(Of String)) As String
+        Return String.Join(" ", arguments.Select(Function(a) If(a.Length > 0 AndAlso a.IndexOfAny({" "c, ControlChars.Tab, """"c}) < 0, a,
+            """" & RegularExpressions.Regex.Replace(RegularExpressions.Regex.Replace(a, "(\\*)""", "$1$1\"""), "(\\+)$", "$1$1") & """")))
     End Function
 
 End Module

@@ -51,7 +51,9 @@ Friend Module PwnedPasswordsService
 		Dim full As String
 		Try
 			' 20 hash bytes become 40 uppercase hex characters.
-			full = Convert.ToHexString(SHA1.HashData(Encoding.UTF8.GetBytes(password))) ' 40 hex chars
+			Using sha As SHA1 = SHA1.Create()
+				full = BitConverter.ToString(sha.ComputeHash(Encoding.UTF8.GetBytes(password))).Replace("-", "") ' 40 hex chars
+			End Using
 		Catch
 			Return New BreachResult With {.Completed = False, .Problem = "This password couldn't be hashed for lookup."}
 		End Try

@@ -33,7 +33,7 @@ Friend Class SearchBox
         _input.Tag = "theme:static"
         _input.BorderStyle = BorderStyle.None
         _input.Font = New Font("Segoe UI", 10.0F)
-        _input.PlaceholderText = "Search"
+        _input.SetPlaceholderText("Search")
         ' This handler is added first, so the list is rebuilt before the repaint below shows or
         ' hides the clear button.
         AddHandler _input.TextChanged, AddressOf OnQueryChanged

@@ -524,7 +524,7 @@ Friend Module SoftwareUpdaterService
             Using stream As New IO.FileStream(filePath, IO.FileMode.Open, IO.FileAccess.Read)
                 If stream.Length < 2 Then Return False
                 Dim signature(1) As Byte
-                stream.ReadExactly(signature, 0, 2)
+                stream.Read(signature, 0, 2)
                 Return signature(0) = &H4D AndAlso signature(1) = &H5A
             End Using
         Catch ex As Exception
@@ -591,7 +591,7 @@ Friend Module SoftwareUpdaterService
                 If Not response.IsSuccessStatusCode Then Throw New InvalidOperationException(String.Format("server returned {0} ({1})", CInt(response.StatusCode), response.StatusCode))
                 Dim total = response.Content.Headers.ContentLength.GetValueOrDefault(-1)
                 expectedLength = total
-                Using source = Await response.Content.ReadAsStreamAsync(token)
+                Using source = Await response.Content.ReadAsStreamAsync()
                     Using destination As New IO.FileStream(target, IO.FileMode.Create, IO.FileAccess.Write, IO.FileShare.None, 81920, True)
                         Dim buffer(81919) As Byte
                         Dim received As Long = 0
@@ -652,7 +652,7 @@ Friend Module SoftwareUpdaterService
                            For Each proc In running
                                Try
                                    If Not HasExited(proc) Then
-                                       proc.Kill(True)
+                                       proc.Kill()
                                        proc.WaitForExit(3000)
                                    End If
                                Catch
@@ -717,7 +717,7 @@ Friend Module SoftwareUpdaterService
                 Dim count = CInt(Math.Min(48, size))
                 If count > 0 Then
                     Dim buffer(count - 1) As Byte
-                    stream.ReadExactly(buffer, 0, count)
+                    stream.Read(buffer, 0, count)
                     preview = System.Text.Encoding.ASCII.GetString(buffer).Replace(vbCr, " ").Replace(vbLf, " ").Trim()
                 End If
             End Using

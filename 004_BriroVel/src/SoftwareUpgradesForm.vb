@@ -75,7 +75,7 @@ Partial Friend Class SoftwareUpgradesForm
 
         End Try
         StartPosition = FormStartPosition.CenterParent
-        FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+        FormBorderStyle = System.Windows.Forms.FormBorderStyle.Sizable
         MinimizeBox = True
         MaximizeBox = True
         ShowInTaskbar = True

@@ -24,7 +24,7 @@ Partial Module SpeedTestService
                 Dim clock As Stopwatch = Stopwatch.StartNew()
                 Using response As HttpResponseMessage = Await Http.GetAsync(FreshUrl(LatencyUrl), token).ConfigureAwait(True)
                     response.EnsureSuccessStatusCode()
-                    Await response.Content.ReadAsByteArrayAsync(token).ConfigureAwait(True)
+                    Await response.Content.ReadAsByteArrayAsync().ConfigureAwait(True)
                 End Using
                 clock.Stop()
                 samples.Add(clock.Elapsed.TotalMilliseconds)
@@ -74,7 +74,6 @@ Partial Module SpeedTestService
                                                      Using request As New HttpRequestMessage(HttpMethod.Get, FreshUrl(url))
                                                          If Not forceHttp11 Then
                                                              request.Version = HttpVersion.Version20
-                                                             request.VersionPolicy = HttpVersionPolicy.RequestVersionOrLower
                                                          End If
                                                          ' Reading as headers arrive lets the body be counted
                                                          ' chunk by chunk instead of after it is buffered
@@ -85,7 +84,7 @@ Partial Module SpeedTestService
                                                                  ' the message. The other streams keep going.
                                                                  Throw New HttpRequestException(CInt(response.StatusCode).ToString() & " " & response.StatusCode.ToString() & " from " & response.RequestMessage.RequestUri.Host)
                                                              End If
-                                                             Using body As Stream = Await response.Content.ReadAsStreamAsync(linked.Token).ConfigureAwait(False)
+                                                             Using body As Stream = Await response.Content.ReadAsStreamAsync().ConfigureAwait(False)
                                                                  ' Upper bound 65535 gives a 65536-byte buffer.
                                                                  Dim buffer(65535) As Byte
                                                                  Do

@@ -168,15 +168,12 @@ Module SpeedTestService
         ' are wire bytes.
         Dim handler As New SocketsHttpHandler With {
             .MaxConnectionsPerServer = 32,
-            .EnableMultipleHttp2Connections = True,
             .AutomaticDecompression = DecompressionMethods.None,
             .PooledConnectionLifetime = TimeSpan.FromMinutes(2)}
         ' The 30 s timeout applies per request. Requests default to HTTP/1.1, and HTTP/2 is used
         ' only when a download attempt asks for it.
         Dim client As New HttpClient(handler) With {
-            .Timeout = TimeSpan.FromSeconds(30),
-            .DefaultRequestVersion = HttpVersion.Version11,
-            .DefaultVersionPolicy = HttpVersionPolicy.RequestVersionOrLower}
+            .Timeout = TimeSpan.FromSeconds(30)}
         ' ParseAdd throws on a value it cannot parse. The header is then left out instead of
         ' failing the shared client.
         Try

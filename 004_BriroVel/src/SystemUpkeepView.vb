@@ -1035,8 +1035,9 @@ Friend Class SystemUpkeepView
     ''' The captured rows top is scaled by the DPI ratio, for example 50 px at 96 DPI becomes 75 px
     ''' at 144 DPI.
     ''' </summary>
-    Protected Overrides Sub OnDpiChangedAfterParent(ByVal e As EventArgs)
-        MyBase.OnDpiChangedAfterParent(e)
+    Protected Overrides Sub WndProc(ByRef m As Message)
+        MyBase.WndProc(m)
+        If m.Msg <> &H2E3 Then Return ' WM_DPICHANGED_AFTERPARENT
         If _rowsTopKnown AndAlso _dpiAtCapture > 0 AndAlso DeviceDpi <> _dpiAtCapture Then
             _rowsTop = CInt(_rowsTop * (DeviceDpi / _dpiAtCapture))
             _dpiAtCapture = DeviceDpi

@@ -74,7 +74,7 @@ Friend Class UninstallPickerForm
             .Text = "Close",
             .Location = New Point(closeX, 258),
             .Size = New Size(110, 34),
-            .DialogResult = Windows.Forms.DialogResult.Cancel
+            .DialogResult = System.Windows.Forms.DialogResult.Cancel
         }
 
         Controls.Add(heading)

@@ -186,7 +186,7 @@ Friend NotInheritable Class UpdateService
 
                 ' This path is not trimmed, but ReadDatabaseValue trims each line itself. Any
                 ' failure returns an empty DatabaseInfo.
-                Dim text = Await response.Content.ReadAsStringAsync(cancellation).ConfigureAwait(False)
+                Dim text = Await response.Content.ReadAsStringAsync().ConfigureAwait(False)
                 Return ReadDatabaseInfo(text)
             End Using
         Catch ex As Exception
@@ -243,7 +243,7 @@ Friend NotInheritable Class UpdateService
             response.EnsureSuccessStatusCode()
 
             Dim total As Long = response.Content.Headers.ContentLength.GetValueOrDefault(-1L)
-            Using source As Stream = Await response.Content.ReadAsStreamAsync(cancellation).ConfigureAwait(False)
+            Using source As Stream = Await response.Content.ReadAsStreamAsync().ConfigureAwait(False)
                 Using kept As New MemoryStream()
                     Dim buffer(81919) As Byte
                     Dim soFar As Long = 0
@@ -346,17 +346,17 @@ Friend NotInheritable Class UpdateService
             ' zero, total stays at or below zero and no progress is reported.
             Dim total As Long = response.Content.Headers.ContentLength.GetValueOrDefault(expected)
 
-            Using source As Stream = Await response.Content.ReadAsStreamAsync(cancellation).ConfigureAwait(False),
+            Using source As Stream = Await response.Content.ReadAsStreamAsync().ConfigureAwait(False),
                    target As New FileStream(destination, FileMode.CreateNew, FileAccess.Write, FileShare.None)
 
                 Dim buffer(81919) As Byte
                 Dim completed As Long = 0
 
                 Do
-                    Dim read As Int32 = Await source.ReadAsync(buffer.AsMemory(), cancellation).ConfigureAwait(False)
+                    Dim read As Int32 = Await source.ReadAsync(buffer, 0, buffer.Length, cancellation).ConfigureAwait(False)
                     If read = 0 Then Exit Do
 
-                    Await target.WriteAsync(buffer.AsMemory(0, read), cancellation).ConfigureAwait(False)
+                    Await target.WriteAsync(buffer, 0, read, cancellation).ConfigureAwait(False)
                     completed += read
 
                     If total > 0 AndAlso progress IsNot Nothing Then
@@ -372,7 +372,7 @@ Friend NotInheritable Class UpdateService
         ' returned or left in the temp folder.
         Dim expectedBytes As Long = If(expected > 0, expected, -1)
         Dim verdict = DownloadVerifier.Verify(destination, expectedBytes)
-        If verdict <> DownloadVerifier.VerifyResult.Verified Then
+        If verdict <> DownloadVerifier.VerifyResult.Ok Then
             Try
                 File.Delete(destination)
             Catch ex As Exception
@@ -389,7 +389,7 @@ Friend NotInheritable Class UpdateService
         url As String,
         cancellation As Threading.CancellationToken) As Task(Of String)
 
-        Dim content = Await Http.GetStringAsync(FreshUri(url), cancellation).ConfigureAwait(False)
+        Dim content = Await (Await Http.GetAsync(FreshUri(url), cancellation).ConfigureAwait(False)).EnsureSuccessStatusCode().Content.ReadAsStringAsync().ConfigureAwait(False)
         ' Every text result is trimmed, so parsers never see a trailing newline.
         Return content.Trim()
     End Function

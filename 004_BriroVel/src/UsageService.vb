@@ -60,7 +60,7 @@ Friend Module UsageService
             ' For id "abc", ts "123" and state "open", the signed text is "abc|123|open". The
             ' result is 64 lowercase hex characters, which the receiver must reproduce.
             Dim bytes As Byte() = Encoding.UTF8.GetBytes(id & "|" & stamp & "|" & state)
-            Return Convert.ToHexString(mac.ComputeHash(bytes)).ToLowerInvariant()
+            Return BitConverter.ToString(mac.ComputeHash(bytes)).Replace("-", "").ToLowerInvariant()
         End Using
     End Function
 

@@ -353,9 +353,9 @@ Module VendorToolsService
 
             ' Verify before running: a download that doesn't verify is deleted and never run.
             Dim integrity = DownloadVerifier.Verify(installerPath, installerSize)
-            ' Any result other than Verified stops the install before the file is ever started.
+            ' Any result other than Ok stops the install before the file is ever started.
             Select Case integrity
-                Case DownloadVerifier.VerifyResult.Verified
+                Case DownloadVerifier.VerifyResult.Ok
                 Case Else
                     Delete(installerPath)
                     Return InstallOutcome.Failed

@@ -152,7 +152,7 @@ Partial Class WarrantyView
         ' 
         TextWarrantyDate.Font = New Font("Segoe UI", 10.5F)
         TextWarrantyDate.Name = "TextWarrantyDate"
-        TextWarrantyDate.PlaceholderText = "MM/DD/YYYY"
+        TextWarrantyDate.SetPlaceholderText("MM/DD/YYYY")
         TextWarrantyDate.Size = New Size(168, 30)
         TextWarrantyDate.TabIndex = 2
         TextWarrantyDate.TextAlign = HorizontalAlignment.Center

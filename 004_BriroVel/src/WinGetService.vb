@@ -109,9 +109,8 @@ Friend Module WinGetService
         For Each p In procs
             Try
                 If Not HasExited(p) Then
-                    ' Kill(True) also ends the process's child processes. Each kill then waits up
-                    ' to 3 seconds.
-                    p.Kill(True)
+                    ' Each kill waits up to 3 seconds.
+                    p.Kill()
                     p.WaitForExit(3000)
                 End If
             Catch ex As Exception

@@ -378,7 +378,7 @@ Friend Class WinGetUpdatesForm
                 updateAnimTimer.Dispose()
 
                 Try
-                    Dim conptyPath As String = IO.Path.Combine(IO.Path.GetTempPath(), "ellatia_conpty.txt")
+                    Dim conptyPath As String = IO.Path.Combine(IO.Path.GetTempPath(), "parksupdate_conpty.txt")
                     If IO.File.Exists(conptyPath) Then IO.File.Delete(conptyPath)
 
                 Catch
@@ -421,7 +421,7 @@ Friend Class WinGetUpdatesForm
 
         Dim searchBox As New TextBox With {.Width = DPI(260), .Margin = CreateMargin(0, 5, 8, 0), .Font = New Font("Segoe UI", 10.0F), .BackColor = WinGetTheme.InputBack, .ForeColor = WinGetTheme.TextColor}
         ' Placeholder failure is ignored, so the box still works without the hint.
-        Try : searchBox.PlaceholderText = "Search for packages" : Catch : End Try
+        Try : searchBox.SetPlaceholderText("Search for packages") : Catch : End Try
 
         ' Software Search
         Dim btnSearch As New Button With {.Text = "Search", .Width = DPI(100), .Height = DPI(30), .Margin = CreateMargin(0, 3, 0, 0)}

@@ -42,7 +42,7 @@ Public Module Stand
     Public Function Answering(action As Action, Optional answer As Func(Of String, String) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Using timer As New Windows.Forms.Timer With {.Interval = 100}
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 100}
             AddHandler timer.Tick,
                 Sub()
                     For Each dialog In Application.OpenForms.Cast(Of Form)().ToList()
@@ -77,7 +77,7 @@ Public Module Stand
     Public Sub WhileOpen(start As Action, check As Action(Of Form))
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Dim failure As Exception = Nothing
-        Using timer As New Windows.Forms.Timer With {.Interval = 200}
+        Using timer As New System.Windows.Forms.Timer With {.Interval = 200}
             AddHandler timer.Tick,
                 Sub()
                     Dim window = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) Not known.Contains(f) AndAlso f.Visible)

@@ -2,7 +2,6 @@ Imports BriroVel
 Imports System.CodeDom.Compiler
 Imports Microsoft.Win32
 
-Namespace Global.ValdeTia_Support
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
@@ -35,4 +34,3 @@ Partial Public Class Form1
     End Function
 
 End Class
-End Namespace

@@ -1,17 +1,7 @@
 Imports BriroVel
-Namespace Global.ValdeTia_Support
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents TextBox1 As TextBox
-    Friend WithEvents Panel15 As Panel
-    Friend WithEvents Label141 As Label
-    Friend WithEvents Label153 As Label
-    Friend WithEvents Panel16 As Panel
-    Friend WithEvents Button31 As Button
-    Friend WithEvents Label331 As Label
-    Friend WithEvents Label332 As Label
-    Friend WithEvents Button153 As Button
 
     ''' <summary>
     ''' Looks the current model up in the list in the settings file and opens the result panel.
@@ -522,4 +512,3 @@ Partial Public Class Form1
     End Sub
 
 End Class
-End Namespace

@@ -6,7 +6,6 @@ Imports Microsoft.WindowsAPICodePack.Dialogs
 Imports System.Drawing.Drawing2D
 Imports System.Management
 
-Namespace Global.ValdeTia_Support
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
@@ -676,4 +675,3 @@ Partial Public Class Form1
     End Sub
 
 End Class
-End Namespace

@@ -1,5 +1,4 @@
 Imports BriroVel
-Namespace Global.ValdeTia_Support
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form18
     Inherits System.Windows.Forms.Form
@@ -263,4 +262,3 @@ Partial Class Form18
     Friend WithEvents Button12 As System.Windows.Forms.Button
     Friend WithEvents Label3 As System.Windows.Forms.Label
 End Class
-End Namespace

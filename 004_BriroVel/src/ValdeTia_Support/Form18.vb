@@ -1,5 +1,4 @@
 Imports BriroVel
-Namespace Global.ValdeTia_Support
 Public Class Form18
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Any failure to open the guide, such as no program handling the link, is ignored without
@@ -102,4 +101,3 @@ Public Class Form18
 
 
 End Class
-End Namespace

@@ -1,0 +1,67 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports Xunit
+
+''' <summary>Finding files and folders in the index, and looking inside documents.</summary>
+Public Class FileJobTests
+
+    <Fact>
+    Public Sub TypingANameListsTheFilesAndFoldersHoldingIt()
+        Bar.Open(Sub(window)
+                     Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))
+                     Bar.Type(window, "report")
+                     Assert.Equal({"Reports", "report.pdf", "report1.doc", "report12.doc"}, Bar.Rows(window))
+                     Assert.Equal("Showing 4 matches", Bar.Status(window))
+                     Bar.Pick(window, "report.pdf")
+                     Assert.StartsWith("C:\Users\me\report.pdf   ·   Enter", Bar.Status(window))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub APatternOrATypeListsTheFilesItFits()
+        Bar.Open(Sub(window)
+                     Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))
+                     Bar.Type(window, "*.pst")
+                     Assert.Equal({"mail.pst", "old.pst"}, Bar.Rows(window))
+                     Bar.Type(window, "ext:pdf, doc")
+                     Assert.Equal({"report.pdf", "report1.doc", "report12.doc"}, Bar.Rows(window))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TypingAFolderPathListsWhatItHolds()
+        Bar.Open(Sub(window)
+                     Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))
+                     Bar.Type(window, "C:\Users\me\")
+                     Assert.Equal({"Reports", "mail.pst", "report.pdf", "report1.doc", "report12.doc"}, Bar.Rows(window))
+                     Bar.Type(window, "C:\Program Files cal")
+                     Assert.Equal({"Calsarex"}, Bar.Rows(window))
+                     Bar.Type(window, "C:\Users\you\")
+                     Assert.Empty(Bar.Rows(window))
+                     Assert.Equal("That folder is not in the index.", Bar.Status(window))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TextFindsThePlainAndOfficeDocumentsHoldingThePhrase()
+        Bar.Open(Sub(window)
+                     File.WriteAllText(Path.Combine(Bar.Desktop, "notes.txt"), "Remember the   quarzel" & vbLf & "plinth meeting.")
+                     File.WriteAllText(Path.Combine(Bar.Desktop, "other.txt"), "quarzel alone")
+                     Using archive = ZipFile.Open(Path.Combine(Bar.Desktop, "minutes.docx"), ZipArchiveMode.Create)
+                         Using writer As New StreamWriter(archive.CreateEntry("word/document.xml").Open())
+                             writer.Write("<w:document><w:body><w:p><w:r><w:t>Quarzel</w:t></w:r><w:r><w:t xml:space=""preserve""> plinth</w:t></w:r></w:p></w:body></w:document>")
+                         End Using
+                     End Using
+                     Bar.Type(window, "text: ""quarzel plinth""")
+                     Assert.True(Bar.WaitFor(Function() Bar.Status(window).Contains("contain")))
+                     Assert.Equal({"minutes.docx", "notes.txt"}, Bar.Rows(window).OrderBy(Function(name) name).ToArray())
+                     ' With a name first, the files it lists are looked inside (none of them is on this disk).
+                     Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))
+                     Bar.Type(window, "report content:quarzel")
+                     Assert.True(Bar.WaitFor(Function() Bar.Status(window).StartsWith("None")))
+                     Assert.Equal("None of the 3 documents searched contain ""quarzel""", Bar.Status(window))
+                     Assert.Empty(Bar.Rows(window))
+                 End Sub)
+    End Sub
+
+End Class
