@@ -169,7 +169,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub Button64_Click(sender As Object, e As EventArgs) Handles Button64.Click
         Try
-            If Button64.Text = "Run MS Disk Cleanup" Then
+            If Button64.Text = "Run Disk Cleanup" Then
                 Process.Start(TextBox32.Text)
                 Dim FormWidth = Me.Width
                 Form2.Show()

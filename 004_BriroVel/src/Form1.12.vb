@@ -151,9 +151,9 @@ Partial Public Class Form1
         Panel25.Visible = False
     End Sub
 
-    Private Sub Label194_Click(sender As Object, e As EventArgs) Handles Label194.Click
+    Private Sub Label194_Click(sender As Object, e As EventArgs) Handles Label194.Click, Label186.Click, Label187.Click, Label195.Click
         Clipboard.Clear()
-        Clipboard.SetText(Label194.Text)
+        Clipboard.SetText(sender.Text)
 
     End Sub
 
@@ -490,6 +490,48 @@ Partial Public Class Form1
         Panel17.Enabled = True
         Panel20.Visible = False
     End Sub
+
+    Private Sub Button52_Click(sender As Object, e As EventArgs) Handles Button52.Click
+        ProcessRunner.OpenShellItem("ms-availablenetworks:")
+    End Sub
+
+    ''' <summary>
+    ''' The printer maker buttons on Panel18 open that maker's driver download page.
+    ''' </summary>
+    Private Sub Button53_Click(sender As Object, e As EventArgs) Handles Button53.Click, Button54.Click, Button55.Click, Button56.Click, Button57.Click, Button58.Click
+        Select Case sender.Name
+            Case "Button53" : ProcessRunner.OpenUrl("https://www.dell.com/support/home/en-us?app=drivers&c=us&l=en&~ck=mn")
+            Case "Button54" : ProcessRunner.OpenUrl("https://www.kodak.com/en/consumer/page/support")
+            Case "Button55" : ProcessRunner.OpenUrl("https://www.usa.canon.com/internet/portal/us/home/support/drivers-downloads")
+            Case "Button56" : ProcessRunner.OpenUrl("https://www.brother-usa.com/brother-support/driver-downloads")
+            Case "Button57" : ProcessRunner.OpenUrl("https://epson.com/Support/sl/s")
+            Case "Button58" : ProcessRunner.OpenUrl("https://support.hp.com/us-en/drivers/printers")
+        End Select
+    End Sub
+
+    Private Sub Button39_Click(sender As Object, e As EventArgs) Handles Button39.Click
+        ProcessRunner.OpenUrl(DnsService.SetupHelpUrl)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the Cloudflare addresses of the resolver picked in ComboBox1 (its items are the
+    ''' names of DnsService.CloudflareOptions, in the same order).
+    ''' </summary>
+    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
+        Dim resolver = DnsService.CloudflareOptions(ComboBox1.SelectedIndex)
+        Label186.Text = resolver.PreferredV4
+        Label187.Text = resolver.AlternateV4
+        Label195.Text = resolver.PreferredV6
+        Label194.Text = resolver.AlternateV6
+    End Sub
+
+    ''' <summary>
+    ''' Notes are saved as they are typed, to the notes file the Notes page of MainForm reads.
+    ''' </summary>
+    Private Sub TextBox26_TextChanged(sender As Object, e As EventArgs) Handles TextBox26.TextChanged
+        AppPaths.EnsureConfigDirectory()
+        IO.File.WriteAllText(AppPaths.NotesFile, TextBox26.Text)
+    End Sub
     Private Sub Label222_Click(sender As Object, e As EventArgs) Handles Label222.Click
         Panel8.Enabled = True
         Panel22.Visible = False
@@ -578,10 +620,10 @@ Partial Public Class Form1
         TextBox23.Text = ReadINI("MAIN", "WHYNOTWIN11.URL", TextBox1.Text)
         TextBox24.Text = ReadINI("MAIN", "WHYNOTWIN11.FILENAME", TextBox1.Text)
         Timer28.Enabled = False
-        My.Computer.FileSystem.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\EvnoVio\")
+        My.Computer.FileSystem.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\")
         Dim webClient As New WebClient
         Dim ImageURL28 As String = TextBox23.Text
-        Dim ImageLocation28 As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\EvnoVio\" & TextBox24.Text
+        Dim ImageLocation28 As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\" & TextBox24.Text
         AddHandler webClient.DownloadProgressChanged, AddressOf Download_ProgressChanged7
         webClient.DownloadFileAsync(New Uri(ImageURL28), ImageLocation28)
         Timer29.Enabled = True

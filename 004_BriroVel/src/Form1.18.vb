@@ -23,8 +23,8 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     Private Sub Timer55_Tick(sender As Object, e As EventArgs) Handles Timer55.Tick
-        Dim scdfile As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Contoso Downloads\CrystalDiskInfo.zip"
-        Dim scdextractPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Contoso Downloads\CrystalDiskInfo\" ' Specify the directory to extract files
+        Dim scdfile As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Calsarex Downloads\CrystalDiskInfo.zip"
+        Dim scdextractPath As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Calsarex Downloads\CrystalDiskInfo\" ' Specify the directory to extract files
         If ProgressBar17.Value = 100 Then
             Try
                 Timer55.Enabled = False
@@ -34,7 +34,7 @@ Partial Public Class Form1
                 Catch ex As Exception
                     MessageBox.Show("Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
-                Process.Start(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Contoso Downloads\CrystalDiskInfo\DiskInfo64.exe")
+                Process.Start(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Calsarex Downloads\CrystalDiskInfo\DiskInfo64.exe")
             Catch ex As Exception
             End Try
         End If
@@ -84,14 +84,14 @@ Partial Public Class Form1
     End Sub
     Private Sub Label257_Click(sender As Object, e As EventArgs) Handles Label257.Click
         On Error Resume Next
-        Dim m_ApplicationExe As String = Environ("USERPROFILE") & "\downloads\Contoso Support Setup (Release)\SetupIXRORIO.exe"
+        Dim m_ApplicationExe As String = Environ("USERPROFILE") & "\downloads\BriroVel Setup (Release)\SetupIXRORIO.exe"
         Call WritePrivateProfileString("MAIN", "UPGRADE", "2", TextBox2.Text)
         Process.Start(m_ApplicationExe)
         Me.Close()
     End Sub
     Private Sub Panel26_Click(sender As Object, e As EventArgs) Handles Panel26.Click
         On Error Resume Next
-        Dim m_ApplicationExe As String = Environ("USERPROFILE") & "\downloads\Contoso Support Setup (Release)\SetupIXRORIO.exe"
+        Dim m_ApplicationExe As String = Environ("USERPROFILE") & "\downloads\BriroVel Setup (Release)\SetupIXRORIO.exe"
         Call WritePrivateProfileString("MAIN", "UPGRADE", "2", TextBox2.Text)
         Process.Start(m_ApplicationExe)
         Me.Close()
@@ -133,8 +133,8 @@ Partial Public Class Form1
         If Panel17.Visible = False Then Return
         Dim value As Object
         Dim value1 As Object
-        value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "Contoso Uptime", Nothing)
-        value1 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "Contoso Uptime", Nothing)
+        value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "Calsarex Uptime", Nothing)
+        value1 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "Calsarex Uptime", Nothing)
         If value = "" Then
             Button117.Text = "Turn Uptime On"
         Else
@@ -185,10 +185,10 @@ Partial Public Class Form1
         Dim value1 As Object
         Dim value2 As Object
         Dim value3 As Object
-        value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "Contoso Support", Nothing)
-        value1 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "Contoso Support", Nothing)
-        value2 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "IXRORIO", Nothing)
-        value3 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "IXRORIO", Nothing)
+        value = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "BriroVel", Nothing)
+        value1 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "BriroVel", Nothing)
+        value2 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "BriroVel", Nothing)
+        value3 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "BriroVel", Nothing)
         If value2 = "" Then
             Label306.Text = "Off"
             Form16.Button3.Enabled = False

@@ -238,7 +238,7 @@ Partial Public Class Form1
             System.Diagnostics.Process.Start(Application.StartupPath & "\IXRORIO_RAA_4.exe")
             Label3_Click(Label3, EventArgs.Empty)
             Button91_Click(Button91, EventArgs.Empty)
-            Button135_Click(Button135, EventArgs.Empty)
+            Button148_MouseDown(Button148, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0))
         End If
 
         ProgressBar16.Value = 80
@@ -319,6 +319,29 @@ Partial Public Class Form1
             FlowLayoutPanel2.BringToFront()
         End If
         Timer64.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' While the start-up cover Label80 is up, it and its progress bar are kept in front of
+    ''' anything start-up brings forward; once the cover is lifted the timer stops.
+    ''' </summary>
+    Private Sub Timer44_Tick(sender As Object, e As EventArgs) Handles Timer44.Tick
+        Timer44.Enabled = Label80.Visible
+        If Label80.Visible Then
+            Label80.BringToFront()
+            ProgressBar16.BringToFront()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Started at the end of start-up: lifts the cover Label80 and its progress bar, and brings
+    ''' forward the notices that were held back while the cover was up.
+    ''' </summary>
+    Private Sub Timer64_Tick(sender As Object, e As EventArgs) Handles Timer64.Tick
+        Timer64.Enabled = False
+        Label80.Visible = False
+        ProgressBar16.Visible = False
+        If FlowLayoutPanel2.Visible Then FlowLayoutPanel2.BringToFront()
     End Sub
 #End Region
 #Region "Form1 Load"

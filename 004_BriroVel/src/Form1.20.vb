@@ -146,14 +146,14 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Label158_Paint(sender As Object, e As PaintEventArgs) Handles Label158.Paint
+    Private Sub Label158_Paint(sender As Object, e As PaintEventArgs) Handles Label158.Paint, Label268.Paint
 
         ' DisplayRectangle covers the label's whole client area, so the blue border follows any
         ' resize.
-        ControlPaint.DrawBorder(e.Graphics, Label158.DisplayRectangle, Color.Blue, ButtonBorderStyle.Solid)
+        ControlPaint.DrawBorder(e.Graphics, sender.DisplayRectangle, Color.Blue, ButtonBorderStyle.Solid)
     End Sub
 
-    Private Sub Label158_MouseDown(sender As Object, e As MouseEventArgs) Handles Label158.MouseDown
+    Private Sub Label158_MouseDown(sender As Object, e As MouseEventArgs) Handles Label158.MouseDown, Label268.MouseDown
         If e.Button = MouseButtons.Left Then
             Try
                 ' Any exception in this branch is swallowed with no message.

@@ -322,12 +322,11 @@ Partial Public Class Form1
         ' This raw value is read once and shared by every ConvertToKey branch. It is Nothing when
         ' the key or the value is absent.
         Dim MyProductKey As Object = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows NT\CurrentVersion", "DigitalProductId", Nothing)
-        ' The settings file is found under the folder held in Label3. If Label3 is empty, the path
-        ' starts with a backslash and resolves from the current drive root.
-        TextBox22.Text = ReadINI("MAIN", "WINDOWSPRODUCTKEY1", Label3.Text + "\Calsarex Computers\IXRORIO\IXRORIOConfig.ini")
-        TextBox21.Text = ReadINI("MAIN", "WINDOWSINSIDERRELEASEPREVIEWCHANNEL.TXT", Label3.Text + "\Calsarex Computers\IXRORIO\IXRORIOConfig.ini")
-        TextBox20.Text = ReadINI("MAIN", "WINDOWSINSIDERBETACHANNEL.TXT", Label3.Text + "\Calsarex Computers\IXRORIO\IXRORIOConfig.ini")
-        TextBox19.Text = ReadINI("MAIN", "WINDOWSINSIDERDEVCHANNEL.TXT", Label3.Text + "\Calsarex Computers\IXRORIO\IXRORIOConfig.ini")
+        ' These keys are read from the settings file named in TextBox2.
+        TextBox22.Text = ReadINI("MAIN", "WINDOWSPRODUCTKEY1", TextBox2.Text)
+        TextBox21.Text = ReadINI("MAIN", "WINDOWSINSIDERRELEASEPREVIEWCHANNEL.TXT", TextBox2.Text)
+        TextBox20.Text = ReadINI("MAIN", "WINDOWSINSIDERBETACHANNEL.TXT", TextBox2.Text)
+        TextBox19.Text = ReadINI("MAIN", "WINDOWSINSIDERDEVCHANNEL.TXT", TextBox2.Text)
 
 
         ' Builds 2600, 6000 to 6002, 7600 and 7601 read the key through ProductKey with the

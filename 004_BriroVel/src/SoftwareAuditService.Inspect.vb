@@ -3,31 +3,33 @@ Imports System.IO
 Partial Friend Module SoftwareAuditService
 
     ' ── Java and the Visual C++ runtime ────────────────────────────────────
+    ' Found the way Software Upgrades finds them (InstalledSoftware's probes), and published under
+    ' the same database keys.
 
-    ''' <summary>
-    ''' Java installs each version in its own folder under Program Files\Java (or Program Files
-    ''' (x86)\Java for 32-bit), so every folder's bin\java.exe is looked at and the newest counts.
-    ''' Published as JAVAX64A-D.TXT / JAVAX86A-D.TXT.
-    ''' </summary>
+    ''' <summary>The newest java.exe under Program Files\Java (Program Files (x86)\Java for x86).</summary>
     Private Function InspectJava(serverData As IniFile, x64 As Boolean) As SoftwareStatus
-        Dim root = Path.Combine(If(x64, ProgramFiles, ProgramFilesX86), "Java")
-        Dim exes = If(Directory.Exists(root), Directory.GetDirectories(root).Select(Function(folder) Path.Combine(folder, "bin\java.exe")).ToArray(), Array.Empty(Of String)())
-        Return Inspect(New AppDescriptor With {
-            .Name = "Oracle Java " & If(x64, "x64", "x86"),
-            .IniKeyPrefix = If(x64, "JAVAX64", "JAVAX86"),
-            .ExePaths = exes}, serverData)
+        Return Rate("Oracle Java " & If(x64, "x64", "x86"), If(x64, "JAVAX64", "JAVAX86"),
+                    InstalledSoftware.ScanForVersion({Path.Combine(If(x64, ProgramFiles, ProgramFilesX86), "Java")}, {"bin\java.exe", "java.exe", "jre\bin\java.exe"}), serverData)
     End Function
 
-    ''' <summary>
-    ''' The Visual C++ 2015 and later runtime is one DLL in the system folder of its bitness
-    ''' (System32 for x64, SysWOW64 for x86). Published as MSRUNX64A-D.TXT / MSRUNX86A-D.TXT.
-    ''' </summary>
+    ''' <summary>The Visual C++ 2015 and later runtime, as its installer records it under VC\Runtimes.</summary>
     Private Function InspectVcRuntime(serverData As IniFile, x64 As Boolean) As SoftwareStatus
-        Dim folder = Environment.GetFolderPath(If(x64, Environment.SpecialFolder.System, Environment.SpecialFolder.SystemX86))
-        Return Inspect(New AppDescriptor With {
-            .Name = "Microsoft Visual C++ Redistributable " & If(x64, "x64", "x86"),
-            .IniKeyPrefix = If(x64, "MSRUNX64", "MSRUNX86"),
-            .ExePaths = {Path.Combine(folder, "vcruntime140.dll")}}, serverData)
+        Dim keys = If(x64, {"SOFTWARE\Microsoft\VisualStudio\14.0\VC\Runtimes\X64"},
+                           {"SOFTWARE\WOW6432Node\Microsoft\VisualStudio\14.0\VC\Runtimes\X86", "SOFTWARE\Microsoft\VisualStudio\14.0\VC\Runtimes\X86"})
+        Return Rate("Microsoft Visual C++ Redistributable " & If(x64, "x64", "x86"), If(x64, "MSRUNX64C", "MSRUNX86C"),
+                    InstalledSoftware.RuntimeRegistryVersion(keys), serverData)
+    End Function
+
+    ''' <summary>As Inspect does for a catalog entry, from a version already found ("" = not installed).</summary>
+    Private Function Rate(name As String, keyPrefix As String, installedText As String, serverData As IniFile) As SoftwareStatus
+        Dim status As New SoftwareStatus With {.Name = name, .State = SoftwareState.NotInstalled}
+        Dim installed = ParseVersion(installedText)
+        If installed Is Nothing Then Return status
+        status.InstalledVersion = installed.ToString()
+        Dim available = ReadPublishedVersion(serverData, keyPrefix)
+        status.AvailableVersion = If(available?.ToString(), "")
+        status.State = If(available Is Nothing, SoftwareState.UpToDate, Compare(installed, available))
+        Return status
     End Function
 
     ''' <summary>The newest file version among the listed files that exist; Nothing when none does.</summary>

@@ -4,10 +4,11 @@
 '   <data folder>/www/host/path      (a test's own answer for this one address)
 '   <data folder>/www/<file name>    (a test's own answer for every address ending in that name)
 '   www/host/path                    (the stand-in's own answer)
-' where an empty path or one ending in "/" means index.html. Two marks inside a file are filled
+' where an empty path or one ending in "/" means index.html. Two marks in a small file are filled
 ' in at each request: a file holding only "{program}" is answered with the tools stand-in program
-' (Tools.exe, which records its run under the name it was saved as), and in a .ini or .txt file
-' "{size:host/path}" becomes the byte count of what this server answers for that address.
+' (Tools.exe, copied beside Server.exe; it records its run under the name it was saved as), and
+' "{size:host/path}" becomes the byte count of what this server answers for that address, so the
+' software database and the published installer sizes always match the installers served.
 Imports System.IO
 Imports System.Text
 

@@ -68,12 +68,15 @@ Module Ndt7
                 stream.ReadTimeout = 15000
                 Dim head = ReadHead(stream)
                 Dim target = head(0).Split(" "c)(1)
-                SyncLock GetType(Program)
-                    File.AppendAllText(IO.Path.Combine(Program.DataFolder, "requests.log"), "GET " & target & Environment.NewLine)
-                End SyncLock
+                Try
+                    SyncLock Issued
+                        File.AppendAllText(IO.Path.Combine(Program.DataFolder, "requests.log"), "GET " & target & Environment.NewLine)
+                    End SyncLock
+                Catch ex As IOException
+                End Try
                 Dim address As New Uri("http://stand-in" & target)
                 Dim parts = address.AbsolutePath.TrimStart("/"c).Split(New Char() {"/"c}, 2)
-                Dim token = Web(address.Query, "access_token")
+                Dim token = QueryValue(address.Query, "access_token")
                 Dim key = Header(head, "Sec-WebSocket-Key")
                 If Not Machines.Any(Function(m) m(0) = parts(0)) OrElse parts.Length < 2 OrElse
                    (parts(1) <> "ndt/v7/download" AndAlso parts(1) <> "ndt/v7/upload") OrElse
@@ -214,7 +217,7 @@ Module Ndt7
         Return ""
     End Function
 
-    Private Function Web(query As String, name As String) As String
+    Private Function QueryValue(query As String, name As String) As String
         For Each pair In query.TrimStart("?"c).Split("&"c)
             Dim parts = pair.Split(New Char() {"="c}, 2)
             If parts.Length = 2 AndAlso parts(0) = name Then Return WebUtility.UrlDecode(parts(1))

@@ -22,7 +22,7 @@ Module Program
                            name & " " & String.Join(" ", args) & Environment.NewLine)
         Dim tool = Type.GetType("Tools." & name.Replace("-", "_"), False, True)
         If tool Is Nothing Then Return 0
-        Return CInt(tool.GetMethod("Run").Invoke(Nothing, New Object() {args}))
+        Return CInt(tool.GetMethod("Run", Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {args}))
     End Function
 
 End Module

@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 
 Module vc_redist_x64
 
-    Friend Function Run(args As String()) As Integer
+    Public Function Run(args As String()) As Integer
         Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\VisualStudio\14.0\VC\Runtimes\X64")
             key.SetValue("Installed", 1)
             key.SetValue("Major", 14)
