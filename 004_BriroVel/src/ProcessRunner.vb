@@ -28,7 +28,8 @@ Friend Module ProcessRunner
     ''' <summary>Windows PowerShell 5.1 (powershell.exe).</summary>
     Friend ReadOnly Property PowerShellPath As String
         Get
-            Return IO.Path.Combine(System32, "WindowsPowerShell", "v1.0", "powershell.exe")
+            ' Without a System folder (Mono) the bare name is found on the PATH, as the other tools are.
+            Return If(System32.Length = 0, "powershell.exe", IO.Path.Combine(System32, "WindowsPowerShell", "v1.0", "powershell.exe"))
         End Get
     End Property
 

@@ -42,7 +42,7 @@ Friend NotInheritable Class UpdateService
            parsed.Scheme <> Uri.UriSchemeHttps Then
             Throw New InvalidOperationException($"Refusing non-HTTPS update endpoint: {url}")
         End If
-        Return parsed
+        Return New Uri(JalraRen.AppPaths.ServerUrl(parsed.AbsoluteUri))
     End Function
 
     ''' <summary>

@@ -89,7 +89,7 @@ Friend Module UsageService
             Using content As New FormUrlEncodedContent(form)
                 ' The response status is not checked, and any failure, including a timeout, is
                 ' swallowed by the empty catch.
-                Using response As HttpResponseMessage = Await Http.PostAsync(PingUrl, content).ConfigureAwait(False)
+                Using response As HttpResponseMessage = Await Http.PostAsync(JalraRen.AppPaths.ServerUrl(PingUrl), content).ConfigureAwait(False)
                 End Using
             End Using
         Catch

@@ -1,5 +1,5 @@
-' Stand-in for the Windows tools and the shell: this one console program is copied onto PATH
-' under each tool's name (cmd.exe, powershell.exe, netsh.exe, xdg-open, ...). Every start is
+' Stand-in for the Windows tools and the shell: this one console program is started from PATH
+' under each tool's name (cmd.exe, netsh.exe, ...; CALSAREX_TOOL names it). Every start is
 ' recorded in calls.log in the data folder; a tool with a module of its own name here (Netsh,
 ' Powershell, ...) then answers as that tool does, from and into the data folder.
 Imports System.IO
@@ -17,7 +17,7 @@ Module Program
     End Property
 
     Function Main(args As String()) As Integer
-        Dim name = Path.GetFileNameWithoutExtension(Environment.GetCommandLineArgs()(0))
+        Dim name = Path.GetFileNameWithoutExtension(If(Environment.GetEnvironmentVariable("CALSAREX_TOOL"), Environment.GetCommandLineArgs()(0)))
         File.AppendAllText(Path.Combine(DataFolder, "calls.log"),
                            name & " " & String.Join(" ", args) & Environment.NewLine)
         Dim tool = Type.GetType("Tools." & name.Replace("-", "_"), False, True)

@@ -15,7 +15,7 @@ Public NotInheritable Class StandInPc
 
     Private Shared _data As Dictionary(Of String, Object)
     Private Shared _stamp As Date
-    Private Const Nocase = StringComparison.OrdinalIgnoreCase
+    Private Const Nocase As StringComparison = StringComparison.OrdinalIgnoreCase
 
     ''' <summary>The live data file: pc.json in the data folder, copied there on first use.</summary>
     Public ReadOnly Property DataFile As String
@@ -45,11 +45,11 @@ Public NotInheritable Class StandInPc
         If _data Is Nothing OrElse stamp <> _stamp Then
             _data = DirectCast(ParseJson(IO.File.ReadAllText(file)), Dictionary(Of String, Object))
             _stamp = stamp
-            For Each space In _data.Where(Function(s) TypeOf s.Value Is Dictionary(Of String, Object))
-                For Each cls In DirectCast(space.Value, Dictionary(Of String, Object))
+            For Each spaceEntry In _data.Where(Function(s) TypeOf s.Value Is Dictionary(Of String, Object))
+                For Each cls In DirectCast(spaceEntry.Value, Dictionary(Of String, Object))
                     For Each instance As Dictionary(Of String, Object) In DirectCast(cls.Value, List(Of Object))
                         instance("__CLASS") = cls.Key
-                        instance("__NAMESPACE") = space.Key
+                        instance("__NAMESPACE") = spaceEntry.Key
                     Next
                 Next
             Next
@@ -62,8 +62,7 @@ Public NotInheritable Class StandInPc
         SyncLock GetType(StandInPc)
             Dim temp = DataFile & "." & Process.GetCurrentProcess().Id & ".tmp"
             File.WriteAllText(temp, ToJson(_data, True))
-            File.Copy(temp, DataFile, True)
-            File.Delete(temp)
+            File.Replace(temp, DataFile, Nothing) ' a rename: readers see the old file or the new one
             _stamp = File.GetLastWriteTimeUtc(DataFile)
         End SyncLock
     End Sub
@@ -72,7 +71,7 @@ Public NotInheritable Class StandInPc
     Private Shared Function NamespaceName(scope As String) As String
         Dim name = If(scope, "").Replace("\", "/").Trim("/"c)
         Dim root = name.IndexOf("root", Nocase)
-        Return If(root < 0, "root/cimv2", name.Substring(root))
+        Return If(root >= 0, name.Substring(root), If(name = "", "root/cimv2", name))
     End Function
 
     Private Function Classes(scope As String) As Dictionary(Of String, Object)
@@ -172,9 +171,9 @@ Public NotInheritable Class StandInPc
             Dim want = key.Groups(2).Value & key.Groups(3).Value & key.Groups(4).Value
             Dim have As Object = Nothing
             If Not instance.TryGetValue(key.Groups(1).Value, have) Then Return False
-            Dim text = Text(have)
+            Dim haveText = Text(have)
             ' A path value may come with its backslashes doubled (as WMI writes paths) or not.
-            If Not (text.Equals(want, Nocase) OrElse text.Equals(want.Replace("\\", "\"), Nocase)) Then Return False
+            If Not (haveText.Equals(want, Nocase) OrElse haveText.Equals(want.Replace("\\", "\"), Nocase)) Then Return False
         Next
         Return True
     End Function
@@ -271,6 +270,8 @@ Public NotInheritable Class StandInPc
             sb.Append("null")
         ElseIf TypeOf value Is String OrElse TypeOf value Is Char Then
             sb.Append(Quote(value.ToString()))
+        ElseIf TypeOf value Is Date Then
+            sb.Append(Quote(CDate(value).ToString("o", CultureInfo.InvariantCulture)))
         ElseIf TypeOf value Is Boolean Then
             sb.Append(If(CBool(value), "true", "false"))
         ElseIf TypeOf value Is IDictionary(Of String, Object) Then

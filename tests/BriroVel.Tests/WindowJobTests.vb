@@ -1,0 +1,338 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports Xunit
+
+''' <summary>The main window's jobs (J01–J17), each from the program's start as the user runs it.</summary>
+Public Class WindowJobTests
+    Implements IDisposable
+
+    Private Shared ReadOnly Config As New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile)
+    Private ReadOnly _served As New List(Of String)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each file In _served
+            IO.File.Delete(file)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub TheTrayStartPageOpensThatSectionOnce()
+        ' The tray (003) writes the page into the shared config before it starts the app.
+        Config.WriteValue("MAIN", "STARTPAGE", "Alerts")
+        WhileMainOpen(Sub(window) Assert.True(View(Of BriroVel.AlertsView)(window).Visible))
+        Assert.Equal("", Config.ReadValue("MAIN", "STARTPAGE"))
+    End Sub
+
+    <Fact>
+    Public Sub NavLabelsTellTheDaysLeftInTheirStatusColours()
+        Config.WriteValue("MAIN", "WDATE", Date.Today.AddDays(10).ToShortDateString())
+        Config.WriteValue("MAIN", "SUBDATE", Date.Today.AddMonths(-13).ToShortDateString())
+        Config.WriteValue("MAIN", "SUBMONTHS", "12")
+        Try
+            WhileMainOpen(
+                Sub(window)
+                    ClickLabel(window.NavWarranty)
+                    Assert.True(View(Of BriroVel.WarrantyView)(window).Visible)
+                    Assert.Equal("Warranty (10 days left)", window.NavWarranty.Text)
+                    Assert.Equal(ThemeValue("WarningText"), window.NavWarranty.ForeColor)
+                    Assert.Equal("Subscription (expired)", window.NavSubscription.Text)
+                    Assert.Equal(ThemeValue("DangerText"), window.NavSubscription.ForeColor)
+                    ClickLabel(window.NavContactUs)
+                    Assert.False(View(Of BriroVel.WarrantyView)(window).Visible)
+                    Assert.True(View(Of BriroVel.ContactUsView)(window).Visible)
+                End Sub)
+        Finally
+            Config.DeleteKey("MAIN", "WDATE")
+            Config.DeleteKey("MAIN", "SUBDATE")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DarkModeRestylesTheWindowAndIsSaved()
+        Config.WriteValue("MAIN", "DARKMODE", "OFF")
+        WhileMainOpen(
+            Sub(window)
+                window.MenuOptionsDarkMode.PerformClick()
+                Assert.Equal("ON", Config.ReadValue("MAIN", "DARKMODE"))
+                Assert.Equal(ThemeValue("WindowBack"), View(Of BriroVel.HomeView)(window).BackColor)
+                Assert.True(CBool(ThemeValue("IsDark")))
+                window.MenuOptionsDarkMode.PerformClick()
+                Assert.Equal("OFF", Config.ReadValue("MAIN", "DARKMODE"))
+                Assert.False(CBool(ThemeValue("IsDark")))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub StartWithWindowsTogglesTheRunValueAndItsCheck()
+        WhileMainOpen(
+            Sub(window)
+                Dim before = BriroVel.SystemToolsService.IsAutorunEnabled()
+                window.MenuOptionsAutorun.PerformClick()
+                Assert.NotEqual(before, RunValue() IsNot Nothing)
+                Assert.Equal(Not before, window.MenuOptionsAutorun.Checked)
+                window.MenuOptionsAutorun.PerformClick()
+                Assert.Equal(before, RunValue() IsNot Nothing)
+                Assert.Equal(before, window.MenuOptionsAutorun.Checked)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OpenErrorLogShowsTheLogInNotepadOrSaysThereIsNone()
+        Dim log = BriroVel.CrashLog.CrashLogPath
+        File.Delete(log)
+        WhileMainOpen(
+            Sub(window)
+                Dim seen = Stand.Answering(Sub() window.MenuHelpCrashLog.PerformClick(), Function(text) "OK")
+                Assert.Contains("No errors have been recorded", seen.Single())
+                File.WriteAllText(log, "an error")
+                Stand.ClearCalls()
+                window.MenuHelpCrashLog.PerformClick()
+                Assert.NotNull(Stand.WaitForCall("notepad " & log))
+            End Sub)
+        File.Delete(log)
+    End Sub
+
+    <Fact>
+    Public Sub TheHeaderLinkOpensTheShopSite()
+        WhileMainOpen(
+            Sub(window)
+                Stand.ClearCalls()
+                window.LinkWebsite.GetType().GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                    Invoke(window.LinkWebsite, {New LinkLabelLinkClickedEventArgs(window.LinkWebsite.Links(0))})
+                Assert.NotNull(Stand.WaitForCall("explorer https://www.valdetia.example/"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExitSavesTheSizeAndRemovesTheDownloadFolder()
+        Dim downloads = BriroVel.SoftwareUpdaterService.DownloadFolder
+        WhileMainOpen(
+            Sub(window)
+                Directory.CreateDirectory(downloads)
+                window.WindowState = FormWindowState.Normal
+                window.Size = New Size(900, 640)
+                window.MenuFileExit.PerformClick()
+                Assert.True(window.IsDisposed OrElse Not window.Visible)
+            End Sub)
+        Assert.Equal("900", Config.ReadValue("MAIN", "WINDOWWIDTH"))
+        Assert.Equal("640", Config.ReadValue("MAIN", "WINDOWHEIGHT"))
+        Assert.False(Directory.Exists(downloads))
+    End Sub
+
+    <Fact>
+    Public Sub AltPMarksEveryUpkeepTaskDoneToday()
+        For Each key In {"MSUD", "SOFTWAREUPGRADE", "CLEANER", "MSSTORE", "DEFRAG", "SECURITY"}
+            Config.DeleteKey("MAIN", key)
+        Next
+        WhileMainOpen(
+            Sub(window)
+                PressKey(window, Keys.Alt Or Keys.P)
+                Dim upkeep = View(Of BriroVel.SystemUpkeepView)(window)
+                Assert.True(upkeep.Visible)
+                For Each key In {"MSUD", "SOFTWAREUPGRADE", "CLEANER", "MSSTORE", "DEFRAG", "SECURITY"}
+                    Assert.Equal(Date.Today, BriroVel.AppSettings.GetUpkeepLastRun(key).Value)
+                Next
+                Assert.Contains("Last Run: Today", Stand.AllText(upkeep))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ANewerReleaseIsDownloadedAndUpdateNowRunsIt()
+        ServeNewerRelease()
+        Stand.ClearCalls()
+        Dim seen = Stand.Answering(
+            Sub() WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() window.IsDisposed, 20))),
+            Function(text) ChooseCard("Update Now"))
+        Assert.Contains("Calsarex Computers has released a new version", seen.Single())
+        Assert.NotNull(Stand.WaitForCall("SetupIXRORIO /silent /LAUNCH=1"))
+    End Sub
+
+    <Fact>
+    Public Sub AnUpdateLeftForLaterRunsAtTheNextStart()
+        ServeNewerRelease()
+        Stand.ClearCalls()
+        Dim seen = Stand.Answering(
+            Sub() WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() Config.ReadValue("MAIN", "PENDINGUPDATE") <> "", 20))),
+            Function(text) If(text.Contains("Install When IXRORIO Next Opens"), ChooseCard("Install When IXRORIO Next Opens"), "OK"))
+        Assert.Contains("The update will install the next time", seen.Last())
+        Assert.Null(Stand.WaitForCall("SetupIXRORIO"))
+        ' The next start runs the parked installer and closes.
+        BriroVel.Program.Main({})
+        Assert.NotNull(Stand.WaitForCall("SetupIXRORIO /silent /LAUNCH=1"))
+        Assert.Equal("", Config.ReadValue("MAIN", "PENDINGUPDATE"))
+    End Sub
+
+    <Fact>
+    Public Sub ACancelledUpdateRemovesItsDownload()
+        ServeNewerRelease()
+        Dim seen = Stand.Answering(
+            Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 3)),
+            Function(text) "Cancel")
+        Assert.Contains("Calsarex Computers has released a new version", seen.Single())
+        Assert.False(Directory.Exists(BriroVel.SystemToolsService.ReleaseDownloadFolder))
+        Assert.Equal("", Config.ReadValue("MAIN", "PENDINGUPDATE"))
+    End Sub
+
+    <Fact>
+    Public Sub ANewAlertTurnsAlertsRedUntilRightClicked()
+        Config.WriteValue("MAIN", "MESSAGERELEASE", "Alert seen")
+        Serve("downloads.example/download/ixrorio/ixrorio13/messagerelease.txt", "Alert posted")
+        WhileMainOpen(
+            Sub(window)
+                Assert.True(WaitFor(Function() window.NavAlerts.ForeColor = CType(ThemeValue("DangerText"), Color)))
+                Dim rightClick As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
+                GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window.NavAlerts, {rightClick})
+                ClickLabel(window.NavAlerts)
+                Assert.NotEqual(ThemeValue("DangerText"), window.NavAlerts.ForeColor)
+                Assert.Equal("Alert posted", Config.ReadValue("MAIN", "MESSAGERELEASE"))
+                Assert.Empty(Stand.AllControls(window).OfType(Of BriroVel.AlertsView)())
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub TheSoftwareDatabaseFollowsTheServerAndRefusesAFileWithoutItsVersion()
+        File.WriteAllText(BriroVel.AppPaths.ServerDataFile, "[MAIN]" & vbCrLf & "VERSION23=23.01.01" & vbCrLf)
+        Serve("downloads.example/download/ixrorio/ixrorio23/IXRORIOData.ini", "[MAIN]" & vbCrLf & "VERSION23=23.12.24" & vbCrLf & "SERVERUPDATE.TXT=12/24/2026" & vbCrLf)
+        WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() File.ReadAllText(BriroVel.AppPaths.ServerDataFile).Contains("VERSION23=23.12.24"))))
+        Serve("downloads.example/download/ixrorio/ixrorio23/IXRORIOData.ini", "[MAIN]" & vbCrLf & "TECH2=Nobody" & vbCrLf)
+        WhileMainOpen(Sub(window) WaitFor(Function() False, 3))
+        Assert.Contains("VERSION23=23.12.24", File.ReadAllText(BriroVel.AppPaths.ServerDataFile))
+    End Sub
+
+    <Fact>
+    Public Sub TheHeartbeatPostsASignedOpenAndCloseUnlessTurnedOff()
+        Dim pings = Path.Combine(Stand.DataFolder, "pings.log")
+        File.Delete(pings)
+        Dim id = BriroVel.AppSettings.InstallId
+        WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() File.Exists(pings))))
+        Assert.True(WaitFor(Function() File.ReadAllLines(pings).Length = 2))
+        Assert.StartsWith("open id=" & id & " version=23.00.0826 build=32 ", File.ReadAllLines(pings)(0))
+        Assert.StartsWith("closed id=" & id, File.ReadAllLines(pings)(1))
+        Assert.All(File.ReadAllLines(pings), Sub(line) Assert.EndsWith(" signed", line))
+
+        Config.WriteValue("MAIN", "USAGEHEARTBEAT", "0")
+        File.Delete(pings)
+        Try
+            WhileMainOpen(Sub(window) WaitFor(Function() False, 2))
+            WaitFor(Function() False, 1)
+            Assert.False(File.Exists(pings))
+        Finally
+            Config.DeleteKey("MAIN", "USAGEHEARTBEAT")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheAnniversaryBadgeShowsInTheFoundingMonthOncePerYear()
+        Config.DeleteKey("MAIN", "ANNIVERSARYSEEN")
+        WhileMainOpen(Sub(window) Assert.Equal(Date.Today.Month = 8, Stand.AllControls(window).OfType(Of BriroVel.AnniversaryBadge)().Any()))
+        Config.WriteValue("MAIN", "ANNIVERSARYSEEN", Date.Today.Year.ToString())
+        WhileMainOpen(Sub(window) Assert.Empty(Stand.AllControls(window).OfType(Of BriroVel.AnniversaryBadge)()))
+    End Sub
+
+    <Fact>
+    Public Sub AMissingDesktopIsReportedAndItsFixTried()
+        Dim missing = Path.Combine(Path.GetTempPath(), "no-desktop-" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", missing)
+        Try
+            Dim seen = Stand.Answering(
+                Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 3)),
+                Function(text) If(text.Contains("Would you like this fixed now?"), "Yes", "OK"))
+            Assert.Contains("This PC cannot save to the desktop.", seen(0))
+            Assert.Contains(missing & vbCrLf & vbCrLf & "and that folder does not exist", seen(0))
+            ' Re-pointing the desktop is shell32's work, which this system lacks.
+            Assert.Contains("The desktop location could not be changed.", seen(1))
+        Finally
+            Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ARepairCutShortByARestartReopensOnce()
+        Config.WriteValue("MAIN", "DISMREBOOT", "1")
+        Config.WriteValue("MAIN", "WINGETREBOOT", "1")
+        Dim seen = Stand.Answering(Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 1)),
+                                   Function(text) If(text.Contains("DISM"), "Close", "No"))
+        Assert.Equal(2, seen.Count)
+        Assert.StartsWith("IXRORIO | DISM", seen(0))
+        Assert.Contains("Continue updating apps with WinGet?", seen(1))
+        Assert.Empty(Stand.Answering(Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 1))))
+    End Sub
+
+    ' ----- helpers -----
+
+    ''' <summary>Program.Main as the user starts it; the check gets the main window while it is open.</summary>
+    Private Shared Sub WhileMainOpen(check As Action(Of BriroVel.MainForm), Optional args As String() = Nothing)
+        Dim opened = False
+        ' Each start is a new run of the program: what it does once per run is due again.
+        For Each once In {"ReleaseUpdateFlow._autoRunDone", "DesktopWatch._told"}
+            Dim parts = once.Split("."c)
+            GetType(BriroVel.MainForm).Assembly.GetType("BriroVel." & parts(0)).GetField(parts(1), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
+        Next
+        Stand.WhileOpen(Sub() BriroVel.Program.Main(If(args, New String() {})),
+                        Sub(window)
+                            opened = True
+                            check(DirectCast(window, BriroVel.MainForm))
+                        End Sub)
+        Assert.True(opened)
+    End Sub
+
+    Private Shared Function View(Of T As Control)(window As Form) As T
+        Return Stand.AllControls(window).OfType(Of T)().Single()
+    End Function
+
+    ''' <summary>A mouse click on a label (labels have no PerformClick).</summary>
+    Private Shared Sub ClickLabel(label As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(label, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>A key pressed in the window, as WinForms hands it to the window's command keys.</summary>
+    Private Shared Sub PressKey(window As Form, keyData As Keys)
+        Dim msg = Message.Create(window.Handle, &H104, New IntPtr(keyData And Keys.KeyCode), IntPtr.Zero)
+        GetType(Form).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window, {msg, keyData})
+    End Sub
+
+    ''' <summary>Pumps the window's messages until the condition holds or the seconds pass.</summary>
+    Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 10) As Boolean
+        Dim until = DateTime.UtcNow.AddSeconds(seconds)
+        Do
+            If condition() Then Return True
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop While DateTime.UtcNow < until
+        Return condition()
+    End Function
+
+    ''' <summary>The server stand-in's answer for one address (https://host/path), until the test ends.</summary>
+    Private Sub Serve(address As String, text As String)
+        Dim file = Path.Combine(Stand.DataFolder, "www", address)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        IO.File.WriteAllText(file, text)
+        _served.Add(file)
+    End Sub
+
+    ''' <summary>A release build above this one on the update server, and none parked yet.</summary>
+    Private Sub ServeNewerRelease()
+        Serve("www.ixrorio-updates.example/download/ixrorio/ixrorio23/version23.txt", (BriroVel.AppInfo.BuildNumber + 1).ToString())
+        Config.WriteValue("MAIN", "PENDINGUPDATE", "")
+    End Sub
+
+    ''' <summary>Clicks a choice card of the open update dialog; Nothing leaves the rest to the caller.</summary>
+    Private Shared Function ChooseCard(title As String) As String
+        Dim dialog = Application.OpenForms.OfType(Of BriroVel.UpdateWhenForm)().Single()
+        ClickLabel(Stand.Find(Of Label)(dialog, title))
+        Return Nothing
+    End Function
+
+    ''' <summary>A value of the theme in force (the suite's ThemeManager is the setup wizard's, not visible here).</summary>
+    Private Shared Function ThemeValue(name As String) As Object
+        Dim current = Type.GetType("IxmeRio.ThemeManager, IxmeRio").GetProperty("Current", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing)
+        Return current.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(current)
+    End Function
+
+    Private Shared Function RunValue() As Object
+        Using key = Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run")
+            Return key?.GetValue("Calsarex Computers Support")
+        End Using
+    End Function
+
+End Class
