@@ -238,9 +238,9 @@ Friend NotInheritable Class ContentScan
     End Sub
 
     Private Shared Function Breaks(markup As String, first As Integer, closing As Integer) As Boolean
-        Dim name As Integer = first
-        ' The name runs from just after '<' to the first whitespace or '/', so "<w:br/>" yields
-        ' "w:br".
+        Dim name As Integer = If(markup(first) = "/"c, first + 1, first)
+        ' The name runs from just after '<' (keeping a closing tag's own '/') to the next whitespace
+        ' or '/', so "<w:br/>" yields "w:br" and "</w:p>" yields "/w:p".
         While name < closing AndAlso Not Char.IsWhiteSpace(markup(name)) AndAlso markup(name) <> "/"c
             name += 1
         End While

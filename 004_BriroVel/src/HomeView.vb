@@ -1056,7 +1056,7 @@ Partial Friend Class HomeView
         Try
             Dim online As Boolean
             Try
-                Using response = Await InternetProbe.GetAsync("https://www.contosotech.example", System.Net.Http.HttpCompletionOption.ResponseHeadersRead)
+                Using response = Await InternetProbe.GetAsync(JalraRen.AppPaths.ServerUrl("https://www.contosotech.example"), System.Net.Http.HttpCompletionOption.ResponseHeadersRead)
                     online = True
                 End Using
             Catch ex As Exception

@@ -188,17 +188,16 @@ Module Ndt7Service
     End Function
 
     Private Async Function HandshakeMsAsync(target As Ndt7Target, token As Threading.CancellationToken) As Task(Of Double)
-        Dim host As String = Nothing
         Try
-            host = New Uri(target.DownloadUrl).Host
+            Dim address As New Uri(target.DownloadUrl)
             Using tcp As New TcpClient()
                 Dim sw = Stopwatch.StartNew()
                 ' Each probe is capped at 2 s, so a dead host costs at most 2 s.
                 Using timeout As New CancellationTokenSource(TimeSpan.FromSeconds(2))
                     Using cts = CancellationTokenSource.CreateLinkedTokenSource(token, timeout.Token)
-                        ' Only the TCP connect to port 443 is timed. No TLS or WebSocket handshake
-                        ' takes place.
-                        Await Await Task.WhenAny(tcp.ConnectAsync(host, 443), Task.Delay(Threading.Timeout.Infinite, cts.Token))
+                        ' Only the TCP connect to the server's port (443 for wss) is timed. No TLS
+                        ' or WebSocket handshake takes place.
+                        Await Await Task.WhenAny(tcp.ConnectAsync(address.Host, address.Port), Task.Delay(Threading.Timeout.Infinite, cts.Token))
                     End Using
                 End Using
                 sw.Stop()
@@ -214,7 +213,7 @@ Module Ndt7Service
         Using http As New HttpClient()
             http.Timeout = TimeSpan.FromSeconds(15)
             http.DefaultRequestHeaders.UserAgent.ParseAdd("BriroVel/" & AppInfo.VersionNumber & " (Windows)")
-            Dim json = Await (Await http.GetAsync(LocateUrl, token).ConfigureAwait(False)).EnsureSuccessStatusCode().Content.ReadAsStringAsync().ConfigureAwait(False)
+            Dim json = Await (Await http.GetAsync(JalraRen.AppPaths.ServerUrl(LocateUrl), token).ConfigureAwait(False)).EnsureSuccessStatusCode().Content.ReadAsStringAsync().ConfigureAwait(False)
             Using doc = JsonDocument.Parse(json)
                 Dim results As JsonElement = Nothing
                 If Not doc.RootElement.TryGetProperty("results", results) Then Return candidates

@@ -71,7 +71,9 @@ Partial Class NetworkInfoForm
         Dim result As SpeedTestService.SpeedResult = Nothing
         Try
             ' The Progress callback posts back to the thread that created it, here the UI thread,
-            ' so it may update controls directly.
+            ' so it may update controls directly. A leg reports its running rate in bytes per
+            ' second: it feeds that leg's meter and reading, and its ten seconds fill half the bar.
+            Dim legStarted As DateTime
             Dim progress = New Progress(Of (stage As String, value As Double))(
                 Sub(report)
                     If report.stage = "Complete" Then
@@ -84,7 +86,17 @@ Partial Class NetworkInfoForm
                         Me.ButtonSpeedTest.Invalidate()
                     End If
                     Me.LabelSpeedStage.Text = report.stage
-                    Me.ButtonSpeedTest.ReportProgress(CInt(report.value * 100))
+                    Dim upload = report.stage = "Testing upload…"
+                    If Not upload AndAlso report.stage <> "Testing download…" Then Return
+                    Dim meter = If(upload, Me.MeterSpeedUp, Me.MeterSpeed)
+                    Dim reading = If(upload, Me.LabelSpeedUp, Me.LabelSpeedDown)
+                    If meter.Caption.Length = 0 Then
+                        meter.StartLeg(reading.ForeColor, If(upload, "Upload", "Download"))
+                        legStarted = DateTime.Now
+                    End If
+                    meter.AddSample(report.value)
+                    If report.value > 0 Then reading.Text = SpeedTestService.MbpsText(report.value) : Me.ReflowSpeedReadings()
+                    Me.ButtonSpeedTest.ReportProgress(If(upload, 50, 0) + CInt(Math.Min(50, (DateTime.Now - legStarted).TotalSeconds * 5)))
                 End Sub)
             result = Await SpeedTestService.RunAsync(TryCast(Me.ComboSpeedServer.SelectedItem, SpeedTestService.SpeedServer), progress, Me._speedCts.Token)
         Catch ex As Exception
@@ -210,7 +222,7 @@ Partial Class NetworkInfoForm
             Try
                 ' ResponseHeadersRead completes once the headers arrive, so no body is downloaded,
                 ' and the Using block releases the response.
-                Using response As Net.Http.HttpResponseMessage = Await HomeView.InternetProbe.GetAsync("https://www.helpdesk-site.example", Net.Http.HttpCompletionOption.ResponseHeadersRead)
+                Using response As Net.Http.HttpResponseMessage = Await HomeView.InternetProbe.GetAsync(JalraRen.AppPaths.ServerUrl("https://www.helpdesk-site.example"), Net.Http.HttpCompletionOption.ResponseHeadersRead)
                     online = True
                 End Using
             Catch ex As Exception

@@ -587,7 +587,7 @@ Friend Module SoftwareUpdaterService
         If Not IsInsideFolder(target, DownloadFolder) Then Throw New InvalidOperationException("download file name points outside the download folder")
         Dim expectedLength As Long = -1
         Try
-            Using response = Await Http.GetAsync(ForceDirectDownload(item.EffectiveUrl), HttpCompletionOption.ResponseHeadersRead, token)
+            Using response = Await Http.GetAsync(JalraRen.AppPaths.ServerUrl(ForceDirectDownload(item.EffectiveUrl)), HttpCompletionOption.ResponseHeadersRead, token)
                 If Not response.IsSuccessStatusCode Then Throw New InvalidOperationException(String.Format("server returned {0} ({1})", CInt(response.StatusCode), response.StatusCode))
                 Dim total = response.Content.Headers.ContentLength.GetValueOrDefault(-1)
                 expectedLength = total

@@ -146,7 +146,7 @@ Module SpeedTestService
         If server Is Nothing OrElse server.DownUrl.Length = 0 Then Return False
         Try
             ' A malformed URL makes Uri throw, which the catch turns into False.
-            Dim host As String = New Uri(server.DownUrl).Host
+            Dim host As String = New Uri(JalraRen.AppPaths.ServerUrl(server.DownUrl)).Host
             Dim addresses As IPAddress() = Await Dns.GetHostAddressesAsync(host).ConfigureAwait(False)
             Return addresses IsNot Nothing AndAlso addresses.Length > 0
         Catch ex As Exception
@@ -289,7 +289,7 @@ Module SpeedTestService
         ' A URL that already has a query gets "&", so DefaultDownUrl becomes
         ' "...bytes=104857600&ixrorio=<ticks>".
         Dim separator As String = If(url.Contains("?"), "&", "?")
-        Return url & separator & "ixrorio=" & DateTime.UtcNow.Ticks.ToString()
+        Return JalraRen.AppPaths.ServerUrl(url & separator & "ixrorio=" & DateTime.UtcNow.Ticks.ToString())
     End Function
 
 #End Region

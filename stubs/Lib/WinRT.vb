@@ -1,7 +1,10 @@
 ' Stands in for the WinRT types NetworkInfoService calls (Windows.Networking.Connectivity and
 ' Windows.Storage.Streams from the Windows SDK contracts), which neither net48 nor Mono can load.
-' Called members only. A connection profile is an active network adapter; its usage is the adapter's
-' byte counters, and no app is attributed traffic, since only Windows keeps per-app accounting.
+' Called members only. A connection profile is an active network adapter. Windows keeps per-app
+' usage accounts; the stand-in PC's are network-usage.txt in the data folder ($CALSAREX_STUBS_DATA),
+' one record a line, "seconds ago|bytes sent|bytes received|attribution id|name" (a first use
+' writes a sample). They are the traffic of the internet profile (the first adapter up); a report
+' sums the records inside its time window.
 Namespace Windows.Networking.Connectivity
 
     Public Enum TriStates
@@ -42,14 +45,36 @@ Namespace Windows.Networking.Connectivity
             _adapter = adapter
         End Sub
 
-        ''' <summary>The adapter's counters since it came up, as one Total entry.</summary>
+        ''' <summary>The profile's records inside the window, as one Total entry.</summary>
         Public Function GetNetworkUsageAsync(startTime As DateTimeOffset, endTime As DateTimeOffset, granularity As DataUsageGranularity, states As NetworkUsageStates) As Task(Of IReadOnlyList(Of NetworkUsage))
-            Dim counters = _adapter.GetIPv4Statistics()
-            Return Task.FromResult(Of IReadOnlyList(Of NetworkUsage))({New NetworkUsage With {.BytesSent = CULng(counters.BytesSent), .BytesReceived = CULng(counters.BytesReceived)}})
+            Dim records = Usage(startTime, endTime)
+            Return Task.FromResult(Of IReadOnlyList(Of NetworkUsage))({New NetworkUsage With {.BytesSent = CULng(records.Sum(Function(r) CDec(r(1)))), .BytesReceived = CULng(records.Sum(Function(r) CDec(r(2))))}})
         End Function
 
+        ''' <summary>The profile's records inside the window, summed per app.</summary>
         Public Function GetAttributedNetworkUsageAsync(startTime As DateTimeOffset, endTime As DateTimeOffset, states As NetworkUsageStates) As Task(Of IReadOnlyList(Of AttributedNetworkUsage))
-            Return Task.FromResult(Of IReadOnlyList(Of AttributedNetworkUsage))(New AttributedNetworkUsage() {})
+            Return Task.FromResult(Of IReadOnlyList(Of AttributedNetworkUsage))(Usage(startTime, endTime).GroupBy(Function(r) r(3)).Select(
+                Function(app) New AttributedNetworkUsage With {.AttributionId = app.Key, .AttributionName = app.First()(4),
+                    .BytesSent = CULng(app.Sum(Function(r) CDec(r(1)))), .BytesReceived = CULng(app.Sum(Function(r) CDec(r(2))))}).ToList())
+        End Function
+
+        Private Function Usage(startTime As DateTimeOffset, endTime As DateTimeOffset) As List(Of String())
+            If NetworkInformation.GetInternetConnectionProfile()?._adapter.Id <> _adapter.Id Then Return New List(Of String())
+            Dim folder = If(Environment.GetEnvironmentVariable("CALSAREX_STUBS_DATA"), AppDomain.CurrentDomain.BaseDirectory)
+            Dim file = IO.Path.Combine(folder, "network-usage.txt")
+            If Not IO.File.Exists(file) Then IO.File.WriteAllText(file, String.Join(vbLf,
+                "20|1843200|31457280|C:\Program Files\Google\Chrome\Application\chrome.exe|Google Chrome",
+                "45|524288|2097152|Microsoft.WindowsStore_8wekyb3d8bbwe|Microsoft Store",
+                "7200|12582912|471859200|C:\Program Files\Google\Chrome\Application\chrome.exe|Google Chrome",
+                "10800|83886080|157286400|C:\Program Files\Zoom\bin\Zoom.exe|Zoom",
+                "259200|2097152|1572864000|C:\Program Files (x86)\Microsoft\Edge\Application\msedge.exe|Microsoft Edge",
+                "432000|209715200|10485760|C:\Program Files\Microsoft OneDrive\OneDrive.exe|",
+                "864000|1048576|734003200|C:\Windows\System32\svchost.exe|",
+                "1296000|4194304|262144000|Microsoft.WindowsStore_8wekyb3d8bbwe|Microsoft Store",
+                "1728000|3145728|943718400|C:\Program Files\Microsoft Office\root\Office16\OUTLOOK.EXE|Outlook"))
+            Dim now = DateTimeOffset.Now
+            Return IO.File.ReadAllLines(file).Select(Function(l) l.Split("|"c)).Where(
+                Function(r) r.Length = 5 AndAlso now.AddSeconds(-CDbl(r(0))) >= startTime AndAlso now.AddSeconds(-CDbl(r(0))) <= endTime).ToList()
         End Function
     End Class
 

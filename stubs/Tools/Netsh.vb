@@ -1,7 +1,8 @@
 ' Stand-in for netsh.exe's saved Wi-Fi profiles (netsh wlan show profiles, show profile name=…
 ' key=clear, delete profile name=…), answering in netsh's own layout. The stand-in PC's profiles
 ' are kept in wlan-profiles.txt in the data folder, one "name<TAB>key" a line (an empty key is an
-' open network); a first run saves three. Every other netsh command succeeds silently.
+' open network); a first run saves three. winsock reset and int ip reset answer as netsh does;
+' every other netsh command succeeds silently.
 Imports System.IO
 
 Module Netsh
@@ -11,6 +12,11 @@ Module Netsh
         If Not File.Exists(store) Then File.WriteAllLines(store, {"Home Wi-Fi" & vbTab & "correct horse battery", "ValdeTia" & vbTab & "shop-bench-2024", "ValdeTia Guest" & vbTab})
         Dim profiles = File.ReadAllLines(store).Where(Function(l) l.Length > 0).Select(Function(l) l.Split(ControlChars.Tab)).ToList()
         Dim words = args.Select(Function(a) a.ToLowerInvariant()).ToList()
+        If String.Join(" ", words) = "winsock reset" Then
+            Console.WriteLine(vbCrLf & "Successfully reset the Winsock Catalog." & vbCrLf & "You must restart the computer in order to complete the reset.")
+        ElseIf String.Join(" ", words) = "int ip reset" Then
+            Console.WriteLine("Resetting Global, OK!" & vbCrLf & "Resetting Interface, OK!" & vbCrLf & "Restart the computer to complete this action.")
+        End If
         If words.Count < 2 OrElse words(0) <> "wlan" Then Return 0
 
         If words(1) = "show" AndAlso words.Count = 3 AndAlso words(2) = "profiles" Then

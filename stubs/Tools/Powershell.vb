@@ -614,7 +614,7 @@ Module Powershell
     Private Function Pc() As Object
         If _pc IsNot Nothing Then Return _pc
         Dim here = AppDomain.CurrentDomain.BaseDirectory
-        For Each candidate In {Path.Combine(here, "Wmi.dll"), Path.Combine(here, "..", "..", "stubs", "Wmi", "bin", "Debug", "Wmi.dll")}
+        For Each candidate In {Path.Combine(here, "Wmi.dll"), Path.Combine(here, "..", "..", "..", "Wmi", "bin", "Debug", "Wmi.dll")}
             If File.Exists(candidate) Then
                 _pc = Activator.CreateInstance(Reflection.Assembly.LoadFrom(candidate).GetType("StandInPc"))
                 Return _pc

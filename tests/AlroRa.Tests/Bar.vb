@@ -8,9 +8,10 @@ Friend Module Bar
     ''' <summary>
     ''' Starts the window with the Desktop (where shortcuts are read) in a folder of its own, emptied
     ''' after, waits until the apps and the file table are read and hands it to the check. [SEARCH]
-    ''' starts and ends empty but for INTRODUCED, which is set unless the first start is wanted.
+    ''' starts and ends empty but for INTRODUCED, which is set unless the first start is wanted; after
+    ''' runs once the window has closed.
     ''' </summary>
-    Friend Sub Open(check As Action(Of SearchWindow), Optional firstStart As Boolean = False)
+    Friend Sub Open(check As Action(Of SearchWindow), Optional firstStart As Boolean = False, Optional after As Action = Nothing)
         Dim ini As New IniFile(Settings.ConfigFile)
         ini.DeleteSection("SEARCH")
         If Not firstStart Then Settings.WriteFlag("INTRODUCED", True)
@@ -23,6 +24,7 @@ Friend Module Bar
                                 WaitFor(Function() CBool(Field(window, "_ready")))
                                 check(CType(window, SearchWindow))
                             End Sub)
+            after?.Invoke()
         Finally
             ini.DeleteSection("SEARCH")
             Directory.Delete(Desktop, True)
@@ -32,9 +34,9 @@ Friend Module Bar
     ''' <summary>The Desktop folder the window reads shortcuts from and looks inside documents in.</summary>
     Friend ReadOnly Property Desktop As String = Path.Combine(Stand.DataFolder, "Desktop")
 
-    ''' <summary>Keeps the window running for up to fifteen seconds until the condition holds.</summary>
-    Friend Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        For attempt = 1 To 750
+    ''' <summary>Keeps the window running until the condition holds, for fifteen seconds at most unless told.</summary>
+    Friend Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 15) As Boolean
+        For attempt = 1 To seconds * 50
             If condition() Then Return True
             Application.DoEvents()
             Thread.Sleep(20)
@@ -61,10 +63,13 @@ Friend Module Bar
         Pump(300)
     End Sub
 
-    ''' <summary>Clicks a spot of a control with the left button, through its own mouse handling.</summary>
-    Friend Sub Click(target As Control, spot As Point, Optional name As String = "OnMouseClick")
+    ''' <summary>
+    ''' Clicks a spot of a control with the left button, through its own mouse handling. A click that
+    ''' closes the window must not wait (Mono's message loop then never ends).
+    ''' </summary>
+    Friend Sub Click(target As Control, spot As Point, Optional name As String = "OnMouseClick", Optional wait As Integer = 300)
         GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {New MouseEventArgs(MouseButtons.Left, 1, spot.X, spot.Y, 0)})
-        Pump(300)
+        Pump(wait)
     End Sub
 
     Friend Function List(window As SearchWindow) As ListView

@@ -53,7 +53,8 @@ Public Class FileJobTests
                          End Using
                      End Using
                      Bar.Type(window, "text: ""quarzel plinth""")
-                     Assert.True(Bar.WaitFor(Function() Bar.Status(window).Contains("contain")))
+                     ' Documents is the whole home folder under Mono, so this pass looks inside up to 25,000 files.
+                     Assert.True(Bar.WaitFor(Function() Bar.Status(window).Contains("contain"), 120))
                      Assert.Equal({"minutes.docx", "notes.txt"}, Bar.Rows(window).OrderBy(Function(name) name).ToArray())
                      ' With a name first, the files it lists are looked inside (none of them is on this disk).
                      Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))

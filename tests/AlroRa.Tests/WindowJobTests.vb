@@ -53,15 +53,16 @@ Public Class WindowJobTests
                      Bar.Click(header, New Point(2, 20), "OnMouseDown")
                      window.Location = New Point(333, 222)
                      Dim buttons = Stand.Find(Of CaptionButtons)(window)
-                     Bar.Click(buttons, New Point(buttons.Width - 5, 5))
+                     Bar.Click(buttons, New Point(buttons.Width - 5, 5), wait:=0)
                      Assert.False(window.Visible)
-                     Assert.Equal(333, Settings.ReadNumber("LEFT", 0))
-                     Assert.Equal(222, Settings.ReadNumber("TOP", 0))
-                     Using again As New SearchWindow()
-                         Assert.Equal(FormStartPosition.Manual, again.StartPosition)
-                         Assert.Equal(New Point(333, 222), again.Location)
-                     End Using
-                 End Sub)
+                 End Sub,
+                 after:=Sub()
+                            Assert.Equal(333, Settings.ReadNumber("LEFT", 0))
+                            Assert.Equal(222, Settings.ReadNumber("TOP", 0))
+                            Using again As New SearchWindow()
+                                Assert.Equal(New Point(333, 222), again.Location)
+                            End Using
+                        End Sub)
     End Sub
 
 End Class

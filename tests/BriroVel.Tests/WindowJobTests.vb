@@ -9,7 +9,13 @@ Public Class WindowJobTests
     Private Shared ReadOnly Config As New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile)
     Private ReadOnly _served As New List(Of String)
 
+    Public Sub New()
+        ' The recovery-key offer (another job) was answered on this PC already.
+        Config.WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
         For Each file In _served
             IO.File.Delete(file)
         Next

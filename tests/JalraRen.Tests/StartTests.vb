@@ -13,7 +13,7 @@ Public Class StartTests
         Tracker.Run(Sub(tray, window)
                         Dim item = Tracker.Item(tray, "Start with Windows")
                         item.PerformClick()
-                        Assert.Equal("""" & Application.ExecutablePath & """ /tray", Registry.CurrentUser.OpenSubKey(RunKey).GetValue("ValdeTia Active"))
+                        Assert.Equal("""" & Application.ExecutablePath & """ /tray", CStr(Registry.CurrentUser.OpenSubKey(RunKey).GetValue("ValdeTia Active")))
                         item.PerformClick()
                         Assert.Null(Registry.CurrentUser.OpenSubKey(RunKey).GetValue("ValdeTia Active"))
                     End Sub)

@@ -1,0 +1,338 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports BriroVel
+
+''' <summary>The System Upkeep jobs: task rows, Software Upgrades, WinGet, Defrag and Setup.</summary>
+Public Class UpkeepJobTests
+
+    Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
+
+#Region "Task rows"
+
+    <Fact>
+    Public Sub MicrosoftUpdateRecordsTodayAndShowsItsHint()
+        AppSettings.SetUpkeepLastRun("MSUD", Date.Today.AddDays(-8))
+        InUpkeep(Sub(window, view)
+                     Assert.Equal("Last Run: 8 days ago", view.LabelLastUpdate.Text)
+                     Assert.Equal(Color.Red, view.RowUpdate.BackColor)
+                     Click(view.ButtonRunUpdate)
+                     Assert.Equal("Last Run: Today", view.LabelLastUpdate.Text)
+                     Assert.Equal(Color.Green, view.RowUpdate.BackColor)
+                     Assert.Equal(Date.Today, AppSettings.GetUpkeepLastRun("MSUD").Value)
+                     Assert.NotNull(Stand.WaitForCall("explorer ms-settings:windowsupdate"))
+                     Assert.NotNull(Stand.WaitForCall("UsoClient StartInteractiveScan"))
+                     Assert.Contains(Application.OpenForms.OfType(Of HintDialog)(), Function(h) h.Text = "Windows Update Hint")
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DiskCleanupRunsTheChosenCleanerOrAnotherFromItsMenu()
+        AppSettings.SetUpkeepLastRun("CLEANER", Date.Today.AddDays(-16))
+        Dim other = ToolCopy("BleachBit.exe")
+        Config.WriteValue("MAIN", "DUL2", "")
+        Config.WriteValue("MAIN", "DUL2ALT", other)
+        InUpkeep(Sub(window, view)
+                     Assert.Equal(Color.Red, view.RowCleanup.BackColor)
+                     Click(view.ButtonRunCleanup)
+                     Assert.NotNull(Stand.WaitForCall("cleanmgr"))
+                     Assert.Equal("Last Run: Today", view.LabelLastCleanup.Text)
+                     Assert.Contains(Application.OpenForms.OfType(Of HintDialog)(), Function(h) h.Text = "Disk Cleanup Hint")
+
+                     Dim menu = view.ButtonRunCleanup.ContextMenuStrip
+                     menu.Show(view.ButtonRunCleanup, Point.Empty)
+                     Assert.Equal({"Storage Sense", "", "BleachBit"}, menu.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                     menu.Items(2).PerformClick()
+                     Assert.NotNull(Stand.WaitForCall("BleachBit"))
+                     menu.Show(view.ButtonRunCleanup, Point.Empty)
+                     menu.Items(0).PerformClick()
+                     Assert.NotNull(Stand.WaitForCall("explorer ms-settings:storagesense"))
+                 End Sub)
+        Config.DeleteKey("MAIN", "DUL2ALT")
+    End Sub
+
+    <Fact>
+    Public Sub StoreOpensAndItsRepairSaysHowItWent()
+        InUpkeep(Sub(window, view)
+                     Click(view.ButtonRunStore)
+                     Assert.NotNull(Stand.WaitForCall("explorer ms-windows-store:"))
+                     Assert.Equal("Last Run: Today", view.LabelLastStore.Text)
+                     Dim seen = Stand.Answering(Sub()
+                                                    RightClick(view.ButtonRunStore)
+                                                    Pump(Function() view.ButtonRunStore.Enabled AndAlso Stand.Calls().Any(Function(c) c.StartsWith("WSReset")))
+                                                    Pump(Function() False, 500)
+                                                End Sub, Function(text) If(text.Contains("Repair the Microsoft Store?"), "Yes", "OK"))
+                     Assert.Contains(seen, Function(t) t.Contains("Microsoft Store repaired successfully."))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DefragmentRunsTheToolOrTheChosenCommand()
+        Config.WriteValue("MAIN", "DSL2", "")
+        InUpkeep(Sub(window, view)
+                     Click(view.ButtonRunDefrag)
+                     Assert.NotNull(Stand.WaitForCall("dfrgui"))
+                     Assert.Equal("Last Run: Today", view.LabelLastDefrag.Text)
+
+                     RightClick(view.ButtonRunDefrag)
+                     Dim form = Application.OpenForms.OfType(Of DefragForm)().Single()
+                     Try
+                         ' Mono's drives have no letters, so the combo gets the letter Windows would list.
+                         If form.ComboDrive.Items.Count = 0 Then form.ComboDrive.Items.Add("C:")
+                         form.ComboDrive.SelectedItem = "C:"
+                         form.RadioAnalyze.Checked = True
+                         Assert.Equal("defrag C: /a", form.LabelCommandPreview.Text)
+                         form.ButtonRun.PerformClick()
+                         Assert.NotNull(Stand.WaitForCall("cmd /k defrag C: /a"))
+                     Finally
+                         form.Close()
+                     End Try
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SecurityOpensTheChosenScanner()
+        Config.WriteValue("MAIN", "AVL2", "")
+        InUpkeep(Sub(window, view)
+                     Click(view.ButtonRunSecurity)
+                     Assert.NotNull(Stand.WaitForCall("explorer windowsdefender:"))
+                     Assert.Equal("Last Run: Today", view.LabelLastSecurity.Text)
+                     Assert.Contains(Application.OpenForms.OfType(Of HintDialog)(), Function(h) h.Text = "Security Hint")
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub RestorePointIsCreatedOncePerDayAndItsSettingsOpen()
+        File.Delete(Path.Combine(Stand.DataFolder, "pc.json"))
+        InUpkeep(Sub(window, view)
+                     Dim restore = Function() Stand.Answering(Sub()
+                                                                  Click(view.ButtonSystemRestore)
+                                                                  Pump(Function() view.ButtonSystemRestore.Enabled)
+                                                                  Pump(Function() False, 300)
+                                                              End Sub, Function(text) "OK")
+                     Assert.Contains(restore(), Function(t) t.Contains("A System Restore point named ""IXRORIO | " & Date.Now.ToString("MM/dd/yyyy") & """ was created."))
+                     Assert.Contains(restore(), Function(t) t.Contains("already created on this PC in the last 24 hours"))
+                     Dim path = Environment.GetEnvironmentVariable("PATH")
+                     Environment.SetEnvironmentVariable("PATH", "/usr/bin:/bin")
+                     Try
+                         Assert.Contains(restore(), Function(t) t.Contains("Couldn't create a System Restore point."))
+                     Finally
+                         Environment.SetEnvironmentVariable("PATH", path)
+                     End Try
+                     RightClick(view.ButtonSystemRestore)
+                     Assert.NotNull(Stand.WaitForCall("SystemPropertiesProtection"))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MakerHelpOffersTheMakersSupportSite()
+        Using bios = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("HARDWARE\DESCRIPTION\System\BIOS")
+            bios.SetValue("SystemManufacturer", "Dell Inc.")
+        End Using
+        Try
+            InUpkeep(Sub(window, view)
+                         Dim maker = Stand.Find(Of Button)(view, "Dell Help")
+                         maker.PerformClick()
+                         Assert.True(Pump(Function() Field(Of ContextMenuStrip)(view, "_makerMenu") IsNot Nothing))
+                         Dim menu = Field(Of ContextMenuStrip)(view, "_makerMenu")
+                         Assert.Equal({"Open Dell SupportAssist", "Open Dell's Support Site"}, menu.Items.Cast(Of ToolStripItem)().Select(Function(i) i.Text))
+                         menu.Items(1).PerformClick()
+                         Assert.NotNull(Stand.WaitForCall("explorer https://www.dell.com/support/home/en-us"))
+                     End Sub)
+        Finally
+            Using bios = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("HARDWARE\DESCRIPTION\System\BIOS")
+                bios.DeleteValue("SystemManufacturer", False)
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ToolboxOpensAndRunButtonsTellTheirRecommendation()
+        InUpkeep(Sub(window, view)
+                     Raise(view.ButtonRunDefrag, "OnMouseEnter")
+                     Assert.Equal("BriroVel recommends defragging your device at least twice a month.", view.LabelRestoreNotice.Text)
+                     Raise(view.ButtonRunDefrag, "OnMouseLeave")
+                     Assert.Equal("BriroVel recommends creating a System Restore Point before updating!", view.LabelRestoreNotice.Text)
+
+                     Click(view.ButtonMelmeRio)
+                     Assert.True(Stand.AllControls(window).OfType(Of MibeDor)().Single().Visible)
+                     Assert.False(view.Visible)
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SetupSavesTheToolsAndScansForThem()
+        Dim folder = Path.Combine(Path.GetTempPath(), "u13-scan-" & Guid.NewGuid().ToString("N"))
+        ' Mono takes "C:\Program Files" as one name in the current folder; the scan walks it there.
+        For Each tool In {"Cleaner A/CCleaner64.exe", "Cleaner B/BleachBit.exe", "Defrag/DiskDefrag.exe"}
+            Dim file = Path.Combine(folder, "C:\Program Files", tool)
+            Directory.CreateDirectory(Path.GetDirectoryName(file))
+            IO.File.WriteAllText(file, "")
+        Next
+        Dim here = Environment.CurrentDirectory
+        Dim seen As New List(Of String)
+        InUpkeep(Sub(window, view)
+                     WithDialog(Of SetupForm)(Sub() Stand.Find(Of Button)(view, "Setup").PerformClick(),
+                         Sub(setup)
+                             Dim boxes = Stand.AllControls(setup).OfType(Of TextBox)().ToList()
+                             boxes(1).Text = "C:\Tools\defrag.exe"
+                             Assert.Equal("C:\Tools\defrag.exe", Config.ReadValue("MAIN", "DSL2", ""))
+                             Click(Stand.AllControls(setup).OfType(Of ClearFieldButton)().ElementAt(1))
+                             Assert.Equal("", Config.ReadValue("MAIN", "DSL2", "x"))
+
+                             Environment.CurrentDirectory = folder
+                             Try
+                                 seen = Stand.Answering(Sub()
+                                                            Stand.Find(Of ProgressButton)(setup, "Scan for Apps").PerformClick()
+                                                            Pump(Function() boxes(2).Text <> "" AndAlso boxes(0).Enabled)
+                                                            Pump(Function() False, 300)
+                                                        End Sub, Function(text) "OK")
+                             Finally
+                                 Environment.CurrentDirectory = here
+                             End Try
+                             Assert.Equal("windowsdefender:", Config.ReadValue("MAIN", "AVL2", ""))
+                             Assert.EndsWith("DiskDefrag.exe", Config.ReadValue("MAIN", "DSL2", ""))
+                             Assert.Equal(2, Config.ReadValue("MAIN", "DUL2ALT", "").Split("|"c).Length)
+                             Assert.Contains(Config.ReadValue("MAIN", "DUL2", ""), Config.ReadValue("MAIN", "DUL2ALT", ""))
+                         End Sub)
+                 End Sub)
+        Assert.Contains(seen, Function(t) t.Contains("Calsarex Computers has found more than one Disk Cleanup on your system."))
+        For Each key In {"DUL2", "DSL2", "AVL2", "DUL2ALT"}
+            Config.DeleteKey("MAIN", key)
+        Next
+    End Sub
+
+#End Region
+
+#Region "Software Upgrades"
+
+    <Fact>
+    Public Sub SoftwareUpgradesUpdatesAnOutdatedApp()
+        SetRuntime(30)
+        InUpgrades(Sub(view, form)
+                       Dim runtime = Row(form, VcName)
+                       Assert.Contains("Installed v14.30.0.0  •  Update to v14.44.35211.0", Stand.AllText(runtime))
+                       Assert.Contains("Not installed  •  latest v3.0.21", Stand.AllText(Row(form, "VLC® Media Player")))
+                       Assert.Contains("1 update available", Stand.AllText(form))
+                       Assert.Equal("Last Run: Today", view.LabelLastSoftware.Text)
+
+                       Stand.Find(Of Button)(runtime, "Update").PerformClick()
+                       Assert.True(Pump(Function() Stand.AllText(form).Contains("Your device is up to date!"), 20000))
+                       Assert.Contains("Installed v14.44.35211.0", Stand.AllText(Row(form, VcName)))
+                       Assert.Contains("vc_redist_x64 ", Stand.Calls())
+                       Assert.Contains(File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")), Function(l) l.StartsWith("GET /downloads.example/download/apps/vc_redist_x64.exe"))
+                   End Sub)
+    End Sub
+
+#End Region
+
+    Private Const VcName As String = "Microsoft® Visual C++ 2017-2026 Redistributable x64"
+
+    ''' <summary>The Visual C++ x64 runtime as Windows records it, at 14.minor.</summary>
+    Private Shared Sub SetRuntime(minor As Integer)
+        Using key = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\VisualStudio\14.0\VC\Runtimes\X64")
+            key.SetValue("Major", 14)
+            key.SetValue("Minor", minor)
+            key.SetValue("Bld", 0)
+            key.SetValue("Rbld", 0)
+        End Using
+    End Sub
+
+    ''' <summary>The row of the Software Upgrades window that names the app.</summary>
+    Private Shared Function Row(form As Form, name As String) As Control
+        Return Stand.AllControls(form).OfType(Of Label)().First(Function(l) l.Text = name).Parent
+    End Function
+
+    ''' <summary>System Upkeep's Software Upgrades Run, then the check on the window it opens.</summary>
+    Private Sub InUpgrades(check As Action(Of SystemUpkeepView, Form))
+        InUpkeep(Sub(window, view)
+                     Click(view.ButtonRunSoftware)
+                     Dim form = Application.OpenForms.OfType(Of SoftwareUpgradesForm)().Single()
+                     Try
+                         check(view, form)
+                     Finally
+                         form.Close()
+                     End Try
+                 End Sub)
+    End Sub
+
+    Private Sub InUpkeep(check As Action(Of MainForm, SystemUpkeepView))
+        AppSettings.SetStartPage("")
+        Dim opened = False
+        Stand.WhileOpen(Sub() Program.Main({}),
+            Sub(window)
+                opened = True
+                Click(Stand.AllControls(window).OfType(Of NavLabel)().Single(Function(n) n.Name = "NavSystemUpkeep"))
+                Dim view = Stand.AllControls(window).OfType(Of SystemUpkeepView)().Single()
+                Stand.ClearCalls()
+                check(DirectCast(window, MainForm), view)
+            End Sub)
+        Assert.True(opened)
+    End Sub
+
+    ''' <summary>A copy of a tool stand-in script under another name, in a folder of its own.</summary>
+    Private Shared Function ToolCopy(name As String) As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "u13-tools")
+        Directory.CreateDirectory(folder)
+        Dim target = Path.Combine(folder, name)
+        File.Copy(Path.Combine(Environment.GetEnvironmentVariable("CALSAREX_STUBS_BIN"), "explorer.exe"), target, True)
+        Process.Start("chmod", "+x """ & target & """").WaitForExit()
+        Return target
+    End Function
+
+    ''' <summary>Runs the opening action; once a T shows, hands it to the act and closes it.</summary>
+    Private Shared Sub WithDialog(Of T As Form)(open As Action, act As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim done = False
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                       If dialog Is Nothing OrElse done Then Return
+                                       done = True
+                                       timer.Stop()
+                                       Try
+                                           act(dialog)
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
+                                       dialog.Close()
+                                   End Sub
+            timer.Start()
+            open()
+            Pump(Function() done)
+        End Using
+        Assert.True(done)
+        If failure IsNot Nothing Then Throw failure
+    End Sub
+
+    Private Shared Function Field(Of T)(target As Object, name As String) As T
+        Return CType(target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target), T)
+    End Function
+
+    Private Shared Sub Raise(target As Control, method As String, Optional e As EventArgs = Nothing)
+        target.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {If(e, EventArgs.Empty)})
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub RightClick(target As Control)
+        Dim at As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
+        Raise(target, "OnMouseDown", at)
+        Raise(target, "OnMouseUp", at)
+    End Sub
+
+    Private Shared Sub Click(target As Control)
+        target.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
+        Dim until = Date.Now.AddMilliseconds(milliseconds)
+        Do
+            Application.DoEvents()
+            If condition() Then Return True
+            Threading.Thread.Sleep(50)
+        Loop While Date.Now < until
+        Return condition()
+    End Function
+
+End Class
