@@ -27,13 +27,13 @@ Friend NotInheritable Class CaptionButtons
     Private ReadOnly Property ButtonWidth As Integer
         Get
             ' 46 by 32 logical pixels at 96 DPI; at 144 DPI a button is 69 by 48.
-            Return CInt(46 * Native.DpiOf(Me) / 96)
+            Return CInt(46 * DeviceDpi / 96)
         End Get
     End Property
 
     Private ReadOnly Property ButtonHeight As Integer
         Get
-            Return CInt(32 * Native.DpiOf(Me) / 96)
+            Return CInt(32 * DeviceDpi / 96)
         End Get
     End Property
 
@@ -136,9 +136,9 @@ Friend NotInheritable Class CaptionButtons
                 End Using
             End If
             ' Each glyph spans 2 × reach, 10 logical pixels, centred in its box.
-            Dim reach As Integer = CInt(5 * Native.DpiOf(Me) / 96)
+            Dim reach As Integer = CInt(5 * DeviceDpi / 96)
             ' The pen is never thinner than 1.2 px and grows with DPI, e.g. 1.8 at 144 DPI.
-            Dim weight As Single = Math.Max(1.2F, 1.2F * Native.DpiOf(Me) / 96.0F)
+            Dim weight As Single = Math.Max(1.2F, 1.2F * DeviceDpi / 96.0F)
             Using mark As New Pen(ForeColor, weight)
                 Dim centre As New Point(box.X + box.Width \ 2, box.Y + box.Height \ 2)
                 Select Case command

@@ -24,7 +24,7 @@ Friend NotInheritable Class GlyphButton
     End Sub
 
     Friend Sub ApplyScale()
-        Size = New Size(CInt(34 * Native.DpiOf(Me) / 96), CInt(32 * Native.DpiOf(Me) / 96))
+        Size = New Size(CInt(34 * DeviceDpi / 96), CInt(32 * DeviceDpi / 96))
     End Sub
 
     Protected Overrides Sub OnMouseEnter(e As EventArgs)
@@ -46,11 +46,11 @@ Friend NotInheritable Class GlyphButton
         e.Graphics.SmoothingMode = SmoothingMode.AntiAlias
 
         ' The ring is 17 logical pixels, centred in the control.
-        Dim diameter As Integer = CInt(17 * Native.DpiOf(Me) / 96)
+        Dim diameter As Integer = CInt(17 * DeviceDpi / 96)
         ' On hover the wash reaches 4 logical pixels beyond the ring on every side.
-        Dim wash As Integer = CInt(4 * Native.DpiOf(Me) / 96)
+        Dim wash As Integer = CInt(4 * DeviceDpi / 96)
         ' The same minimum 1.2 px stroke as the caption buttons, so the glyphs match.
-        Dim weight As Single = Math.Max(1.2F, 1.2F * Native.DpiOf(Me) / 96.0F)
+        Dim weight As Single = Math.Max(1.2F, 1.2F * DeviceDpi / 96.0F)
         Dim circle As New Rectangle((Width - diameter) \ 2, (Height - diameter) \ 2, diameter, diameter)
         If _hot Then
             Using background As New SolidBrush(Color.FromArgb(52, 255, 255, 255))

@@ -54,15 +54,6 @@ Friend NotInheritable Class Native
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The control's DeviceDpi where the framework has it (4.7 and later), otherwise the standard 96.
-    ''' </summary>
-    Friend Shared Function DpiOf(control As Control) As Integer
-        Return If(DeviceDpiProperty Is Nothing, 96, CInt(DeviceDpiProperty.GetValue(control)))
-    End Function
-
-    Private Shared ReadOnly DeviceDpiProperty As Reflection.PropertyInfo = GetType(Control).GetProperty("DeviceDpi")
-
     Friend Shared Sub DragWindow(window As Form)
         ' Capture is released first so the system can take over the held button; the faked caption
         ' press then runs the normal move loop until release.

@@ -40,7 +40,7 @@ NotInheritable Friend Class SearchWell
     Private Function Scaled(ByVal value As Integer) As Integer
 
         ' At 144 DPI, 38 becomes 57; CInt rounds halves to even.
-        Return CInt(value * Native.DpiOf(Me) / 96)
+        Return CInt(value * DeviceDpi / 96)
     End Function
     Friend Sub ApplyScale()
 

@@ -20,7 +20,7 @@ Friend Class SearchWindow
     Private Function Scaled(ByVal value As Integer) As Integer
         ' Rounds to the nearest whole pixel. For example, 86 at 120 dpi is 107.5 and becomes 108,
         ' and 86 at 144 dpi becomes 129.
-        Return CInt(value * Native.DpiOf(Me) / 96.0)
+        Return CInt(value * DeviceDpi / 96.0)
     End Function
 
     Private ReadOnly Property BarHeight() As Integer
@@ -262,7 +262,7 @@ Friend Class SearchWindow
     Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
         MyBase.OnHandleCreated(e)
         Native.RoundCorners(Me.Handle)
-        _appliedDpi = Native.DpiOf(Me)
+        _appliedDpi = DeviceDpi
         ApplyDisplayScale()
         ' The constructor sized the bar before the handle's DPI applied. This repeats the sizing
         ' for the real display.
@@ -295,7 +295,7 @@ Friend Class SearchWindow
         ' Nothing to do unless the DPI differs from the one the layout was last
         ' built for.
         Dim appliedScale As Integer = _appliedDpi
-        If Native.DpiOf(Me) = appliedScale Then
+        If DeviceDpi = appliedScale Then
             Return
         End If
 
@@ -303,7 +303,7 @@ Friend Class SearchWindow
         ' here. The flag turns that nested call into a no-op.
         _scaling = True
         Try
-            _appliedDpi = Native.DpiOf(Me)
+            _appliedDpi = DeviceDpi
             ApplyDisplayScale()
             PlaceCaption()
             FitToResults()
@@ -1656,7 +1656,7 @@ Friend Class SearchWindow
         Try
             ' /select, makes Explorer open the parent folder with the item highlighted, without
             ' opening the item itself.
-            Process.Start(New ProcessStartInfo("explorer.exe", "/select,""" & target & """") With {.UseShellExecute = False})
+            Process.Start(New ProcessStartInfo("explorer.exe", "/select,""" & target & """") With {.UseShellExecute = True})
         Catch ex As Exception
             _status.Text = "Could not open that location: " & ex.Message
         End Try
@@ -1695,7 +1695,7 @@ Friend Class SearchWindow
                     Environment.GetFolderPath(Environment.SpecialFolder.System), "cmd.exe")))
 
             info.WorkingDirectory = folder
-            info.UseShellExecute = False
+            info.UseShellExecute = True
             Process.Start(info)
 
             _status.Text = "Console opened in " & folder & If(_elevated, " as administrator", String.Empty)
@@ -2120,7 +2120,7 @@ Friend Class SearchWindow
                 Else
                     ' Launch strings go to Explorer quoted, so paths with spaces and shell names
                     ' both reach it as one argument.
-                    Process.Start(New ProcessStartInfo("explorer.exe", """" & app.Launch & """") With {.UseShellExecute = False})
+                    Process.Start(New ProcessStartInfo("explorer.exe", """" & app.Launch & """") With {.UseShellExecute = True})
                 End If
 
                 If wantsAdmin Then

@@ -23,8 +23,11 @@ Friend NotInheritable Class BackupRunner
         Return Task.Run(Function() PlanCopies(profile, New List(Of String), token).Sum(Function(copy) New FileInfo(copy(0)).Length), token)
     End Function
 
-    Friend Function RunAsync(token As CancellationToken) As Task(Of BackupOutcome)
-        Return Task.Run(Function() RunCoreAsync(token))
+    Friend Async Function RunAsync(token As CancellationToken) As Task(Of BackupOutcome)
+        Dim outcome = Await Task.Run(Function() RunCoreAsync(token))
+        ' Lets the progress reports still queued for the caller's thread arrive before the outcome.
+        Await Task.Yield()
+        Return outcome
     End Function
 
     Private Async Function RunCoreAsync(token As CancellationToken) As Task(Of BackupOutcome)

@@ -135,7 +135,7 @@ Friend Module OfficeLifecycleService
                 ' still applies and later releases are still checked.
                 Try
                     Dim url = PageBase & page.Slug & MarkdownSuffix
-                    Using response As HttpResponseMessage = Await client.GetAsync(url).ConfigureAwait(False)
+                    Using response As HttpResponseMessage = Await client.GetAsync(JalraRen.AppPaths.ServerUrl(url)).ConfigureAwait(False)
                         ' Any response counts as an answer, even an error status. An error page
                         ' therefore starts the 30-day quiet period, while its release keeps its
                         ' stored or fallback date.

@@ -245,36 +245,42 @@ Module SmartService
             Dim thresholdPage As Byte() = LegacyPage(SmartCommand(handle, FeatureReadThresholds))
             If thresholdPage Is Nothing Then thresholdPage = AtaPassThroughPage(handle, FeatureReadThresholds)
             If thresholdPage Is Nothing Then thresholdPage = SatPassThroughPage(handle, FeatureReadThresholds)
+            attributes = ParseAttributes(page, thresholdPage)
+        End Using
+        Return attributes
+    End Function
 
-            Dim thresholds As New Dictionary(Of Integer, Integer)
-            If thresholdPage IsNot Nothing Then
-                ' The page holds 30 entries of 12 bytes starting at offset 2: ID at +0, threshold
-                ' at +1. The last entry starts at 350 and ends at 361.
-                For i As Integer = 0 To 29
-                    Dim offset As Integer = 2 + i * 12
-                    Dim id As Integer = thresholdPage(offset)
-                    ' Thresholds are keyed by ID, so they pair with attributes even if the two
-                    ' pages order their entries differently. An ID of 0 marks an unused slot.
-                    If id <> 0 Then thresholds(id) = thresholdPage(offset + 1)
-                Next
-            End If
-
+    ' Decodes an attribute page and its threshold page (Nothing when none answered).
+    Friend Function ParseAttributes(page As Byte(), thresholdPage As Byte()) As List(Of SmartAttribute)
+        Dim attributes As New List(Of SmartAttribute)
+        Dim thresholds As New Dictionary(Of Integer, Integer)
+        If thresholdPage IsNot Nothing Then
+            ' The page holds 30 entries of 12 bytes starting at offset 2: ID at +0, threshold
+            ' at +1. The last entry starts at 350 and ends at 361.
             For i As Integer = 0 To 29
                 Dim offset As Integer = 2 + i * 12
-                Dim id As Integer = page(offset)
-                If id = 0 Then Continue For
-
-                Dim threshold As Integer = -1
-                If thresholds.ContainsKey(id) Then threshold = thresholds(id)
-
-                attributes.Add(New SmartAttribute With {
-                    .Id = id,
-                    .Value = page(offset + 3),
-                    .Worst = page(offset + 4),
-                    .Raw = RawValue(page, offset),
-                    .Threshold = threshold})
+                Dim id As Integer = thresholdPage(offset)
+                ' Thresholds are keyed by ID, so they pair with attributes even if the two
+                ' pages order their entries differently. An ID of 0 marks an unused slot.
+                If id <> 0 Then thresholds(id) = thresholdPage(offset + 1)
             Next
-        End Using
+        End If
+
+        For i As Integer = 0 To 29
+            Dim offset As Integer = 2 + i * 12
+            Dim id As Integer = page(offset)
+            If id = 0 Then Continue For
+
+            Dim threshold As Integer = -1
+            If thresholds.ContainsKey(id) Then threshold = thresholds(id)
+
+            attributes.Add(New SmartAttribute With {
+                .Id = id,
+                .Value = page(offset + 3),
+                .Worst = page(offset + 4),
+                .Raw = RawValue(page, offset),
+                .Threshold = threshold})
+        Next
 
         ' Sorting happens after parsing, so the order does not depend on the slot order in the
         ' page.
@@ -743,7 +749,11 @@ Module SmartService
     End Function
 
     Private Function ReadNvmeHealth(diskNumber As Integer) As NvmeHealth
-        Dim log As Byte() = NvmeHealthLog(diskNumber)
+        Return ParseNvmeHealth(NvmeHealthLog(diskNumber))
+    End Function
+
+    ' Decodes a 512-byte NVMe SMART/Health log page (Nothing when there is none).
+    Friend Function ParseNvmeHealth(log As Byte()) As NvmeHealth
         If log Is Nothing Then Return Nothing
 
         ' Bytes 1-2 are the composite temperature in kelvins. Values outside 201-499 are stored as

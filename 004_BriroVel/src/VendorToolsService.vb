@@ -327,7 +327,7 @@ Module VendorToolsService
             Using http As New HttpClient With {.Timeout = TimeSpan.FromMinutes(10)}
                 ' ResponseHeadersRead returns as soon as the headers arrive, so the body is read
                 ' piece by piece below rather than buffered whole.
-                Using response = Await http.GetAsync(owner.InstallerUrl, HttpCompletionOption.ResponseHeadersRead).ConfigureAwait(False)
+                Using response = Await http.GetAsync(JalraRen.AppPaths.ServerUrl(owner.InstallerUrl), HttpCompletionOption.ResponseHeadersRead).ConfigureAwait(False)
                     If Not response.IsSuccessStatusCode Then Return InstallOutcome.Failed
                     ' A missing Content-Length becomes -1. No percent is then reported while
                     ' downloading, and the verifier receives -1 as the expected size.

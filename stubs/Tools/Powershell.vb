@@ -623,7 +623,7 @@ Module Powershell
         Throw New FileNotFoundException("Wmi.dll (the stand-in PC) was not found beside " & here)
     End Function
 
-    Private Function Cim(scope As String, wql As String) As List(Of Object)
+    Friend Function Cim(scope As String, wql As String) As List(Of Object)
         Return DirectCast(Pc().Query(scope, wql), IEnumerable).Cast(Of Object).ToList()
     End Function
 

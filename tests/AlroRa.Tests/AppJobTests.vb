@@ -52,7 +52,7 @@ Public Class AppJobTests
         Bar.Open(Sub(window)
                      Bar.Type(window, "app: quarzel")
                      Bar.Pick(window, "Quarzel Planner")
-                     MenuItem(window, "Open containing folder").PerformClick()
+                     Bar.MenuItem(Bar.List(window), "Open containing folder").PerformClick()
                      Assert.Equal("explorer /select," & shortcut, Stand.WaitForCall("explorer"))
                  End Sub)
     End Sub
@@ -77,7 +77,7 @@ Public Class AppJobTests
         Bar.Open(Sub(window)
                      Bar.Type(window, "app: quarzel")
                      Bar.Pick(window, "Quarzel Planner")
-                     MenuItem(window, "Open console here (administrator)").PerformClick()
+                     Bar.MenuItem(Bar.List(window), "Open console here (administrator)").PerformClick()
                      Assert.Equal("cmd ", Stand.WaitForCall("cmd"))
                      Assert.Equal("Console opened in " & Bar.Desktop & " as administrator", Bar.Status(window))
                  End Sub)
@@ -98,14 +98,5 @@ Public Class AppJobTests
                      Assert.Empty(Bar.Rows(window))
                  End Sub)
     End Sub
-
-    ''' <summary>The results' right-click menu item of that text, as it opens on the selected row.</summary>
-    Private Shared Function MenuItem(window As SearchWindow, text As String) As ToolStripItem
-        Dim menu = Bar.List(window).ContextMenuStrip
-        menu.Show(Bar.List(window), Point.Empty)
-        Dim item = menu.Items.Cast(Of ToolStripItem)().First(Function(entry) entry.Text = text)
-        menu.Close()
-        Return item
-    End Function
 
 End Class

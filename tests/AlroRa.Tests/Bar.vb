@@ -72,6 +72,13 @@ Friend Module Bar
         Pump(wait)
     End Sub
 
+    ''' <summary>The item of that text in a control's right-click menu, as the menu opens over it.</summary>
+    Friend Function MenuItem(owner As Control, text As String) As ToolStripItem
+        Dim menu = owner.ContextMenuStrip
+        GetType(ToolStripDropDown).GetMethod("OnOpening", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu, {New ComponentModel.CancelEventArgs()})
+        Return menu.Items.Cast(Of ToolStripItem)().First(Function(item) item.Text = text)
+    End Function
+
     Friend Function List(window As SearchWindow) As ListView
         Return Stand.Find(Of ListView)(window)
     End Function

@@ -22,7 +22,7 @@ Public Class HomeNetworkJobTests
         InHome(
             Sub(window, view)
                 Assert.True(Pump(Function() view.LabelInternetStatus.Text = "Your device is online" AndAlso view.LabelAntivirusStatus.Text.StartsWith("Anti-Virus: On") AndAlso
-                                            view.LabelDriveType.Text <> "Boot drive: Unknown" AndAlso view.LabelVersionInfo.Text <> "Version: Checking…"))
+                                            view.LabelDriveType.Text <> "Boot drive: Unknown" AndAlso view.LabelVersionInfo.Text <> "Version: Checking…"), Stand.AllText(view))
                 Assert.Equal("Boot drive: NVMe SSD", view.LabelDriveType.Text)
                 Assert.Equal("Encryption: BitLocker On", view.LabelDriveEncryption.Text)
                 Assert.Equal("Firewall is turned on", view.LabelFirewallStatus.Text)

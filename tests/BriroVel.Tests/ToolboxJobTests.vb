@@ -1,0 +1,170 @@
+Imports System.IO
+Imports System.Reflection
+Imports Microsoft.Win32
+Imports Xunit
+Imports BriroVel
+
+''' <summary>The MelmeRio toolbox jobs (System Upkeep › Calsarex Tools), each from its row's click.</summary>
+Public Class ToolboxJobTests
+
+    Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
+
+    <Fact>
+    Public Sub LaunchersOpenTheirToolOrSettingsPage()
+        InToolbox(Sub(view)
+                      For Each pair In {({"Component Services", "comexp"}), ({"Event Viewer", "eventvwr"}),
+                                        ({"MSConfig", "msconfig"}), ({"Windows Settings", "explorer ms-settings:"}),
+                                        ({"Control Panel", "control"}), ({"Network and Sharing Center", "control /name Microsoft.NetworkAndSharingCenter"}),
+                                        ({"Reset This PC", "explorer ms-settings:recovery"}), ({"Printers and Scanners", "explorer ms-settings:printers"}),
+                                        ({"Devices and Printers", "control printers"}), ({"Print Server Properties", "printui /s /t2"}),
+                                        ({"Default Apps", "explorer ms-settings:defaultapps"})}
+                          Stand.ClearCalls()
+                          Tap(view, pair(0))
+                          Assert.Equal(pair(1), Stand.WaitForCall(pair(1))?.Trim())
+                      Next
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DismRepairsTheComponentStoreInItsWindow()
+        InToolbox(Sub(view) WithDialog(Of RepairToolForm)(Sub() Tap(view, "DISM"),
+            Sub(form)
+                form.ButtonRun.PerformClick()
+                Assert.True(Pump(Function() form.ButtonRun.Enabled))
+                Assert.Equal("DISM completed successfully.", form.LabelStatus.Text)
+                Assert.Equal(100, form.ProgressBarRun.Value)
+                Assert.NotNull(Stand.WaitForCall("Dism /online /cleanup-image /restorehealth"))
+                form.ButtonShowLog.PerformClick()
+                Dim log = Application.OpenForms.OfType(Of RepairLogForm)().Single()
+                Assert.Contains("[" & New String("="c, 25) & "100.0%", Stand.AllText(log))
+                Assert.DoesNotContain("90.0%", Stand.AllText(log))
+            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub SfcRepairsDamagedFilesThenFindsNone()
+        File.WriteAllText(Path.Combine(Stand.DataFolder, "damaged-files.txt"), "C:\Windows\System32\drivers\tcpip.sys")
+        InToolbox(Sub(view) WithDialog(Of RepairToolForm)(Sub() Tap(view, "System File Checker"),
+            Sub(form)
+                form.ButtonRun.PerformClick()
+                Assert.True(Pump(Function() form.ButtonRun.Enabled))
+                Assert.Equal("Corrupt files were found and repaired.", form.LabelStatus.Text)
+                form.ButtonRun.PerformClick()
+                Assert.True(Pump(Function() form.ButtonRun.Enabled))
+                Assert.Equal("No integrity violations found — your system files are healthy.", form.LabelStatus.Text)
+            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub RepairRestartReopensItOnceAfterwards()
+        InToolbox(Sub(view) WithDialog(Of RepairToolForm)(Sub() Tap(view, "System File Checker"),
+            Sub(form)
+                Dim seen = Stand.Answering(Sub() form.ButtonRestart.PerformClick(), Function(text) "Yes")
+                Assert.Contains(seen, Function(t) t.Contains("BriroVel will open by itself"))
+                Assert.NotNull(Stand.WaitForCall("shutdown -r -t 0"))
+            End Sub))
+        Assert.Equal("""" & Application.ExecutablePath & """", Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\RunOnce", "Calsarex Computers Support", Nothing))
+        ' The next start reopens the tool once, then the flag and the RunOnce value are gone.
+        Dim reopened As String = Nothing, started = Date.Now
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       For Each shown In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).ToList()
+                                           If TypeOf shown Is RepairToolForm Then reopened = shown.Text : shown.Close()
+                                           If TypeOf shown Is MainForm AndAlso (reopened IsNot Nothing OrElse Date.Now > started.AddSeconds(15)) Then shown.Close()
+                                       Next
+                                   End Sub
+            timer.Start()
+            Program.Main({})
+        End Using
+        Assert.Equal("IXRORIO | SFC", reopened)
+        Assert.False(AppSettings.SfcRebootPending)
+        Assert.Null(Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\RunOnce", "Calsarex Computers Support", Nothing))
+    End Sub
+
+    <Fact>
+    Public Sub RepairSuspendsBitLockerForOneRestart()
+        InToolbox(Sub(view) WithDialog(Of RepairToolForm)(Sub() Tap(view, "DISM"),
+            Sub(form)
+                Stand.Answering(Sub() form.ButtonSuspendBitLocker.PerformClick(), Function(text) "Yes")
+                Assert.Contains("Suspend-BitLocker -MountPoint 'C:' -RebootCount 1", Stand.WaitForCall("powershell"))
+            End Sub))
+    End Sub
+
+    ''' <summary>Opens the app, goes to System Upkeep › Calsarex Tools and hands the toolbox to the check.</summary>
+    Private Shared Sub InToolbox(check As Action(Of Control))
+        AppSettings.SetStartPage("")
+        Config.WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+        Dim opened = False
+        Stand.WhileOpen(Sub() Program.Main({}),
+            Sub(window)
+                opened = True
+                Click(Stand.AllControls(window).OfType(Of NavLabel)().Single(Function(n) n.Name = "NavSystemUpkeep"))
+                Click(Stand.AllControls(window).OfType(Of SystemUpkeepView)().Single().ButtonMelmeRio)
+                Dim view = Stand.AllControls(window).OfType(Of MibeDor)().Single()
+                Stand.ClearCalls()
+                check(view)
+            End Sub)
+        Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
+        Assert.True(opened)
+    End Sub
+
+    ''' <summary>A left click on the toolbox row of that title.</summary>
+    Private Shared Sub Tap(view As Control, title As String)
+        Dim row = Stand.AllControls(view).Single(Function(c) c.GetType().Name = "ToolRow" AndAlso c.Text = title)
+        Invoke(row, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+    End Sub
+
+    ''' <summary>Clicks a row while answering its message boxes, until the condition holds; returns the texts seen.</summary>
+    Private Shared Function TapAnswering(view As Control, title As String, answer As Func(Of String, String), Optional until As Func(Of Boolean) = Nothing) As List(Of String)
+        Return Stand.Answering(Sub()
+                                   Tap(view, title)
+                                   If until IsNot Nothing Then Pump(until)
+                               End Sub, answer)
+    End Function
+
+    ''' <summary>Runs the opening action; once a T shows, hands it to the act and closes it.</summary>
+    Private Shared Sub WithDialog(Of T As Form)(open As Action, act As Action(Of T))
+        Dim failure As Exception = Nothing
+        Dim done = False
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick, Sub()
+                                       Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                       If dialog Is Nothing OrElse done Then Return
+                                       done = True
+                                       timer.Stop()
+                                       Try
+                                           act(dialog)
+                                       Catch ex As Exception
+                                           failure = ex
+                                       End Try
+                                       dialog.Close()
+                                   End Sub
+            timer.Start()
+            open()
+            Pump(Function() done)
+        End Using
+        Assert.True(done)
+        If failure IsNot Nothing Then Throw failure
+    End Sub
+
+    Private Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
+        target.GetType().GetMethods(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
+            First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Sub Click(target As Control)
+        Invoke(target, "OnClick", EventArgs.Empty)
+    End Sub
+
+    Private Shared Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
+        Dim until = Date.Now.AddMilliseconds(milliseconds)
+        Do
+            Application.DoEvents()
+            If condition() Then Return True
+            Threading.Thread.Sleep(50)
+        Loop While Date.Now < until
+        Return condition()
+    End Function
+
+End Class
