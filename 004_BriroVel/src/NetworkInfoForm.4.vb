@@ -76,6 +76,8 @@ Partial Class NetworkInfoForm
             Dim legStarted As DateTime
             Dim progress = New Progress(Of (stage As String, value As Double))(
                 Sub(report)
+                    ' A report still queued when the test has ended would cover its result.
+                    If Not Me._speedRunning Then Return
                     If report.stage = "Complete" Then
                         ' The bar has run its course: pin it full.
                         Me.ButtonSpeedTest.ReportProgress(100)

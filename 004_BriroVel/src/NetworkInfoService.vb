@@ -184,8 +184,9 @@ Module NetworkInfoService
             Next
             If chosen Is Nothing Then Return snapshot ' no connection (yet): found = False
             ' These are running totals for the interface. Only the difference between two
-            ' snapshots of the same interface gives the traffic in between.
-            Dim stats = chosen.GetIPStatistics()
+            ' snapshots of the same interface gives the traffic in between. (The IPv4 view reads the
+            ' same interface counters, and Mono implements only it.)
+            Dim stats = chosen.GetIPv4Statistics()
             snapshot.BytesReceived = stats.BytesReceived
             snapshot.BytesSent = stats.BytesSent
             snapshot.Found = True

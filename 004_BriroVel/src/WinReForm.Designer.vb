@@ -165,7 +165,7 @@ Partial Class WinReForm
         Me.ButtonSetIdMbr.Name = "ButtonSetIdMbr"
         Me.ButtonSetIdMbr.Size = New System.Drawing.Size(215, 34)
         Me.ButtonSetIdMbr.TabIndex = 11
-        Me.ButtonSetIdMbr.Text = "Format Command | MBR"
+        Me.ButtonSetIdMbr.Text = "Set ID Command | MBR"
         '
         'ButtonEnableWinRe
         '

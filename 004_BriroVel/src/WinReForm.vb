@@ -67,7 +67,7 @@ Partial Friend Class WinReForm
     End Sub
 
     Private Sub ButtonSetIdMbr_Click(sender As Object, e As EventArgs) Handles ButtonSetIdMbr.Click
-        CopyCommand("format quick fs=ntfs label=""Windows RE Tools""")
+        CopyCommand("set id=27")
     End Sub
 
     Private Sub ButtonDeletePartition_Click(sender As Object, e As EventArgs) Handles ButtonDeletePartition.Click

@@ -22,6 +22,7 @@ Public Class BackupHelpJobTests
                 InDialog(Of BackupProfileForm)(
                     Sub() view.ButtonManageBackupProfiles.PerformClick(),
                     Sub(profiles)
+                        Dbg("profiles")
                         Dim boxes = Stand.AllControls(profiles).OfType(Of TextBox)().ToList()
                         boxes(0).Text = "Letters"
                         boxes(1).Text = target
@@ -32,9 +33,11 @@ Public Class BackupHelpJobTests
                         InDialog(Of BackupRunForm)(
                             Sub() Stand.Find(Of Button)(profiles, "Back Up Now").PerformClick(),
                             Sub(run)
+                                Dbg("run")
                                 Assert.True(Pump(Function() Summary(run).Contains("You'll need about 11 bytes of free space")))
                                 Assert.Contains("Copy 1 folder from Letters to " & target, Summary(run))
                                 Assert.Equal("Backup complete. 2 copied, 2 verified", RunBackup(run))
+                                Dbg("ran")
                                 Assert.Equal("second", File.ReadAllText(Path.Combine(target, "Letters", "old", "b.txt")))
                                 Assert.Equal("Backup complete. 0 copied, 2 unchanged, 0 verified", RunBackup(run))
                                 File.WriteAllText(Path.Combine(source, "a.txt"), "changed")
@@ -43,7 +46,7 @@ Public Class BackupHelpJobTests
                                     File.WriteAllText(Path.Combine(source, "old", i & ".txt"), "x")
                                 Next
                                 Stand.Find(Of Button)(run, "Start Backup").PerformClick()
-                                Stand.Find(Of Button)(run, "Stop").PerformClick()
+                                run.ButtonStop.PerformClick()
                                 Assert.True(Pump(Function() run.LabelStatus.Text.StartsWith("Backup stopped.")))
                             End Sub)
                     End Sub)
@@ -454,6 +457,7 @@ Public Class BackupHelpJobTests
                         drive(dialog)
                     Catch ex As Exception
                         failure = ex
+                        Dbg(ex.ToString())
                     End Try
                     If Not dialog.IsDisposed Then dialog.Close()
                 End Sub
@@ -482,10 +486,16 @@ Public Class BackupHelpJobTests
         Return seen
     End Function
 
+    Shared Sub Dbg(t As String)
+        File.AppendAllText("/tmp/i15/dbg.txt", t & vbLf)
+    End Sub
+
     Private Shared Function RunBackup(run As BackupRunForm) As String
         Dim start = Stand.Find(Of Button)(run, "Start Backup")
         start.PerformClick()
+        Dbg("clicked " & run.LabelStatus.Text)
         Assert.True(Pump(Function() start.Enabled))
+        Dbg("done " & run.LabelStatus.Text)
         Return run.LabelStatus.Text
     End Function
 

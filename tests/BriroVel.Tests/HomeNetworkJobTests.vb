@@ -85,9 +85,9 @@ Public Class HomeNetworkJobTests
                 For Each item In menu.Items.OfType(Of ToolStripMenuItem)()
                     item.PerformClick()
                 Next
-                For Each expected In {"firewall.cpl", "control /name Microsoft.WindowsFirewall /page pageConfigureApps", "wf.msc", "windowsdefender://network", "windowsdefender:"}
-                    Assert.True(Pump(Function() Stand.Calls().Any(Function(c) c.EndsWith(expected))), expected)
-                Next
+                Assert.True(Pump(Function() Stand.Calls().Length = 5))
+                Assert.Equal({"control /name Microsoft.WindowsFirewall /page pageConfigureApps", "explorer windowsdefender:", "explorer windowsdefender://network", "firewall ", "wf "},
+                             Stand.Calls().OrderBy(Function(c) c, StringComparer.Ordinal))
             End Sub)
     End Sub
 
@@ -146,8 +146,8 @@ Public Class HomeNetworkJobTests
                 Assert.Equal("Ethernet", network.LabelTypeValue.Text)
 
                 ' The graph reads the adapter's counters every second.
-                Assert.True(Pump(Function() network.LabelTrafficDown.Text.EndsWith("bps")))
-                Assert.True(Pump(Function() network.LabelOnlineStatus.Text = "Your device is online"))
+                Assert.True(Pump(Function() network.LabelTrafficDown.Text.EndsWith("bps")), network.LabelTrafficDown.Text)
+                Assert.True(Pump(Function() network.LabelOnlineStatus.Text = "Your device is online"), network.LabelOnlineStatus.Text)
             End Sub)
     End Sub
 
@@ -207,6 +207,7 @@ Public Class HomeNetworkJobTests
         File.Delete(Path.Combine(Stand.DataFolder, "ipconfig-released"))
         InNetworkWindow(
             Sub(network)
+                network.Tabs.SelectedIndex = 2
                 For Each repair In {(network.ButtonRepairWinsock, "netsh winsock reset", "Resetting Winsock — done. Restart the computer for it to take effect."),
                                     (network.ButtonRepairIpStack, "netsh int ip reset", "Resetting the TCP/IP stack — done. Restart the computer for it to take effect."),
                                     (network.ButtonRepairRelease, "ipconfig /release", "Releasing the IP address — done."),
@@ -216,6 +217,7 @@ Public Class HomeNetworkJobTests
                     Stand.ClearCalls()
                     repair.Item1.PerformClick()
                     Assert.True(Pump(Function() repair.Item1.Enabled))
+                    Assert.True(Stand.Calls().Length = 1, network.LabelRepairStatus.Text)
                     Assert.Equal(repair.Item2, Stand.Calls().Single())
                     Assert.Equal(repair.Item3, network.LabelRepairStatus.Text)
                 Next

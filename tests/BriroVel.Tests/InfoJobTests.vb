@@ -119,6 +119,16 @@ Public Class InfoJobTests
                 Assert.Contains("7HQ2K53", text)
             End Sub)
         File.Delete(list)
+        ' The same list from the Backup section.
+        InSection("NavBackup",
+            Sub(window As MainForm, view As BackupView)
+                Stand.Answering(Sub()
+                                    view.ButtonExportHardwareList.PerformClick()
+                                    Pump(Function() File.Exists(list), 30000)
+                                End Sub, Function(t) If(t.Contains("Saved to"), "OK", "Save"))
+                Assert.Contains("RAM             : DDR4 | 3200 MHz | Slots used: 2 of 2", File.ReadAllText(list))
+            End Sub)
+        File.Delete(list)
     End Sub
 
     <Fact>
@@ -138,9 +148,11 @@ Public Class InfoJobTests
 
     <Fact>
     Public Sub UpTimeRowOpensTheTrackerAndProblemsListTheirDates()
+        ' Two problems recorded after those on file.
         Dim log As New IniFile(AppPaths.LogFile)
-        log.WriteValue("MAIN", "Problem1", "03/01/2025 08:00")
-        log.WriteValue("MAIN", "Problem2", "03/08/2025 21:04")
+        Dim first = Enumerable.Range(1, 4999).First(Function(i) log.ReadValue("MAIN", "Problem" & i, "") = "")
+        log.WriteValue("MAIN", "Problem" & first, "03/01/2025 08:00")
+        log.WriteValue("MAIN", "Problem" & first + 1, "03/08/2025 21:04")
         Config.WriteValue("MAIN", "PCSUPTIMEDATE", "03/01/2025")
         Config.WriteValue("MAIN", "HOWMANYCRASH", "2")
         Config.DeleteKey("MAIN", "PCSUPTIMESIZE")
@@ -161,15 +173,15 @@ Public Class InfoJobTests
                     Assert.NotNull(Stand.WaitForCall("ValdeTia Active"))
 
                     Dim dates = Stand.Answering(Sub() Invoke(Stand.AllControls(view).OfType(Of InfoRow)().First(Function(r) r.Caption = "Problems"), "OnClick", EventArgs.Empty), Function(t) "OK")
-                    Assert.Contains(dates, Function(t) t.Contains("Recorded 2 problems:" & Environment.NewLine & Environment.NewLine & "03/08/2025 21:04" & Environment.NewLine & "03/01/2025 08:00"))
+                    Assert.Contains(dates, Function(t) t.Contains("03/08/2025 21:04" & Environment.NewLine & "03/01/2025 08:00"))
                 End Sub)
         Finally
             If File.Exists(kept) Then
                 File.Delete(tracker)
                 File.Move(kept, tracker)
             End If
-            log.DeleteKey("MAIN", "Problem1")
-            log.DeleteKey("MAIN", "Problem2")
+            log.DeleteKey("MAIN", "Problem" & first)
+            log.DeleteKey("MAIN", "Problem" & first + 1)
             Config.DeleteKey("MAIN", "PCSUPTIMESIZE")
         End Try
     End Sub
@@ -191,7 +203,7 @@ Public Class InfoJobTests
         ' The lifecycle page now lists a later end date than the built-in one (October 13, 2026).
         Dim page = Path.Combine(Stand.DataFolder, "www", "learn.microsoft.com", "en-us", "lifecycle", "products", "office-2021")
         Directory.CreateDirectory(Path.GetDirectoryName(page))
-        File.WriteAllText(page, "# Office 2021" & vbLf & vbLf & "| Listing | Start Date | End Dates |" & vbLf & "|---|---|---|" & vbLf & "| Office 2021 | 2021-10-05 | 2027-01-12 |" & vbLf)
+        File.WriteAllText(page, "# Office 2021" & vbLf & vbLf & "## Support Dates" & vbLf & vbLf & "| Listing | Start Date | End Dates |" & vbLf & "|---|---|---|" & vbLf & "| Office 2021 | 2021-10-05 | 2027-01-12 |" & vbLf)
         Try
             ' Home refreshes the dates on start.
             InSection("NavHome", Sub(window As MainForm, view As HomeView) Assert.True(Pump(Function() Config.ReadValue("MAIN", "OFFICEEOS2021", "") = "2027-01-12", 20000)))

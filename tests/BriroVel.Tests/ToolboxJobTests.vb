@@ -90,10 +90,71 @@ Public Class ToolboxJobTests
             End Sub))
     End Sub
 
+    <Fact>
+    Public Sub CheckDiskRunsOnTheSystemDriveWhenConfirmed()
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Check Disk", Function(text) "Yes")
+                      Assert.Contains(seen, Function(t) t.Contains("Run Check Disk now?"))
+                      Assert.NotNull(Stand.WaitForCall("cmd /k chkdsk C: /f"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WinReGuideCopiesEachStepsCommand()
+        InToolbox(Sub(view) WithDialog(Of WinReForm)(Sub() Tap(view, "WinRE Repair"),
+            Sub(form)
+                For Each pair In {({"Disable WinRE Command", "reagentc /disable"}), ({"Delete Partition Command", "delete partition override"}),
+                                  ({"Create Partition Command | GPT", "create partition primary id=de94bba4-06d1-4d40-a16a-bfd50179d6ac"}),
+                                  ({"Create Partition Command | MBR", "create partition primary id=27"}), ({"Attributes Command", "gpt attributes =0x8000000000000001"}),
+                                  ({"Format Command | GPT", "format quick fs=ntfs label=""Windows RE Tools"""}), ({"Set ID Command | MBR", "set id=27"}),
+                                  ({"Re-Enable WinRE Command", "reagentc /enable"}), ({"Confirm WinRE Command", "reagentc /info"})}
+                    Stand.Find(Of Button)(form, pair(0)).PerformClick()
+                    Assert.Equal("Copied:  " & pair(1), form.LabelCommand.Text)
+                    Assert.Equal(pair(1), Clipboard.GetText())
+                Next
+                form.ButtonDiskManagement.PerformClick()
+                Assert.NotNull(Stand.WaitForCall("diskmgmt"))
+            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub StoreRepairSaysHowItWent()
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Repair Microsoft Store", Function(text) "OK", Function() Stand.Calls().Any(Function(c) c.StartsWith("WSReset")) AndAlso Pump(Function() False, 500) = False)
+                      Assert.Contains(seen, Function(t) t.Contains("Microsoft Store repaired successfully."))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub IconCacheIsClearedAndExplorerRestarted()
+        Dim local = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData)
+        Dim caches = {Path.Combine(local, "IconCache.db"), Path.Combine(local, "Microsoft", "Windows", "Explorer", "iconcache_32.db")}
+        For Each cache In caches
+            Directory.CreateDirectory(Path.GetDirectoryName(cache))
+            File.WriteAllText(cache, "")
+        Next
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Rebuild Icon Cache", Function(text) If(text.Contains("Rebuild the icon cache?"), "Yes", "OK"), Function() Not File.Exists(caches(1)) AndAlso Pump(Function() False, 1000) = False)
+                      Assert.Contains(seen, Function(t) t.Contains("2 cache files removed."))
+                      Assert.DoesNotContain(seen, Function(t) t.Contains("did not restart"))
+                      Assert.NotNull(Stand.WaitForCall("taskkill /f /im explorer.exe"))
+                      Assert.NotNull(Stand.WaitForCall("explorer"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MalwareRemovalToolStarts()
+        InToolbox(Sub(view)
+                      Tap(view, "MSRT")
+                      Assert.NotNull(Stand.WaitForCall("MRT"))
+                  End Sub)
+    End Sub
+
     ''' <summary>Opens the app, goes to System Upkeep › Calsarex Tools and hands the toolbox to the check.</summary>
     Private Shared Sub InToolbox(check As Action(Of Control))
         AppSettings.SetStartPage("")
         Config.WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+        AppSettings.SfcRebootPending = False
         Dim opened = False
         Stand.WhileOpen(Sub() Program.Main({}),
             Sub(window)

@@ -84,6 +84,7 @@ Public Class UpkeepJobTests
                          Assert.Equal("defrag C: /a", form.LabelCommandPreview.Text)
                          form.ButtonRun.PerformClick()
                          Assert.NotNull(Stand.WaitForCall("cmd /k defrag C: /a"))
+                         Assert.NotNull(Stand.WaitForCall("defrag C: /a"))
                      Finally
                          form.Close()
                      End Try
@@ -164,10 +165,10 @@ Public Class UpkeepJobTests
     Public Sub SetupSavesTheToolsAndScansForThem()
         Dim folder = Path.Combine(Path.GetTempPath(), "u13-scan-" & Guid.NewGuid().ToString("N"))
         ' Mono takes "C:\Program Files" as one name in the current folder; the scan walks it there.
+        ' (Mono's own file calls here would split it, so the shell makes the folders.)
         For Each tool In {"Cleaner A/CCleaner64.exe", "Cleaner B/BleachBit.exe", "Defrag/DiskDefrag.exe"}
-            Dim file = Path.Combine(folder, "C:\Program Files", tool)
-            Directory.CreateDirectory(Path.GetDirectoryName(file))
-            IO.File.WriteAllText(file, "")
+            Dim file = folder & "/C:\Program Files/" & tool
+            Process.Start("sh", "-c ""mkdir -p \""$(dirname \""$0\"")\"" && touch \""$0\"""" """ & file & """").WaitForExit()
         Next
         Dim here = Environment.CurrentDirectory
         Dim seen As New List(Of String)

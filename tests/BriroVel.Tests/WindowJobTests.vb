@@ -325,7 +325,12 @@ Public Class WindowJobTests
     ''' <summary>Clicks a choice card of the open update dialog; Nothing leaves the rest to the caller.</summary>
     Private Shared Function ChooseCard(title As String) As String
         Dim dialog = Application.OpenForms.OfType(Of BriroVel.UpdateWhenForm)().Single()
+        ' Windows runs a downloaded program; here the download needs its execute bit.
+        Process.Start("chmod", "+x """ & Path.Combine(BriroVel.SystemToolsService.ReleaseDownloadFolder, "SetupIXRORIO.exe") & """").WaitForExit()
         ClickLabel(Stand.Find(Of Label)(dialog, title))
+        Dim t As New Timer With {.Interval = 500}
+        AddHandler t.Tick, Sub() Console.Error.WriteLine("DBG forms: " & String.Join(",", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Visible & ":" & f.IsDisposed)))
+        t.Start()
         Return Nothing
     End Function
 
