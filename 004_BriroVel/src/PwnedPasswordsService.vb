@@ -63,7 +63,7 @@ Friend Module PwnedPasswordsService
 
 		Dim body As String
 		Try
-			body = Await Client.GetStringAsync(RangeUrl & prefix).ConfigureAwait(True)
+			body = Await Client.GetStringAsync(JalraRen.AppPaths.ServerUrl(RangeUrl & prefix)).ConfigureAwait(True)
 		Catch ex As TaskCanceledException
 			Return New BreachResult With {.Completed = False, .Problem = "The breach database didn't respond in time."}
 		Catch ex As HttpRequestException

@@ -150,6 +150,57 @@ Public Class ToolboxJobTests
                   End Sub)
     End Sub
 
+    <Fact>
+    Public Sub PasswordIsGeneratedAndCopied()
+        InPasswords(Sub(form)
+                        form.RadioRandom.Checked = True
+                        form.TrackLength.Value = 20
+                        form.ButtonGenerate.PerformClick()
+                        Dim first = form.TextPassword.Text
+                        form.ButtonGenerate.PerformClick()
+                        Assert.Equal(20, form.TextPassword.Text.Length)
+                        Assert.NotEqual(first, form.TextPassword.Text)
+                        form.ButtonCopy.PerformClick()
+                        Assert.Equal(form.TextPassword.Text, Clipboard.GetText())
+                        Assert.Equal("Copied", form.ButtonCopy.Text)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CrackTimesFollowLengthAndCharacterKinds()
+        InPasswords(Sub(form)
+                        form.TextPassword.Text = "letmein"
+                        Assert.Equal("Weak", form.LabelVerdict.Text)
+                        Assert.Equal({"46 days", "Instantly", "Instantly"}, TimeCells(form))
+                        Assert.Equal("Shorter than 8 characters: too short for any account.", form.LabelCaution.Text)
+                        form.TextPassword.Text = "Letmein42!"
+                        Assert.Equal("Strong", form.LabelVerdict.Text)
+                        Assert.Equal({"Millions of years", "9 years", "3 days"}, TimeCells(form))
+                        Assert.False(form.LabelCaution.Visible)
+                        form.TextPassword.Text = "20240517"
+                        Assert.Equal("Digits only: fine as a device PIN, far too easy to guess for an online account.", form.LabelCaution.Text)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BreachCheckSendsOnlyTheHashPrefix()
+        Dim requests = Path.Combine(Stand.DataFolder, "requests.log")
+        InPasswords(Sub(form)
+                        Dim check = Function(password As String)
+                                        form.TextPassword.Text = password
+                                        form.ButtonBreachCheck.PerformClick()
+                                        Pump(Function() form.ButtonBreachCheck.Enabled)
+                                        Return form.LabelBreachResult.Text
+                                    End Function
+                        Assert.Equal("Found in 1,000,000 known breaches — do not use this password.", check("letmein"))
+                        Assert.Equal("GET /api.pwnedpasswords.com/range/B7A87", File.ReadAllLines(requests).Last())
+                        Assert.Equal("Not found in any known breach.", check("Vq7!rPz2#Lm9wX"))
+                        Dim asked = File.ReadAllLines(requests).Length
+                        Assert.Equal("", check(""))
+                        Assert.Equal(asked, File.ReadAllLines(requests).Length)
+                    End Sub)
+    End Sub
+
     ''' <summary>Opens the app, goes to System Upkeep › Calsarex Tools and hands the toolbox to the check.</summary>
     Private Shared Sub InToolbox(check As Action(Of Control))
         AppSettings.SetStartPage("")
@@ -168,6 +219,24 @@ Public Class ToolboxJobTests
         Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
         Assert.True(opened)
     End Sub
+
+    ''' <summary>Opens Passwords from its row and hands its window, characters shown, to the check.</summary>
+    Private Shared Sub InPasswords(check As Action(Of PasswordToolsForm))
+        InToolbox(Sub(view)
+                      Tap(view, "Passwords")
+                      Dim form = Application.OpenForms.OfType(Of PasswordToolsForm)().Single()
+                      Try
+                          form.CheckShow.Checked = True
+                          check(form)
+                      Finally
+                          form.Close()
+                      End Try
+                  End Sub)
+    End Sub
+
+    Private Shared Function TimeCells(form As PasswordToolsForm) As String()
+        Return CType(form.GetType().GetField("_timeValues", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), IEnumerable(Of Control)).Select(Function(c) c.Text).ToArray()
+    End Function
 
     ''' <summary>A left click on the toolbox row of that title.</summary>
     Private Shared Sub Tap(view As Control, title As String)

@@ -164,12 +164,10 @@ Public Class UpkeepJobTests
     <Fact>
     Public Sub SetupSavesTheToolsAndScansForThem()
         Dim folder = Path.Combine(Path.GetTempPath(), "u13-scan-" & Guid.NewGuid().ToString("N"))
-        ' Mono takes "C:\Program Files" as one name in the current folder; the scan walks it there.
-        ' (Mono's own file calls here would split it, so the shell makes the folders.)
-        For Each tool In {"Cleaner A/CCleaner64.exe", "Cleaner B/BleachBit.exe", "Defrag/DiskDefrag.exe"}
-            Dim file = folder & "/C:\Program Files/" & tool
-            Process.Start("sh", "-c ""mkdir -p \""$(dirname \""$0\"")\"" && touch \""$0\"""" """ & file & """").WaitForExit()
-        Next
+        ' The scan walks "C:\Program Files", which Mono finds as one name in the current folder.
+        Directory.CreateDirectory(folder)
+        Process.Start(New ProcessStartInfo("sh", "-c ""cd '" & folder & "' && mkdir -p 'C:\Program Files/Cleaner A' 'C:\Program Files/Cleaner B' 'C:\Program Files/Defrag' && " &
+            "touch 'C:\Program Files/Cleaner A/CCleaner64.exe' 'C:\Program Files/Cleaner B/BleachBit.exe' 'C:\Program Files/Defrag/DiskDefrag.exe'""") With {.UseShellExecute = False}).WaitForExit()
         Dim here = Environment.CurrentDirectory
         Dim seen As New List(Of String)
         InUpkeep(Sub(window, view)
@@ -223,6 +221,67 @@ Public Class UpkeepJobTests
                        Assert.Contains("vc_redist_x64 ", Stand.Calls())
                        Assert.Contains(File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")), Function(l) l.StartsWith("GET /downloads.example/download/apps/vc_redist_x64.exe"))
                    End Sub)
+    End Sub
+
+#End Region
+
+#Region "WinGet"
+
+    <Fact>
+    Public Sub WinGetListsUpdatesAndUpdatesTheTickedOne()
+        WinGetPackages()
+        InWinGet(Sub(view, form, table, count)
+                     Assert.Equal("Available updates: 2", count.Text)
+                     Assert.Equal({"Mozilla Firefox", "7-Zip"}, table.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Name").Value)))
+                     table.Rows(1).Cells("Sel").Value = True
+                     GridButton(form, "Update selected").PerformClick()
+                     Assert.True(Pump(Function() count.Text.StartsWith("Updated 1 package(s)"), 20000))
+                     Assert.NotNull(Stand.WaitForCall("winget upgrade --id 7zip.7zip --silent --disable-interactivity"))
+                     GridButton(form, "Reload").PerformClick()
+                     Assert.True(Pump(Function() count.Text = "Available updates: 1"))
+                 End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WinGetHidesUninstallsAndSearchesThenInstalls()
+        WinGetPackages()
+        Config.DeleteKey("WINGET", "HIDDEN")
+        InWinGet(Sub(view, form, table, count)
+                     RowMenu(table, 0, "Hide from updates")
+                     Assert.Equal("Available updates: 1 — 1 hidden", count.Text)
+                     Assert.Equal("Mozilla.Firefox", Config.ReadValue("WINGET", "HIDDEN", ""))
+                     Stand.Find(Of CheckBox)(form, "Show hidden").Checked = True
+                     RowMenu(table, 0, "Show in updates again")
+                     Assert.Equal("Available updates: 2", count.Text)
+
+                     Dim seen = Stand.Answering(Sub()
+                                                    RowMenu(table, 1, "Uninstall…")
+                                                    Pump(Function() count.Text.StartsWith("Removed"), 20000)
+                                                End Sub, Function(text) "Yes")
+                     Assert.Contains(seen, Function(t) t.Contains("Uninstall 7-Zip"))
+                     Assert.Equal("Removed 1 package(s).", count.Text)
+
+                     Stand.AllControls(form).OfType(Of TextBox)().First().Text = "WhatsApp"
+                     Stand.Find(Of Button)(form, "Search").PerformClick()
+                     Assert.True(Pump(Function() count.Text.StartsWith("1 result(s) for ""WhatsApp""")))
+                     Assert.NotNull(Stand.WaitForCall("winget search WhatsApp --source msstore"))
+                     table.Rows(0).Cells("Sel").Value = True
+                     GridButton(form, "Update selected").PerformClick()
+                     Assert.True(Pump(Function() count.Text.StartsWith("Installed 1 package(s)"), 20000))
+                     Assert.NotNull(Stand.WaitForCall("winget install --id 9NKSQGP7F2NH --source msstore --silent"))
+
+                     Stand.Find(Of CheckBox)(form, "Optional list").Checked = True
+                     Assert.Equal(16, table.Rows.Count)
+                 End Sub)
+        Config.DeleteKey("WINGET", "HIDDEN")
+    End Sub
+
+    <Fact>
+    Public Sub WinGetRightClickUpgradesAllInAnElevatedConsole()
+        InUpkeep(Sub(window, view)
+                     RightClick(view.ButtonWinGet)
+                     Assert.NotNull(Stand.WaitForCall("cmd /k winget upgrade --include-pinned --all --accept-source-agreements --accept-package-agreements --include-unknown"))
+                 End Sub)
     End Sub
 
 #End Region
@@ -319,6 +378,45 @@ Public Class UpkeepJobTests
         Dim at As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
         Raise(target, "OnMouseDown", at)
         Raise(target, "OnMouseUp", at)
+    End Sub
+
+    ''' <summary>The stand-in PC's winget packages: two with updates, one current, two only in the catalogue.</summary>
+    Private Shared Sub WinGetPackages()
+        File.WriteAllLines(Path.Combine(Stand.DataFolder, "winget-packages.txt"), {"Mozilla Firefox|Mozilla.Firefox|128.0|131.0|winget",
+            "7-Zip|7zip.7zip|23.01|24.08|winget", "Notepad++|Notepad++.Notepad++|8.6.9|8.6.9|winget",
+            "VLC media player|VideoLAN.VLC||3.0.21|winget", "WhatsApp|9NKSQGP7F2NH||Unknown|msstore"})
+    End Sub
+
+    ''' <summary>System Upkeep's WinGet button, then the check on the window once it has listed the updates.</summary>
+    Private Sub InWinGet(check As Action(Of SystemUpkeepView, Form, DataGridView, Label))
+        InUpkeep(Sub(window, view)
+                     Click(view.ButtonWinGet)
+                     Dim form = Application.OpenForms.OfType(Of WinGetUpdatesForm)().Single()
+                     Try
+                         Dim count = Stand.AllControls(form).OfType(Of Label)().First(Function(l) l.Text.StartsWith("Checking for Updates") OrElse l.Text.StartsWith("Available"))
+                         count = Stand.AllControls(form).OfType(Of Label)().Single(Function(l) l IsNot count AndAlso l.Text = "" OrElse l.Text.StartsWith("Available updates"))
+                         Assert.True(Pump(Function() count.Text.StartsWith("Available updates")))
+                         check(view, form, Stand.AllControls(form).OfType(Of DataGridView)().Single(), count)
+                     Finally
+                         form.Close()
+                     End Try
+                 End Sub)
+    End Sub
+
+    Private Shared Function GridButton(form As Form, caption As String) As Button
+        Return Stand.AllControls(form).OfType(Of Button)().Single(Function(b) b.Text.EndsWith("  " & caption))
+    End Function
+
+    ''' <summary>Right-clicks a row of the grid and picks an entry of the menu that opens.</summary>
+    Private Shared Sub RowMenu(table As DataGridView, row As Integer, entry As String)
+        Dim cell = table.GetCellDisplayRectangle(1, row, False)
+        Raise(table, "OnMouseDown", New MouseEventArgs(MouseButtons.Right, 1, cell.X + 2, cell.Y + 2, 0))
+        Dim key = GetType(Control).GetField("MouseDownEvent", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim handlers = CType(GetType(System.ComponentModel.Component).GetProperty("Events", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(table), System.ComponentModel.EventHandlerList)
+        Dim closure = handlers(key).GetInvocationList().Last().Target
+        Dim menu = closure.GetType().GetFields().Select(Function(f) f.GetValue(closure)).OfType(Of ContextMenuStrip)().Single()
+        menu.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = entry AndAlso i.Visible).PerformClick()
+        Application.DoEvents()
     End Sub
 
     Private Shared Sub Click(target As Control)

@@ -146,9 +146,9 @@ Public Class WindowJobTests
     Public Sub ANewerReleaseIsDownloadedAndUpdateNowRunsIt()
         ServeNewerRelease()
         Stand.ClearCalls()
-        Dim seen = Stand.Answering(
-            Sub() WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() window.IsDisposed, 20))),
-            Function(text) ChooseCard("Update Now"))
+        Dim closedItself = False
+        Dim seen = Stand.Answering(Sub() closedItself = RunMain(20), Function(text) ChooseCard("Update Now"))
+        Assert.True(closedItself)
         Assert.Contains("Calsarex Computers has released a new version", seen.Single())
         Assert.NotNull(Stand.WaitForCall("SetupIXRORIO /silent /LAUNCH=1"))
     End Sub
@@ -158,12 +158,13 @@ Public Class WindowJobTests
         ServeNewerRelease()
         Stand.ClearCalls()
         Dim seen = Stand.Answering(
-            Sub() WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() Config.ReadValue("MAIN", "PENDINGUPDATE") <> "", 20))),
+            Sub() RunMain(5),
             Function(text) If(text.Contains("Install When IXRORIO Next Opens"), ChooseCard("Install When IXRORIO Next Opens"), "OK"))
         Assert.Contains("The update will install the next time", seen.Last())
-        Assert.Null(Stand.WaitForCall("SetupIXRORIO"))
+        Assert.DoesNotContain(Stand.Calls(), Function(c) c.StartsWith("SetupIXRORIO"))
         ' The next start runs the parked installer and closes.
-        BriroVel.Program.Main({})
+        Process.Start("chmod", "+x """ & Config.ReadValue("MAIN", "PENDINGUPDATE") & """").WaitForExit()
+        Assert.True(RunMain(10))
         Assert.NotNull(Stand.WaitForCall("SetupIXRORIO /silent /LAUNCH=1"))
         Assert.Equal("", Config.ReadValue("MAIN", "PENDINGUPDATE"))
     End Sub
@@ -171,9 +172,7 @@ Public Class WindowJobTests
     <Fact>
     Public Sub ACancelledUpdateRemovesItsDownload()
         ServeNewerRelease()
-        Dim seen = Stand.Answering(
-            Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 3)),
-            Function(text) "Cancel")
+        Dim seen = Stand.Answering(Sub() RunMain(4), Function(text) "Cancel")
         Assert.Contains("Calsarex Computers has released a new version", seen.Single())
         Assert.False(Directory.Exists(BriroVel.SystemToolsService.ReleaseDownloadFolder))
         Assert.Equal("", Config.ReadValue("MAIN", "PENDINGUPDATE"))
@@ -201,7 +200,7 @@ Public Class WindowJobTests
         Serve("downloads.example/download/ixrorio/ixrorio23/IXRORIOData.ini", "[MAIN]" & vbCrLf & "VERSION23=23.12.24" & vbCrLf & "SERVERUPDATE.TXT=12/24/2026" & vbCrLf)
         WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() File.ReadAllText(BriroVel.AppPaths.ServerDataFile).Contains("VERSION23=23.12.24"))))
         Serve("downloads.example/download/ixrorio/ixrorio23/IXRORIOData.ini", "[MAIN]" & vbCrLf & "TECH2=Nobody" & vbCrLf)
-        WhileMainOpen(Sub(window) WaitFor(Function() False, 3))
+        RunMain(3)
         Assert.Contains("VERSION23=23.12.24", File.ReadAllText(BriroVel.AppPaths.ServerDataFile))
     End Sub
 
@@ -210,7 +209,7 @@ Public Class WindowJobTests
         Dim pings = Path.Combine(Stand.DataFolder, "pings.log")
         File.Delete(pings)
         Dim id = BriroVel.AppSettings.InstallId
-        WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() File.Exists(pings))))
+        RunMain(2)
         Assert.True(WaitFor(Function() File.ReadAllLines(pings).Length = 2))
         Assert.StartsWith("open id=" & id & " version=23.00.0826 build=32 ", File.ReadAllLines(pings)(0))
         Assert.StartsWith("closed id=" & id, File.ReadAllLines(pings)(1))
@@ -219,7 +218,7 @@ Public Class WindowJobTests
         Config.WriteValue("MAIN", "USAGEHEARTBEAT", "0")
         File.Delete(pings)
         Try
-            WhileMainOpen(Sub(window) WaitFor(Function() False, 2))
+            RunMain(2)
             WaitFor(Function() False, 1)
             Assert.False(File.Exists(pings))
         Finally
@@ -241,7 +240,7 @@ Public Class WindowJobTests
         Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", missing)
         Try
             Dim seen = Stand.Answering(
-                Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 3)),
+                Sub() RunMain(3),
                 Function(text) If(text.Contains("Would you like this fixed now?"), "Yes", "OK"))
             Assert.Contains("This PC cannot save to the desktop.", seen(0))
             Assert.Contains(missing & vbCrLf & vbCrLf & "and that folder does not exist", seen(0))
@@ -256,12 +255,12 @@ Public Class WindowJobTests
     Public Sub ARepairCutShortByARestartReopensOnce()
         Config.WriteValue("MAIN", "DISMREBOOT", "1")
         Config.WriteValue("MAIN", "WINGETREBOOT", "1")
-        Dim seen = Stand.Answering(Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 1)),
+        Dim seen = Stand.Answering(Sub() RunMain(2),
                                    Function(text) If(text.Contains("DISM"), "Close", "No"))
         Assert.Equal(2, seen.Count)
         Assert.StartsWith("IXRORIO | DISM", seen(0))
         Assert.Contains("Continue updating apps with WinGet?", seen(1))
-        Assert.Empty(Stand.Answering(Sub() WhileMainOpen(Sub(window) WaitFor(Function() False, 1))))
+        Assert.Empty(Stand.Answering(Sub() RunMain(2)))
     End Sub
 
     ' ----- helpers -----
@@ -269,17 +268,43 @@ Public Class WindowJobTests
     ''' <summary>Program.Main as the user starts it; the check gets the main window while it is open.</summary>
     Private Shared Sub WhileMainOpen(check As Action(Of BriroVel.MainForm), Optional args As String() = Nothing)
         Dim opened = False
-        ' Each start is a new run of the program: what it does once per run is due again.
-        For Each once In {"ReleaseUpdateFlow._autoRunDone", "DesktopWatch._told"}
-            Dim parts = once.Split("."c)
-            GetType(BriroVel.MainForm).Assembly.GetType("BriroVel." & parts(0)).GetField(parts(1), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
-        Next
+        NewRun()
         Stand.WhileOpen(Sub() BriroVel.Program.Main(If(args, New String() {})),
                         Sub(window)
                             opened = True
                             check(DirectCast(window, BriroVel.MainForm))
                         End Sub)
         Assert.True(opened)
+    End Sub
+
+    ''' <summary>
+    ''' Program.Main as the user starts it, left to run for the seconds given (start-up work and its
+    ''' dialogs); then its window is closed as the user would. True when it closed itself before.
+    ''' </summary>
+    Private Shared Function RunMain(seconds As Integer) As Boolean
+        NewRun()
+        Dim closedByUser = False
+        Dim until = DateTime.UtcNow.AddSeconds(seconds)
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick,
+                Sub()
+                    If DateTime.UtcNow < until OrElse Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Modal) Then Return
+                    timer.Stop()
+                    closedByUser = True
+                    Application.OpenForms.OfType(Of BriroVel.MainForm)().Single().Close()
+                End Sub
+            timer.Start()
+            BriroVel.Program.Main({})
+        End Using
+        Return Not closedByUser
+    End Function
+
+    ''' <summary>Each start is a new run of the program: what it does once per run is due again.</summary>
+    Private Shared Sub NewRun()
+        For Each once In {"ReleaseUpdateFlow._autoRunDone", "DesktopWatch._told"}
+            Dim parts = once.Split("."c)
+            GetType(BriroVel.MainForm).Assembly.GetType("BriroVel." & parts(0)).GetField(parts(1), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, False)
+        Next
     End Sub
 
     Private Shared Function View(Of T As Control)(window As Form) As T
@@ -328,9 +353,6 @@ Public Class WindowJobTests
         ' Windows runs a downloaded program; here the download needs its execute bit.
         Process.Start("chmod", "+x """ & Path.Combine(BriroVel.SystemToolsService.ReleaseDownloadFolder, "SetupIXRORIO.exe") & """").WaitForExit()
         ClickLabel(Stand.Find(Of Label)(dialog, title))
-        Dim t As New Timer With {.Interval = 500}
-        AddHandler t.Tick, Sub() Console.Error.WriteLine("DBG forms: " & String.Join(",", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Visible & ":" & f.IsDisposed)))
-        t.Start()
         Return Nothing
     End Function
 
