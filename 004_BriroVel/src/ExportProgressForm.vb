@@ -24,6 +24,7 @@ Friend Class ExportProgressForm
     Private _archive As String
     Private _alongside As String
     Private _done As Integer
+    Private _failure As Exception
 
     ''' <summary>What the Export System Log job returned, set just before the form closes.</summary>
     Friend ExportResult As ProcessRunner.ProcessResult
@@ -84,9 +85,10 @@ Friend Class ExportProgressForm
             ' window appears.
             dialog._logName = logName
             dialog._destination = destination
-            ' ShowDialog returns only after OnShown closes the window. If the job threw,
-            ' ExportResult is left unset and that is what the caller receives.
+            ' ShowDialog returns only after OnShown closes the window. If the job threw, the
+            ' caller receives its exception.
             dialog.ShowDialog(ownerWindow)
+            If dialog._failure IsNot Nothing Then Throw dialog._failure
             Return dialog.ExportResult
         End Using
     End Function
@@ -98,6 +100,7 @@ Friend Class ExportProgressForm
             dialog._archive = archive
             dialog._alongside = alongside
             dialog.ShowDialog(ownerWindow)
+            If dialog._failure IsNot Nothing Then Throw dialog._failure
             Return dialog.ZipResult
         End Using
     End Function
@@ -115,8 +118,6 @@ Friend Class ExportProgressForm
 
     Protected Overrides Async Sub OnShown(e As EventArgs)
         MyBase.OnShown(e)
-
-        Dim failure As Exception = Nothing
 
         Try
             If Me._job = Job.ExportLog Then
@@ -142,7 +143,7 @@ Friend Class ExportProgressForm
                 Me.ZipResult = Await Task.Run(Function() SystemToolsService.ZipDumpFiles(Me._dumps, Me._archive, Me._alongside, reporter))
             End If
         Catch ex As Exception
-            failure = ex
+            Me._failure = ex
         End Try
 
         ' The job is over; hand the interface back the same instant.

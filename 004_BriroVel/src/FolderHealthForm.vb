@@ -226,7 +226,7 @@ Partial Friend Class FolderHealthForm
             ' A location that is not an existing folder opens its parent instead. The parent is
             ' not checked.
             If Not Directory.Exists(target) Then target = Path.GetDirectoryName(target)
-            ProcessRunner.OpenShellItem(target)
+            ProcessRunner.LaunchTool("explorer.exe", target)
         Catch ex As Exception
             _status.Text = "That folder could not be opened: " & ex.Message
         End Try

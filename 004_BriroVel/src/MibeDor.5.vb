@@ -78,7 +78,7 @@ Partial Friend Class MibeDor
             Try
                 ' The export has already succeeded, so a failure to open the folder is
                 ' ignored.
-                ProcessRunner.OpenShellItem(Path.GetDirectoryName(chosen))
+                ProcessRunner.LaunchTool("explorer.exe", Path.GetDirectoryName(chosen))
             Catch
             End Try
         End If

@@ -22,7 +22,6 @@ Public Class BackupHelpJobTests
                 InDialog(Of BackupProfileForm)(
                     Sub() view.ButtonManageBackupProfiles.PerformClick(),
                     Sub(profiles)
-                        Dbg("profiles")
                         Dim boxes = Stand.AllControls(profiles).OfType(Of TextBox)().ToList()
                         boxes(0).Text = "Letters"
                         boxes(1).Text = target
@@ -33,11 +32,9 @@ Public Class BackupHelpJobTests
                         InDialog(Of BackupRunForm)(
                             Sub() Stand.Find(Of Button)(profiles, "Back Up Now").PerformClick(),
                             Sub(run)
-                                Dbg("run")
                                 Assert.True(Pump(Function() Summary(run).Contains("You'll need about 11 bytes of free space")))
                                 Assert.Contains("Copy 1 folder from Letters to " & target, Summary(run))
                                 Assert.Equal("Backup complete. 2 copied, 2 verified", RunBackup(run))
-                                Dbg("ran")
                                 Assert.Equal("second", File.ReadAllText(Path.Combine(target, "Letters", "old", "b.txt")))
                                 Assert.Equal("Backup complete. 0 copied, 2 unchanged, 0 verified", RunBackup(run))
                                 File.WriteAllText(Path.Combine(source, "a.txt"), "changed")
@@ -133,10 +130,10 @@ Public Class BackupHelpJobTests
     <Fact>
     Public Sub StartupRecoveryKeyOfferPrintsOrIsDeclined()
         Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
-        Dim printed = AnswerOffer("Print It")
+        Dim printed = AnswerOffer("Print It", Function(seen) seen.Count > 1)
         Assert.Contains(printed, Function(t) t.Contains("There is no printer set up on this PC."))
         Assert.Equal("", Config.ReadValue("MAIN", "RECOVERYKEYASKED", ""))
-        AnswerOffer("No Thanks")
+        AnswerOffer("No Thanks", Function(seen) Config.ReadValue("MAIN", "RECOVERYKEYASKED", "") = "1")
         Assert.Equal("1", Config.ReadValue("MAIN", "RECOVERYKEYASKED", ""))
         Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
     End Sub
@@ -169,6 +166,7 @@ Public Class BackupHelpJobTests
                 Dim seen = ClickAndWait(view.ButtonDownloadRelease, Function() Config.ReadValue("MAIN", "PENDINGUPDATE", "").Length > 0,
                                         Function(t) If(t.Contains("Next Opens"), "Install When IXRORIO Next Opens", "OK"))
                 Assert.True(File.Exists(Config.ReadValue("MAIN", "PENDINGUPDATE", "")))
+                Assert.Contains(seen, Function(t) t.Contains("The update will install the next time BriroVel is opened."))
             End Sub)
         Config.DeleteKey("MAIN", "PENDINGUPDATE")
         SystemToolsService.RemoveReleaseDownloadFolder()
@@ -403,7 +401,8 @@ Public Class BackupHelpJobTests
     Public Sub NewReleaseAtStartInstallsAtTheNextStart()
         Config.DeleteKey("MAIN", "PENDINGUPDATE")
         Using release = Published("version23.txt", "33")
-            Dim seen = Stand.Answering(Sub() Stand.WhileOpen(Sub() Program.Main({}), Sub(w) Pump(Function() Config.ReadValue("MAIN", "PENDINGUPDATE", "").Length > 0, 20000)),
+            ReleaseAutoCheck(False)
+            Dim seen = Choosing(Sub() Stand.WhileOpen(Sub() Program.Main({}), Sub(w) Pump(Function() Config.ReadValue("MAIN", "PENDINGUPDATE", "").Length > 0, 20000)),
                                        Function(t) If(t.Contains("Next Opens"), "Install When IXRORIO Next Opens", "OK"))
             Assert.True(File.Exists(Config.ReadValue("MAIN", "PENDINGUPDATE", "")))
         End Using
@@ -457,7 +456,6 @@ Public Class BackupHelpJobTests
                         drive(dialog)
                     Catch ex As Exception
                         failure = ex
-                        Dbg(ex.ToString())
                     End Try
                     If Not dialog.IsDisposed Then dialog.Close()
                 End Sub
@@ -468,34 +466,57 @@ Public Class BackupHelpJobTests
         Assert.True(shown)
     End Sub
 
-    ''' <summary>Starts the program with C: encrypted and answers its recovery-key offer with the card or button named.</summary>
-    Private Shared Function AnswerOffer(choice As String) As List(Of String)
+    ''' <summary>Starts the program with C: encrypted and answers its recovery-key offer with the card named, and OK to what follows.</summary>
+    Private Shared Function AnswerOffer(choice As String, answered As Func(Of List(Of String), Boolean)) As List(Of String)
         Dim seen As New List(Of String)
         Stand.WhileOpen(Sub() Program.Main({}),
-            Sub(window)
-                InDialog(Of RecoveryKeyPromptForm)(Sub() Pump(Function() Application.OpenForms.OfType(Of RecoveryKeyPromptForm)().Any(), 20000),
-                    Sub(prompt)
-                        Dim target = Stand.AllControls(prompt).First(Function(c) c.Text = choice)
-                        seen.AddRange(Stand.Answering(Sub()
-                                                          target.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
-                                                          Pump(Function() prompt.IsDisposed OrElse Not prompt.Visible, 3000)
-                                                          Pump(Function() False, 1500)
-                                                      End Sub, Function(t) "OK"))
-                    End Sub)
-            End Sub)
+            Sub(window) Choosing(Sub() Pump(Function() answered(seen), 20000), Function(t) If(t.Contains("This Drive Is Encrypted"), choice, "OK"), seen))
         Return seen
     End Function
 
-    Shared Sub Dbg(t As String)
-        File.AppendAllText("/tmp/i15/dbg.txt", t & vbLf)
+    ''' <summary>
+    ''' Stand.Answering for windows whose choices are cards rather than buttons: the control
+    ''' with the answered text is clicked. Texts seen go into the list given.
+    ''' </summary>
+    Private Shared Function Choosing(action As Action, answer As Func(Of String, String), Optional seen As List(Of String) = Nothing) As List(Of String)
+        seen = If(seen, New List(Of String))
+        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
+        Using timer As New Timer With {.Interval = 100}
+            AddHandler timer.Tick,
+                Sub()
+                    For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f) AndAlso f.Visible AndAlso f.Modal).ToList()
+                        known.Add(dialog)
+                        Dim message = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                        Dim text = dialog.Text & vbLf & If(message Is Nothing, "", CStr(message.GetValue(dialog)) & vbLf) & Stand.AllText(dialog)
+                        seen.Add(text)
+                        Dim choice = answer(text)
+                        Dim target = Stand.AllControls(dialog).FirstOrDefault(Function(c) c.Text.Replace("&", "") = choice)
+                        If TypeOf target Is Button Then
+                            DirectCast(target, Button).PerformClick()
+                            If DirectCast(target, Button).DialogResult <> DialogResult.None Then dialog.DialogResult = DirectCast(target, Button).DialogResult
+                        ElseIf target IsNot Nothing Then
+                            target.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
+                        Else
+                            dialog.Close()
+                        End If
+                    Next
+                End Sub
+            timer.Start()
+            action()
+            timer.Stop()
+        End Using
+        Return seen
+    End Function
+
+    ''' <summary>Sets whether this session's automatic release check has run (it runs once a session).</summary>
+    Private Shared Sub ReleaseAutoCheck(done As Boolean)
+        GetType(SystemToolsService).Assembly.GetType("BriroVel.ReleaseUpdateFlow").GetField("_autoRunDone", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, done)
     End Sub
 
     Private Shared Function RunBackup(run As BackupRunForm) As String
         Dim start = Stand.Find(Of Button)(run, "Start Backup")
         start.PerformClick()
-        Dbg("clicked " & run.LabelStatus.Text)
         Assert.True(Pump(Function() start.Enabled))
-        Dbg("done " & run.LabelStatus.Text)
         Return run.LabelStatus.Text
     End Function
 
@@ -515,7 +536,7 @@ Public Class BackupHelpJobTests
     End Function
 
     Private Shared Function ClickAndWait(button As Button, condition As Func(Of Boolean), answer As Func(Of String, String)) As List(Of String)
-        Return Stand.Answering(Sub()
+        Return Choosing(Sub()
                                    button.PerformClick()
                                    Pump(condition, 20000)
                                End Sub, answer)

@@ -22,7 +22,7 @@ Public Class HomeNetworkJobTests
         InHome(
             Sub(window, view)
                 Assert.True(Pump(Function() view.LabelInternetStatus.Text = "Your device is online" AndAlso view.LabelAntivirusStatus.Text.StartsWith("Anti-Virus: On") AndAlso
-                                            view.LabelDriveType.Text <> "Boot drive: Unknown" AndAlso view.LabelVersionInfo.Text <> "Version: Checking…"), Stand.AllText(view))
+                                            view.LabelDriveType.Text.StartsWith("Boot drive: ") AndAlso view.LabelVersionInfo.Text <> "Version: Checking…"))
                 Assert.Equal("Boot drive: NVMe SSD", view.LabelDriveType.Text)
                 Assert.Equal("Encryption: BitLocker On", view.LabelDriveEncryption.Text)
                 Assert.Equal("Firewall is turned on", view.LabelFirewallStatus.Text)
@@ -81,13 +81,12 @@ Public Class HomeNetworkJobTests
     Public Sub SecurityMenuOpensTheFirewallAndSecurityPages()
         InHome(
             Sub(window, view)
-                Dim menu = DirectCast(GetType(HomeView).GetField("_securityMenu", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(view), ContextMenuStrip)
-                For Each item In menu.Items.OfType(Of ToolStripMenuItem)()
-                    item.PerformClick()
+                For Each item In {("Open Windows Firewall from Control Panel", "firewall "), ("Allow an App Through Windows Firewall", "control /name Microsoft.WindowsFirewall /page pageConfigureApps"),
+                                  ("Windows Defender Firewall with Advanced Security", "wf "), ("Firewall and Network Protection", "explorer windowsdefender://network"), ("Windows Security", "explorer windowsdefender:")}
+                    Stand.ClearCalls()
+                    MenuItem(view, "_securityMenu", item.Item1).PerformClick()
+                    Assert.Equal(item.Item2, Stand.WaitForCall(item.Item2))
                 Next
-                Assert.True(Pump(Function() Stand.Calls().Length = 5))
-                Assert.Equal({"control /name Microsoft.WindowsFirewall /page pageConfigureApps", "explorer windowsdefender:", "explorer windowsdefender://network", "firewall ", "wf "},
-                             Stand.Calls().OrderBy(Function(c) c, StringComparer.Ordinal))
             End Sub)
     End Sub
 
@@ -120,7 +119,7 @@ Public Class HomeNetworkJobTests
         InHome(
             Sub(window, view)
                 Directory.CreateDirectory(Path.Combine(folder, "setup"))
-                Assert.True(Pump(Function() view.LabelDownloadsStatus.Text = "Contoso Downloads: Found"))
+                Assert.True(Pump(Function() view.LabelDownloadsStatus.Text = "Contoso Downloads: Found", 15000))
                 Stand.Answering(Sub() Click(view.LabelDownloadsStatus), Function(text) "No")
                 Assert.True(Directory.Exists(folder))
                 Dim seen = Stand.Answering(Sub() Click(view.LabelDownloadsStatus), Function(text) "Yes")

@@ -201,6 +201,123 @@ Public Class ToolboxJobTests
                     End Sub)
     End Sub
 
+    <Fact>
+    Public Sub LockScreenTurnsOffAndBackOn()
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\Policies\Microsoft\Windows").Dispose()
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Policies\Microsoft\Windows\Personalization", False)
+        Dim policy = Function() Fresh("HKEY_LOCAL_MACHINE\SOFTWARE\Policies\Microsoft\Windows\Personalization", "NoLockScreen")
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Disable Lock Screen", Function(text) "Yes", Function() Equals(policy(), 1))
+                      Assert.Contains(seen, Function(t) t.Contains("You'll be asked to approve the change."))
+                      Assert.Equal(1, policy())
+                      TapAnswering(view, "Enable Lock Screen", Function(text) "Yes", Function() Equals(policy(), 0))
+                      Assert.Equal(0, policy())
+                      Assert.Contains(Stand.AllControls(view), Function(c) c.Text = "Disable Lock Screen")
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SharingStatusShowsTheServerAndClientSettings()
+        InSmb(Sub(form)
+                  Assert.Contains("EnableSMB1Protocol       : False", form.TextStatus.Text)
+                  Assert.Contains("EnableInsecureGuestLogons : False", form.TextStatus.Text)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GuestLogonsAreAllowedThenBlocked()
+        InSmb(Sub(form)
+                  For Each pair In {({"Allow Insecure Guest Logons", "True"}), ({"Block Insecure Guest Logons", "False"})}
+                      Stand.Answering(Sub()
+                                          Stand.Find(Of Button)(form, pair(0)).PerformClick()
+                                          Pump(Function() form.TextStatus.Text.Contains("EnableInsecureGuestLogons : " & pair(1)))
+                                      End Sub, Function(text) "Yes")
+                      Assert.Contains("EnableInsecureGuestLogons : " & pair(1), form.TextStatus.Text)
+                  Next
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PrinterDriverPolicyIsRelaxedThenEnforced()
+        InSmb(Sub(form)
+                  Assert.Contains("RestrictDriverInstallationToAdministrators : (not set: administrators only)", form.TextStatus.Text)
+                  For Each pair In {({"Relax Printer Driver Install Policy", "0"}), ({"Enforce Printer Driver Install Policy", "1"})}
+                      Stand.Answering(Sub()
+                                          Stand.Find(Of Button)(form, pair(0)).PerformClick()
+                                          Pump(Function() Fresh("HKEY_LOCAL_MACHINE\SOFTWARE\Policies\Microsoft\Windows NT\Printers\PointAndPrint", "RestrictDriverInstallationToAdministrators") IsNot Nothing AndAlso
+                                                          form.TextStatus.Text.EndsWith("Administrators : " & pair(1)))
+                                      End Sub, Function(text) "Yes")
+                      Assert.EndsWith("Administrators : " & pair(1), form.TextStatus.Text)
+                  Next
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Windows11BypassIsSetThenRemoved()
+        Dim upgrade = Function() Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\Setup\MoSetup", "AllowUpgradesWithUnsupportedTPMOrCPU", Nothing)
+        Registry.LocalMachine.CreateSubKey("SYSTEM\Setup\MoSetup").DeleteValue("AllowUpgradesWithUnsupportedTPMOrCPU", False)
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Windows® 11 Bypass", Function(text) If(text.Contains("Continue?"), "Yes", "OK"))
+                      Assert.Contains(seen, Function(t) t.Contains("The bypass is on."))
+                      Assert.Equal(1, upgrade())
+                      Assert.Equal(1, Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\Setup\LabConfig", "BypassTPMCheck", Nothing))
+                      seen = TapAnswering(view, "Remove Windows® 11 Bypass", Function(text) If(text.Contains("?"), "Yes", "OK"))
+                      Assert.Contains(seen, Function(t) t.Contains("The bypass has been removed."))
+                      Assert.Null(upgrade())
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BootMenuSwitchesToLegacyAndBack()
+        File.Delete(Path.Combine(Stand.DataFolder, "bcd-current.txt"))
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Legacy Boot Menu", Function(text) If(text.Contains("?"), "Yes", "OK"))
+                      Assert.Contains(seen, Function(t) t.Contains("The boot menu is now Legacy."))
+                      Assert.Contains("bcdedit /set {current} bootmenupolicy Legacy", Stand.Calls())
+                      seen = TapAnswering(view, "Standard Boot Menu", Function(text) If(text.Contains("?"), "Yes", "OK"))
+                      Assert.Contains(seen, Function(t) t.Contains("The boot menu is back to Standard."))
+                  End Sub)
+        Assert.Contains("bootmenupolicy Standard", File.ReadAllLines(Path.Combine(Stand.DataFolder, "bcd-current.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub TroubleshooterOpensInGetHelp()
+        InToolbox(Sub(view)
+                      Tap(view, "Fix printer problems")
+                      Assert.NotNull(Stand.WaitForCall("explorer ms-contact-support://settings/SettingsPageTroubleshootPrinter"))
+                  End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub WindowsUpdateResetRunsItsBatchAndClearsTheCache()
+        Dim cache = Path.Combine(Environment.CurrentDirectory, "SoftwareDistribution", "Download")
+        Directory.CreateDirectory(cache)
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Repair Windows Update", Function(text) If(text.Contains("Continue?"), "Yes", "OK"), Function() Stand.Calls().Any(Function(c) c.StartsWith("net start msiserver")) AndAlso Pump(Function() False, 1500) = False)
+                      Assert.Contains(seen, Function(t) t.Contains("Windows Update has been reset."))
+                  End Sub)
+        Assert.Equal({"net stop wuauserv /y", "net stop bits /y", "net stop cryptsvc /y", "net stop msiserver /y", "net start wuauserv", "net start bits", "net start cryptsvc", "net start msiserver"},
+                     Stand.Calls().Where(Function(c) c.StartsWith("net ")))
+        Assert.False(Directory.Exists(Path.GetDirectoryName(cache)))
+        Assert.True(Directory.Exists(Path.GetDirectoryName(cache) & ".ixrorio.old"))
+        Directory.Delete(Path.GetDirectoryName(cache) & ".ixrorio.old", True)
+    End Sub
+
+    <Fact>
+    Public Sub ToolsAreDownloadedFromTheirSite()
+        Dim folder = AppPaths.DownloadRoot("Calsarex Downloads")
+        InToolbox(Sub(view)
+                      For Each pair In {({"Autoruns", "autoruns.exe", "/live.sysinternals.com/autoruns.exe"}), ({"Process Explorer", "procexp.exe", "/live.sysinternals.com/procexp.exe"}),
+                                        ({"Show | Hide Updates", "wushowhide.diagcab", "/files.example/s/wushowhide.diagcab?raw=1"})}
+                          File.Delete(Path.Combine(folder, pair(1)))
+                          Dim seen = TapAnswering(view, pair(0), Function(text) "OK")
+                          Assert.DoesNotContain(seen, Function(t) t.Contains("could not be downloaded"))
+                          Assert.True(New FileInfo(Path.Combine(folder, pair(1))).Length > 0)
+                          Assert.Equal("GET " & pair(2), File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")).Last())
+                      Next
+                  End Sub)
+    End Sub
+
     ''' <summary>Opens the app, goes to System Upkeep › Calsarex Tools and hands the toolbox to the check.</summary>
     Private Shared Sub InToolbox(check As Action(Of Control))
         AppSettings.SetStartPage("")
@@ -236,6 +353,25 @@ Public Class ToolboxJobTests
 
     Private Shared Function TimeCells(form As PasswordToolsForm) As String()
         Return CType(form.GetType().GetField("_timeValues", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(form), IEnumerable(Of Control)).Select(Function(c) c.Text).ToArray()
+    End Function
+
+    ''' <summary>Opens Sharing (SMB) from its row and hands it to the check once its status is read.</summary>
+    Private Shared Sub InSmb(check As Action(Of SmbSharingForm))
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\Policies\Microsoft\Windows NT\Printers\PointAndPrint", False)
+        InToolbox(Sub(view) WithDialog(Of SmbSharingForm)(Sub() Tap(view, "Sharing (SMB)"),
+            Sub(form)
+                Pump(Function() form.TextStatus.Text.Contains("Administrators : "))
+                check(form)
+            End Sub))
+    End Sub
+
+    ''' <summary>
+    ''' A registry value as Windows' one live registry shows it: Mono keeps each key a process has read
+    ''' in memory, so those copies are dropped first and a change a tool stand-in made is read.
+    ''' </summary>
+    Private Shared Function Fresh(key As String, name As String) As Object
+        CType(GetType(Object).Assembly.GetType("Microsoft.Win32.KeyHandler").GetField("dir_to_handler", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), Hashtable).Clear()
+        Return Registry.GetValue(key, name, Nothing)
     End Function
 
     ''' <summary>A left click on the toolbox row of that title.</summary>

@@ -235,7 +235,7 @@ Public Class UpkeepJobTests
                      Assert.Equal({"Mozilla Firefox", "7-Zip"}, table.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Name").Value)))
                      table.Rows(1).Cells("Sel").Value = True
                      GridButton(form, "Update selected").PerformClick()
-                     Assert.True(Pump(Function() count.Text.StartsWith("Updated 1 package(s)"), 20000))
+                     Assert.True(Pump(Function() count.Text.StartsWith("Updated 1 package(s)") AndAlso GridButton(form, "Reload").Enabled, 20000))
                      Assert.NotNull(Stand.WaitForCall("winget upgrade --id 7zip.7zip --silent --disable-interactivity"))
                      GridButton(form, "Reload").PerformClick()
                      Assert.True(Pump(Function() count.Text = "Available updates: 1"))
@@ -256,22 +256,25 @@ Public Class UpkeepJobTests
 
                      Dim seen = Stand.Answering(Sub()
                                                     RowMenu(table, 1, "Uninstall…")
-                                                    Pump(Function() count.Text.StartsWith("Removed"), 20000)
+                                                    Pump(Function() count.Text.StartsWith("Removed") AndAlso GridButton(form, "Reload").Enabled, 20000)
                                                 End Sub, Function(text) "Yes")
                      Assert.Contains(seen, Function(t) t.Contains("Uninstall 7-Zip"))
                      Assert.Equal("Removed 1 package(s).", count.Text)
 
-                     Stand.AllControls(form).OfType(Of TextBox)().First().Text = "WhatsApp"
+                     Dim search = Stand.AllControls(form).OfType(Of TextBox)().First(Function(b) Not b.Multiline)
+                     search.Text = "WhatsApp"
                      Stand.Find(Of Button)(form, "Search").PerformClick()
                      Assert.True(Pump(Function() count.Text.StartsWith("1 result(s) for ""WhatsApp""")))
                      Assert.NotNull(Stand.WaitForCall("winget search WhatsApp --source msstore"))
-                     table.Rows(0).Cells("Sel").Value = True
-                     GridButton(form, "Update selected").PerformClick()
-                     Assert.True(Pump(Function() count.Text.StartsWith("Installed 1 package(s)"), 20000))
+                     Raise(table, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, 0))
+                     Assert.True(Pump(Function() count.Text.StartsWith("Installed 1 package(s)") AndAlso GridButton(form, "Reload").Enabled, 20000))
                      Assert.NotNull(Stand.WaitForCall("winget install --id 9NKSQGP7F2NH --source msstore --silent"))
 
+                     search.Text = ""
                      Stand.Find(Of CheckBox)(form, "Optional list").Checked = True
                      Assert.Equal(16, table.Rows.Count)
+                     Raise(table, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, 9))
+                     Assert.NotNull(Stand.WaitForCall("winget install --id VideoLAN.VLC --source winget --silent"))
                  End Sub)
         Config.DeleteKey("WINGET", "HIDDEN")
     End Sub
@@ -393,9 +396,8 @@ Public Class UpkeepJobTests
                      Click(view.ButtonWinGet)
                      Dim form = Application.OpenForms.OfType(Of WinGetUpdatesForm)().Single()
                      Try
-                         Dim count = Stand.AllControls(form).OfType(Of Label)().First(Function(l) l.Text.StartsWith("Checking for Updates") OrElse l.Text.StartsWith("Available"))
-                         count = Stand.AllControls(form).OfType(Of Label)().Single(Function(l) l IsNot count AndAlso l.Text = "" OrElse l.Text.StartsWith("Available updates"))
-                         Assert.True(Pump(Function() count.Text.StartsWith("Available updates")))
+                         Assert.True(Pump(Function() Stand.AllControls(form).OfType(Of Label)().Any(Function(l) l.Text.StartsWith("Available updates"))))
+                         Dim count = Stand.AllControls(form).OfType(Of Label)().First(Function(l) l.Text.StartsWith("Available updates"))
                          check(view, form, Stand.AllControls(form).OfType(Of DataGridView)().Single(), count)
                      Finally
                          form.Close()
