@@ -392,6 +392,8 @@ Public Class BackupHelpJobTests
                     Assert.Equal("Latest build:  33", form.LabelServerVersion.Text)
                     Stand.ClearCalls()
                     form.ButtonDownload.PerformClick()
+                    Pump(Function() form.IsDisposed OrElse form.LabelStatus.Text <> "Downloading update…")
+                    Assert.Equal("", If(form.IsDisposed, "", form.LabelStatus.Text))
                     Assert.NotNull(Stand.WaitForCall("SetupIXRORIO"))
                 End Sub)
         End Using

@@ -233,9 +233,11 @@ Public Class HomeNetworkJobTests
         End Get
     End Property
 
-    ''' <summary>Starts the program on Home and hands its view to the check.</summary>
+    ''' <summary>Starts the program on Home (its recovery-key offer already answered) and hands its view to the check.</summary>
     Private Shared Sub InHome(check As Action(Of MainForm, HomeView))
         AppSettings.SetStartPage("")
+        Dim asked = AppSettings.RecoveryKeyBackupAsked
+        AppSettings.RecoveryKeyBackupAsked = True
         Dim opened = False
         Stand.WhileOpen(Sub() Program.Main({}),
             Sub(window)
@@ -245,6 +247,7 @@ Public Class HomeNetworkJobTests
                 Stand.ClearCalls()
                 check(DirectCast(window, MainForm), view)
             End Sub)
+        AppSettings.RecoveryKeyBackupAsked = asked
         Assert.True(opened)
     End Sub
 
