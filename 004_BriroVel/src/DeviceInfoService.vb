@@ -1174,7 +1174,8 @@ Friend Module DeviceInfoService
     End Function
 
     Private Function BootDriveRoot() As String
-        Dim root = IO.Path.GetPathRoot(Environment.GetFolderPath(Environment.SpecialFolder.Windows))
+        Dim windows = Environment.GetFolderPath(Environment.SpecialFolder.Windows)
+        Dim root = If(windows.Length = 0, "", IO.Path.GetPathRoot(windows))
         ' Falls back to "C:\" when the Windows folder has no root, so callers always get a
         ' root they can index.
         Return If(String.IsNullOrEmpty(root), "C:\", root)
