@@ -8,6 +8,11 @@ Public Class BackupHelpJobTests
 
     Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
 
+    Public Sub New()
+        ' The start-up recovery-key offer (C: is encrypted on the stand-in PC) waits for an answer; only its own test lets it show.
+        Config.WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
 #Region "Backup"
 
     <Fact>
@@ -135,7 +140,6 @@ Public Class BackupHelpJobTests
         Assert.Equal("", Config.ReadValue("MAIN", "RECOVERYKEYASKED", ""))
         AnswerOffer("No Thanks", Function(seen) Config.ReadValue("MAIN", "RECOVERYKEYASKED", "") = "1")
         Assert.Equal("1", Config.ReadValue("MAIN", "RECOVERYKEYASKED", ""))
-        Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
     End Sub
 
 #End Region
@@ -182,6 +186,7 @@ Public Class BackupHelpJobTests
         Using beta = Published("betaversion.txt", "33")
             InSection("NavHelpInfo",
                 Sub(window As MainForm, view As HelpInfoView)
+                    ServerWatcher.CheckNow() ' the watcher's next minute
                     Assert.True(Pump(Function() view.ButtonDownloadBeta.Enabled AndAlso view.ButtonDownloadBeta.Text = "Download Beta (New)"))
                     Dim seen = ClickAndWait(view.ButtonDownloadBeta, Function() Stand.Calls().Any(Function(c) c.StartsWith("SetupIXRORIO")), Function(t) "OK")
                     Assert.Contains(seen, Function(t) t.Contains("The beta installer will now run and BriroVel will close."))

@@ -6,6 +6,11 @@ Imports BriroVel
 ''' <summary>The jobs of the ObteRia, Alerts, Subscription, Warranty, Computer Services, Contact Us and Notes sections.</summary>
 Public Class SectionJobTests
 
+    Public Sub New()
+        ' The recovery-key offer (a job of its own) was answered on this PC already.
+        Call New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile).WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
 
 #Region "ObteRia"

@@ -2,6 +2,11 @@ Imports Xunit
 
 Public Class StartTests
 
+    Public Sub New()
+        ' The recovery-key offer (a job of its own) was answered on this PC already.
+        Call New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile).WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     <Fact>
     Public Sub OpensOnHome()
         BriroVel.AppSettings.SetStartPage("")

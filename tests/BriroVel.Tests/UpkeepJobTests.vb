@@ -6,6 +6,11 @@ Imports BriroVel
 ''' <summary>The System Upkeep jobs: task rows, Software Upgrades, WinGet, Defrag and Setup.</summary>
 Public Class UpkeepJobTests
 
+    Public Sub New()
+        ' The recovery-key offer (a job of its own) was answered on this PC already.
+        Call New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile).WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
 
 #Region "Task rows"
@@ -196,6 +201,7 @@ Public Class UpkeepJobTests
                          End Sub)
                  End Sub)
         Assert.Contains(seen, Function(t) t.Contains("Calsarex Computers has found more than one Disk Cleanup on your system."))
+        Process.Start("rm", "-rf """ & folder & """").WaitForExit()
         For Each key In {"DUL2", "DSL2", "AVL2", "DUL2ALT"}
             Config.DeleteKey("MAIN", key)
         Next
@@ -275,6 +281,7 @@ Public Class UpkeepJobTests
                      Assert.Equal(16, table.Rows.Count)
                      Raise(table, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, 9))
                      Assert.NotNull(Stand.WaitForCall("winget install --id VideoLAN.VLC --source winget --silent"))
+                     Assert.True(Pump(Function() count.Text.StartsWith("Installed 1 package(s)") AndAlso GridButton(form, "Reload").Enabled, 20000))
                  End Sub)
         Config.DeleteKey("WINGET", "HIDDEN")
     End Sub
@@ -418,6 +425,7 @@ Public Class UpkeepJobTests
         Dim closure = handlers(key).GetInvocationList().Last().Target
         Dim menu = closure.GetType().GetFields().Select(Function(f) f.GetValue(closure)).OfType(Of ContextMenuStrip)().Single()
         menu.Items.Cast(Of ToolStripItem)().Single(Function(i) i.Text = entry AndAlso i.Visible).PerformClick()
+        menu.Close()
         Application.DoEvents()
     End Sub
 
