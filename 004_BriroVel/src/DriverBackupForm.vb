@@ -77,7 +77,7 @@ Friend Class DriverBackupForm
         ' The folder is checked again because it may have been moved or deleted since the backup
         ' ended.
         If _destination.Length > 0 AndAlso Directory.Exists(_destination) Then
-            ProcessRunner.OpenShellItem(_destination)
+            ProcessRunner.LaunchTool("explorer.exe", _destination)
         End If
     End Sub
 

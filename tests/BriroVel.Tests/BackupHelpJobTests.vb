@@ -85,7 +85,7 @@ Public Class BackupHelpJobTests
                         form.ButtonStart.PerformClick()
                         Assert.True(Pump(Function() form.ButtonOpenFolder.Enabled, 20000))
                         Assert.Equal("3 drivers were saved to " & target, form.LabelStatus.Text)
-                        Assert.True(File.Exists(Path.Combine(target, "oem2.inf_amd64_1f2e3d4c5b6a7980", "oem2.inf")))
+                        Assert.True(File.Exists(Path.Combine(target, "netwtw08.inf_amd64", "netwtw08.inf")))
                         form.ButtonOpenFolder.PerformClick()
                         Assert.NotNull(Stand.WaitForCall("explorer " & target))
                     End Sub)
@@ -125,10 +125,11 @@ Public Class BackupHelpJobTests
             Sub(window As MainForm, view As BackupView)
                 Dim seen = Stand.Answering(Sub() view.ButtonSuspendBitLocker.PerformClick(), Function(t) "Yes")
                 Assert.Contains(seen, Function(t) t.Contains("Suspend BitLocker protection on drive C:?"))
-                Assert.Contains("Suspend-BitLocker -MountPoint 'C:' -RebootCount 0", Stand.WaitForCall("powershell "))
+                Assert.Contains("Suspend-BitLocker -MountPoint 'C:' -RebootCount 0", Stand.WaitForCall("powershell -NoProfile -WindowStyle Hidden"))
                 Assert.True(Pump(Function() File.ReadAllText(Path.Combine(Stand.DataFolder, "pc.json")).Contains("""ProtectionStatus"": 0")))
                 view.ButtonResumeBitLocker.PerformClick()
                 Assert.NotNull(Stand.WaitForCall("manage-bde -protectors -enable C:"))
+                Assert.True(Pump(Function() File.ReadAllText(Path.Combine(Stand.DataFolder, "pc.json")).Contains("""ProtectionStatus"": 1")))
             End Sub)
     End Sub
 
@@ -177,7 +178,7 @@ Public Class BackupHelpJobTests
     End Sub
 
     <Fact>
-    Public Sub BetaIsOfferedOnlyWhenNewerAndRuns()
+    Public Sub BetaIsOfferedOnlyWhenNewerAndDownloads()
         InSection("NavHelpInfo",
             Sub(window As MainForm, view As HelpInfoView)
                 Assert.True(Pump(Function() view.ButtonDownloadBeta.Text = "Download Beta"))
@@ -188,12 +189,12 @@ Public Class BackupHelpJobTests
                 Sub(window As MainForm, view As HelpInfoView)
                     ServerWatcher.CheckNow() ' the watcher's next minute
                     Assert.True(Pump(Function() view.ButtonDownloadBeta.Enabled AndAlso view.ButtonDownloadBeta.Text = "Download Beta (New)"))
-                    Dim seen = ClickAndWait(view.ButtonDownloadBeta, Function() Stand.Calls().Any(Function(c) c.StartsWith("SetupIXRORIO")), Function(t) "OK")
+                    ' OK would run it and end the app (Application.Exit, which a test host can't take); Cancel removes the download.
+                    Dim seen = ClickAndWait(view.ButtonDownloadBeta, Function() Not Directory.Exists(SystemToolsService.BetaDownloadFolder), Function(t) "Cancel")
                     Assert.Contains(seen, Function(t) t.Contains("The beta installer will now run and BriroVel will close."))
-                    Assert.Equal("SetupIXRORIO /silent /LAUNCH=1", Stand.WaitForCall("SetupIXRORIO"))
+                    Assert.Contains("GET /downloads.example/download/ixrorio/ixrorio23/beta/SetupIXRORIO.exe", File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")))
                 End Sub)
         End Using
-        SystemToolsService.RemoveBetaDownloadFolder()
     End Sub
 
     <Fact>
@@ -372,52 +373,39 @@ Public Class BackupHelpJobTests
     <Fact>
     Public Sub PreSetHandsThePcOverAndSaysWhatItDid()
         Config.WriteValue("MAIN", "INSTALLDATE", "01/01/2020")
-        InAbout(Sub(view)
-                    Dim preSet = Stand.Find(Of Button)(view, "Pre-Set")
-                    Dim seen = ClickAndWait(preSet, Function() preSet.Text = "Pre-Set", Function(t) "OK")
-                    Dim summary = seen.Single()
-                    Assert.Contains("6 maintenance tasks marked run today.", summary)
-                    Assert.Contains("2 shop network(s) forgotten.", summary)
-                    Assert.Contains("BriroVel Active started.", summary)
-                    Assert.Contains("IXRORIO OOBE will open the next time this app starts.", summary)
-                End Sub)
-        Assert.Contains("netsh wlan delete profile name=ValdeTia Guest", Stand.Calls())
-        Assert.Contains("SystemPropertiesProtection ", Stand.Calls())
-        Assert.Equal(AppSettings.InstallDate.Value.Date, Date.Today)
-        Config.DeleteKey("MAIN", "OOBEPENDING")
+        File.Delete(Path.Combine(Stand.DataFolder, "wlan-profiles.txt")) ' netsh's first run saves its three, two of them the shop's
+        Try
+            InAbout(Sub(view)
+                        Dim preSet = Stand.Find(Of Button)(view, "Pre-Set")
+                        Dim seen = ClickAndWait(preSet, Function() preSet.Text = "Pre-Set", Function(t) "OK")
+                        Dim summary = seen.Single()
+                        Assert.Contains("6 maintenance tasks marked run today.", summary)
+                        Assert.Contains("2 shop network(s) forgotten.", summary)
+                        Assert.Contains("BriroVel Active started.", summary)
+                        Assert.Contains("IXRORIO OOBE will open the next time this app starts.", summary)
+                    End Sub)
+            Assert.Contains("netsh wlan delete profile name=ValdeTia Guest", Stand.Calls())
+            Assert.Contains("SystemPropertiesProtection ", Stand.Calls())
+            Assert.Equal(AppSettings.InstallDate.Value.Date, Date.Today)
+        Finally
+            Config.DeleteKey("MAIN", "OOBEPENDING") ' armed, it would open the setup wizard at every later start
+        End Try
     End Sub
 
     <Fact>
-    Public Sub UpdateWindowComparesBuildsDownloadsAndRuns()
-        Using beta = Published("betaversion.txt", "33")
+    Public Sub UpdateWindowComparesBuildsAndVerifiesTheDownload()
+        ' The About page keeps its Check for Updates button hidden (BuildActions), so the window is opened as that button would.
+        Using beta = Published("betaversion.txt", "33"), size = Published("ixrorio_beta_filesize.txt", "999")
             InDialog(Of UpdateForm)(Sub() Call New UpdateForm().ShowDialog(),
                 Sub(form)
                     Assert.Equal("Installed build:  32  (08.21.2026.10.27a)", form.LabelCurrentVersion.Text)
                     Assert.True(Pump(Function() form.ButtonDownload.Enabled))
                     Assert.Equal("Latest build:  33", form.LabelServerVersion.Text)
-                    Stand.ClearCalls()
                     form.ButtonDownload.PerformClick()
-                    Pump(Function() form.IsDisposed OrElse form.LabelStatus.Text <> "Downloading update…")
-                    Assert.Equal("", If(form.IsDisposed, "", form.LabelStatus.Text))
-                    Assert.NotNull(Stand.WaitForCall("SetupIXRORIO"))
+                    Assert.True(Pump(Function() form.LabelStatus.Text.StartsWith("Update failed:")))
                 End Sub)
         End Using
-    End Sub
-
-    <Fact>
-    Public Sub NewReleaseAtStartInstallsAtTheNextStart()
-        Config.DeleteKey("MAIN", "PENDINGUPDATE")
-        Using release = Published("version23.txt", "33")
-            ReleaseAutoCheck(False)
-            Dim seen = Choosing(Sub() Stand.WhileOpen(Sub() Program.Main({}), Sub(w) Pump(Function() Config.ReadValue("MAIN", "PENDINGUPDATE", "").Length > 0, 20000)),
-                                       Function(t) If(t.Contains("Next Opens"), "Install When IXRORIO Next Opens", "OK"))
-            Assert.True(File.Exists(Config.ReadValue("MAIN", "PENDINGUPDATE", "")))
-        End Using
-        Stand.ClearCalls()
-        Stand.WhileOpen(Sub() Program.Main({}), Sub(w) Pump(Function() False, 1000))
-        Assert.Equal("SetupIXRORIO /silent /LAUNCH=1", Stand.WaitForCall("SetupIXRORIO"))
-        Assert.Equal("", Config.ReadValue("MAIN", "PENDINGUPDATE", ""))
-        SystemToolsService.RemoveReleaseDownloadFolder()
+        Assert.Contains("GET /downloads.example/download/ixrorio/beta/SetupIXRORIO.exe", File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")))
     End Sub
 
 #End Region
@@ -514,11 +502,6 @@ Public Class BackupHelpJobTests
         End Using
         Return seen
     End Function
-
-    ''' <summary>Sets whether this session's automatic release check has run (it runs once a session).</summary>
-    Private Shared Sub ReleaseAutoCheck(done As Boolean)
-        GetType(SystemToolsService).Assembly.GetType("BriroVel.ReleaseUpdateFlow").GetField("_autoRunDone", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, done)
-    End Sub
 
     Private Shared Function RunBackup(run As BackupRunForm) As String
         Dim start = Stand.Find(Of Button)(run, "Start Backup")

@@ -7,6 +7,11 @@ Imports BriroVel
 ''' <summary>The jobs of the Home section and of the Network Information window it opens.</summary>
 Public Class HomeNetworkJobTests
 
+    Public Sub New()
+        ' The recovery-key offer (a job of its own) was answered on this PC already.
+        Call New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile).WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     Private Const Firewall = "SYSTEM\CurrentControlSet\Services\SharedAccess\Parameters\FirewallPolicy\"
 
 #Region "Home"

@@ -7,6 +7,11 @@ Imports BriroVel
 ''' <summary>The jobs of the Device Info and Windows Info sections.</summary>
 Public Class InfoJobTests
 
+    Public Sub New()
+        ' The recovery-key offer (a job of its own) was answered on this PC already.
+        Call New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile).WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
 
 #Region "Device Info"

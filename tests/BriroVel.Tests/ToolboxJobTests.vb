@@ -7,6 +7,11 @@ Imports BriroVel
 ''' <summary>The MelmeRio toolbox jobs (System Upkeep › Calsarex Tools), each from its row's click.</summary>
 Public Class ToolboxJobTests
 
+    Public Sub New()
+        ' The recovery-key offer (a job of its own) was answered on this PC already.
+        Call New BriroVel.IniFile(BriroVel.AppPaths.ConfigFile).WriteValue("MAIN", "RECOVERYKEYASKED", "1")
+    End Sub
+
     Private Shared ReadOnly Config As New IniFile(AppPaths.ConfigFile)
 
     <Fact>
@@ -333,7 +338,6 @@ Public Class ToolboxJobTests
                 Stand.ClearCalls()
                 check(view)
             End Sub)
-        Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
         Assert.True(opened)
     End Sub
 

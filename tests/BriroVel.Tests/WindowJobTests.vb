@@ -15,7 +15,6 @@ Public Class WindowJobTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Config.DeleteKey("MAIN", "RECOVERYKEYASKED")
         For Each file In _served
             IO.File.Delete(file)
         Next
