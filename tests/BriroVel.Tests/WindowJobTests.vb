@@ -54,6 +54,10 @@ Public Class WindowJobTests
 
     <Fact>
     Public Sub SearchGoesToTheChosenFeatureAndRingsIt()
+        ' A Network window another test left open would be reused, without its notice.
+        For Each left In Application.OpenForms.OfType(Of BriroVel.NetworkInfoForm)().ToList()
+            left.Close()
+        Next
         WhileMainOpen(
             Sub(window)
                 Dim box = View(Of BriroVel.SearchBox)(window)
