@@ -55,8 +55,8 @@ Public Class WindowJobTests
     <Fact>
     Public Sub SearchGoesToTheChosenFeatureAndRingsIt()
         ' A Network window another test left open would be reused, without its notice.
-        For Each left In Application.OpenForms.OfType(Of BriroVel.NetworkInfoForm)().ToList()
-            left.Close()
+        For Each stale As Form In Application.OpenForms.OfType(Of BriroVel.NetworkInfoForm)().ToList()
+            stale.Close()
         Next
         WhileMainOpen(
             Sub(window)
