@@ -18,8 +18,20 @@ Module Program
 
     Function Main(args As String()) As Integer
         Dim name = Path.GetFileNameWithoutExtension(If(Environment.GetEnvironmentVariable("CALSAREX_TOOL"), Environment.GetCommandLineArgs()(0)))
+        ' Tools started at the same moment take turns: a lock file made with CreateNew (which
+        ' fails while another holds it) keeps one start's line from overwriting another's.
+        Dim lockFile = Path.Combine(DataFolder, "calls.lock")
+        For attempt = 1 To 200
+            Try
+                File.Open(lockFile, FileMode.CreateNew).Dispose()
+                Exit For
+            Catch ex As IOException
+                Threading.Thread.Sleep(10)
+            End Try
+        Next
         File.AppendAllText(Path.Combine(DataFolder, "calls.log"),
                            name & " " & String.Join(" ", args) & Environment.NewLine)
+        File.Delete(lockFile)
         Dim tool = Type.GetType("Tools." & name.Replace("-", "_"), False, True)
         If tool Is Nothing Then Return 0
         Return CInt(tool.GetMethod("Run", Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {args}))
