@@ -532,16 +532,6 @@ Public Class BackupHelpJobTests
                                End Sub, answer)
     End Function
 
-    Private Shared Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Threading.Thread.Sleep(50)
-        Loop While Date.Now < until
-        Return condition()
-    End Function
-
     ''' <summary>A file the server stand-in serves instead of its own, for as long as it is held.</summary>
     Private Shared Function Published(name As String, content As String) As IDisposable
         Dim path = IO.Path.Combine(Stand.DataFolder, "www", name)

@@ -299,21 +299,6 @@ Public Class HomeNetworkJobTests
         Return rows.Select(Function(r) r.Name).ToArray()
     End Function
 
-    Private Shared Sub Click(target As Control)
-        target.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Threading.Thread.Sleep(50)
-        Loop While Date.Now < until
-        Return condition()
-    End Function
-
 #End Region
 
 End Class

@@ -441,16 +441,6 @@ Public Class SectionJobTests
                                End Sub, answer)
     End Function
 
-    Private Shared Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Threading.Thread.Sleep(50)
-        Loop While Date.Now < until
-        Return condition()
-    End Function
-
     ''' <summary>The alerts marker the shop publishes, for as long as it is held.</summary>
     Private Shared Function Published(marker As String) As IDisposable
         Dim path = IO.Path.Combine(Stand.DataFolder, "www", "messagerelease.txt")

@@ -392,31 +392,6 @@ Public Class ToolboxJobTests
                                End Sub, answer)
     End Function
 
-    ''' <summary>Runs the opening action; once a T shows, hands it to the act and closes it.</summary>
-    Private Shared Sub WithDialog(Of T As Form)(open As Action, act As Action(Of T))
-        Dim failure As Exception = Nothing
-        Dim done = False
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick, Sub()
-                                       Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault()
-                                       If dialog Is Nothing OrElse done Then Return
-                                       done = True
-                                       timer.Stop()
-                                       Try
-                                           act(dialog)
-                                       Catch ex As Exception
-                                           failure = ex
-                                       End Try
-                                       dialog.Close()
-                                   End Sub
-            timer.Start()
-            open()
-            Pump(Function() done)
-        End Using
-        Assert.True(done)
-        If failure IsNot Nothing Then Throw failure
-    End Sub
-
     Private Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
         target.GetType().GetMethods(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).
             First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
@@ -426,15 +401,5 @@ Public Class ToolboxJobTests
     Private Shared Sub Click(target As Control)
         Invoke(target, "OnClick", EventArgs.Empty)
     End Sub
-
-    Private Shared Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Threading.Thread.Sleep(50)
-        Loop While Date.Now < until
-        Return condition()
-    End Function
 
 End Class
