@@ -189,7 +189,8 @@ Public Class UpkeepJobTests
                                  seen = Stand.Answering(Sub()
                                                             Stand.Find(Of ProgressButton)(setup, "Scan for Apps").PerformClick()
                                                             Pump(Function() boxes(2).Text <> "" AndAlso boxes(0).Enabled)
-                                                            Pump(Function() False, 300)
+                                                            ' The fields are saved as they change, once the scan fills them.
+                                                            Pump(Function() Config.ReadValue("MAIN", "AVL2", "") <> "")
                                                         End Sub, Function(text) "OK")
                              Finally
                                  Environment.CurrentDirectory = here
