@@ -152,6 +152,18 @@ Public Class WindowJobTests
     End Sub
 
     <Fact>
+    Public Sub WithoutAdministratorRightsARestartAsAdministratorIsOffered()
+        For Each choice In {"No", "Yes"}
+            Dim closedItself = False
+            Dim seen = Stand.Answering(Sub() closedItself = WithoutAdministratorRights(Function() RunMain(8)),
+                                       Function(text) If(text.Contains("administrative privileges"), choice, Nothing))
+            Assert.Contains(seen, Function(text) text.Contains("Would you like to restart BriroVel with administrative privileges?"))
+            ' Yes starts the elevated copy and closes this one; No goes on.
+            Assert.Equal(choice = "Yes", closedItself)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub AltPMarksEveryUpkeepTaskDoneToday()
         For Each key In {"MSUD", "SOFTWAREUPGRADE", "CLEANER", "MSSTORE", "DEFRAG", "SECURITY"}
             Config.DeleteKey("MAIN", key)
@@ -256,9 +268,19 @@ Public Class WindowJobTests
 
     <Fact>
     Public Sub TheAnniversaryBadgeShowsInTheFoundingMonthOncePerYear()
+        ' tests/run runs this once more on a clock set to August.
         Config.DeleteKey("MAIN", "ANNIVERSARYSEEN")
-        WhileMainOpen(Sub(window) Assert.Equal(Date.Today.Month = 8, Stand.AllControls(window).OfType(Of BriroVel.AnniversaryBadge)().Any()))
-        Config.WriteValue("MAIN", "ANNIVERSARYSEEN", Date.Today.Year.ToString())
+        WhileMainOpen(
+            Sub(window)
+                Dim badges = Stand.AllControls(window).OfType(Of BriroVel.AnniversaryBadge)().ToList()
+                Assert.Equal(Date.Today.Month = 8, badges.Any())
+                ' Its X, in the top right corner, puts it away for the year.
+                For Each badge In badges
+                    GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                        Invoke(badge, {New MouseEventArgs(MouseButtons.Left, 1, badge.Width - 18, 18, 0)})
+                    Assert.True(badge.IsDisposed)
+                Next
+            End Sub)
         WhileMainOpen(Sub(window) Assert.Empty(Stand.AllControls(window).OfType(Of BriroVel.AnniversaryBadge)()))
     End Sub
 
@@ -335,6 +357,32 @@ Public Class WindowJobTests
             window.Dispose()
         Next
         Return Not closedByUser
+    End Function
+
+    <Runtime.InteropServices.DllImport("libc")>
+    Private Shared Function seteuid(user As UInteger) As Integer
+    End Function
+
+    ''' <summary>
+    ''' The start as a user without administrator rights (Mono counts root, who runs the tests, as
+    ''' one) until its window first waits for input, by when it has asked who runs it.
+    ''' </summary>
+    Private Shared Function WithoutAdministratorRights(start As Func(Of Boolean)) As Boolean
+        ' The display is opened while the test's own rights still stand.
+        Dim screen = SystemInformation.WorkingArea
+        Using timer As New Timer With {.Interval = 1}
+            AddHandler timer.Tick, Sub()
+                                       timer.Stop()
+                                       seteuid(0)
+                                   End Sub
+            timer.Start()
+            Assert.Equal(0, seteuid(65534))
+            Try
+                Return start()
+            Finally
+                seteuid(0)
+            End Try
+        End Using
     End Function
 
     ''' <summary>Each start is a new run of the program: what it does once per run is due again.</summary>
