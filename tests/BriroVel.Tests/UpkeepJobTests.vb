@@ -83,7 +83,7 @@ Public Class UpkeepJobTests
                      Dim form = Application.OpenForms.OfType(Of DefragForm)().Single()
                      Try
                          ' Mono's drives have no letters, so the combo gets the letter Windows would list.
-                         If form.ComboDrive.Items.Count = 0 Then form.ComboDrive.Items.Add("C:")
+                         If Not form.ComboDrive.Items.Contains("C:") Then form.ComboDrive.Items.Add("C:")
                          form.ComboDrive.SelectedItem = "C:"
                          form.RadioAnalyze.Checked = True
                          Assert.Equal("defrag C: /a", form.LabelCommandPreview.Text)
@@ -168,14 +168,8 @@ Public Class UpkeepJobTests
 
     <Fact>
     Public Sub SetupSavesTheToolsAndScansForThem()
-        Dim folder = Path.Combine(Path.GetTempPath(), "u13-scan-" & Guid.NewGuid().ToString("N"))
-        ' The scan walks "C:\Program Files", which Mono finds as one name in the current folder.
-        Directory.CreateDirectory(folder)
-        Process.Start(New ProcessStartInfo("sh", "-c ""cd '" & folder & "' && mkdir -p 'C:\Program Files/Cleaner A' 'C:\Program Files/Cleaner B' 'C:\Program Files/Defrag' && " &
-            "touch 'C:\Program Files/Cleaner A/CCleaner64.exe' 'C:\Program Files/Cleaner B/BleachBit.exe' 'C:\Program Files/Defrag/DiskDefrag.exe'""") With {.UseShellExecute = False}).WaitForExit()
-        Dim here = Environment.CurrentDirectory
         Dim seen As New List(Of String)
-        InUpkeep(Sub(window, view)
+        WithFiles({"C:\Program Files/Cleaner A/CCleaner64.exe", "C:\Program Files/Cleaner B/BleachBit.exe", "C:\Program Files/Defrag/DiskDefrag.exe"}, Sub() InUpkeep(Sub(window, view)
                      WithDialog(Of SetupForm)(Sub() Stand.Find(Of Button)(view, "Setup").PerformClick(),
                          Sub(setup)
                              Dim boxes = Stand.AllControls(setup).OfType(Of TextBox)().ToList()
@@ -184,26 +178,47 @@ Public Class UpkeepJobTests
                              Click(Stand.AllControls(setup).OfType(Of ClearFieldButton)().ElementAt(1))
                              Assert.Equal("", Config.ReadValue("MAIN", "DSL2", "x"))
 
-                             Environment.CurrentDirectory = folder
-                             Try
-                                 seen = Stand.Answering(Sub()
-                                                            Stand.Find(Of ProgressButton)(setup, "Scan for Apps").PerformClick()
-                                                            Pump(Function() boxes(2).Text <> "" AndAlso boxes(0).Enabled)
-                                                            ' The fields are saved as they change, once the scan fills them.
-                                                            Pump(Function() Config.ReadValue("MAIN", "AVL2", "") <> "")
-                                                        End Sub, Function(text) "OK")
-                             Finally
-                                 Environment.CurrentDirectory = here
-                             End Try
+                             seen = Stand.Answering(Sub()
+                                                        Stand.Find(Of ProgressButton)(setup, "Scan for Apps").PerformClick()
+                                                        Pump(Function() boxes(2).Text <> "" AndAlso boxes(0).Enabled)
+                                                        ' The fields are saved as they change, once the scan fills them.
+                                                        Pump(Function() Config.ReadValue("MAIN", "AVL2", "") <> "")
+                                                    End Sub, Function(text) "OK")
                              Assert.Equal("windowsdefender:", Config.ReadValue("MAIN", "AVL2", ""))
                              Assert.EndsWith("DiskDefrag.exe", Config.ReadValue("MAIN", "DSL2", ""))
                              Assert.Equal(2, Config.ReadValue("MAIN", "DUL2ALT", "").Split("|"c).Length)
                              Assert.Contains(Config.ReadValue("MAIN", "DUL2", ""), Config.ReadValue("MAIN", "DUL2ALT", ""))
                          End Sub)
-                 End Sub)
+                 End Sub))
         Assert.Contains(seen, Function(t) t.Contains("Calsarex Computers has found more than one Disk Cleanup on your system."))
-        Process.Start("rm", "-rf """ & folder & """").WaitForExit()
         For Each key In {"DUL2", "DSL2", "AVL2", "DUL2ALT"}
+            Config.DeleteKey("MAIN", key)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub SetupBrowsesForAToolAndSetsTheDefaultsAsked()
+        Dim picked = ToolCopy("DiskDefrag.exe")
+        Config.WriteValue("MAIN", "DSL2", "")
+        InUpkeep(Sub(window, view)
+                     WithDialog(Of SetupForm)(Sub() Stand.Find(Of Button)(view, "Setup").PerformClick(),
+                         Sub(setup)
+                             ' Mono's file dialog is a form of its own: the pick goes into its file name box.
+                             Stand.Answering(Sub() Stand.AllControls(setup).OfType(Of Button)().Where(Function(b) b.Text = "Browse…").ElementAt(1).PerformClick(),
+                                 Function(text)
+                                     Dim dialog = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "Select a program")
+                                     Stand.AllControls(dialog).OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = picked
+                                     Return "Open"
+                                 End Function)
+                             Assert.Equal(picked, Config.ReadValue("MAIN", "DSL2", ""))
+                             Dim seen = Stand.Answering(Sub() Stand.Find(Of Button)(setup, "Set Defaults").PerformClick(), Function(text) If(text.Contains("Defragment"), "No", "Yes"))
+                             Assert.Equal(3, seen.Count)
+                             Assert.Equal("ms-settings:storagesense", Config.ReadValue("MAIN", "DUL2", ""))
+                             Assert.Equal(picked, Config.ReadValue("MAIN", "DSL2", ""))
+                             Assert.Equal("windowsdefender:", Config.ReadValue("MAIN", "AVL2", ""))
+                         End Sub)
+                 End Sub)
+        For Each key In {"DUL2", "DSL2", "AVL2"}
             Config.DeleteKey("MAIN", key)
         Next
     End Sub
@@ -228,6 +243,98 @@ Public Class UpkeepJobTests
                        Assert.Contains("vc_redist_x64 ", Stand.Calls())
                        Assert.Contains(File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")), Function(l) l.StartsWith("GET /downloads.example/download/apps/vc_redist_x64.exe"))
                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SoftwareUpgradesCancelsADownloadThenInstallsTheTickedApps()
+        SetRuntime(30)
+        InUpgrades(Sub(view, form)
+                       Dim vlc = Row(form, "VLC® Media Player")
+                       Dim install = Stand.Find(Of Button)(vlc, "Install")
+                       install.PerformClick()
+                       Assert.Equal("Cancel", install.Text)
+                       ' The second click comes while the download still waits on the server.
+                       install.PerformClick()
+                       Assert.True(Pump(Function() Stand.AllText(form).Contains("VLC® Media Player: cancelled")))
+                       Assert.Equal("Install", install.Text)
+                       Assert.True(Stand.Find(Of Button)(Row(form, VcName), "Update").Enabled)
+                       Assert.False(File.Exists(Path.Combine(SoftwareUpdaterService.DownloadFolder, "vlc-win64.exe")))
+                       Assert.DoesNotContain("vlc-win64 ", Stand.Calls())
+
+                       Stand.Find(Of CheckBox)(vlc).Checked = True
+                       Stand.Find(Of Button)(form, "Install Updates").PerformClick()
+                       Assert.True(Pump(Function() Stand.AllText(form).Contains("Finished. Re-checking installed versions…"), 20000))
+                       Assert.Contains("Your device is up to date!", Stand.AllText(form))
+                       Assert.Equal({"vc_redist_x64 ", "vlc-win64 "}, Stand.Calls().Where(Function(c) c.StartsWith("v")))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SoftwareUpgradesRunsAnAppAndOpensTheDownloadsAndTheChangeLog()
+        WithFiles({"C:\Program Files\VideoLAN\VLC\vlc.exe"},
+            Sub() InUpgrades(Sub(view, form)
+                                 Stand.Find(Of Button)(Row(form, "VLC® Media Player"), "Run").PerformClick()
+                                 Assert.NotNull(Stand.WaitForCall("explorer C:\Program Files\VideoLAN\VLC\vlc.exe"))
+                                 Stand.Find(Of Button)(form, "Open Downloads Folder").PerformClick()
+                                 Assert.NotNull(Stand.WaitForCall("explorer " & SoftwareUpdaterService.DownloadFolder))
+                                 Dim link = Stand.Find(Of LinkLabel)(form)
+                                 Raise(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))
+                                 Assert.NotNull(Stand.WaitForCall("explorer https://downloads.example/download/ixrorio/changelog.htm"))
+                             End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub SoftwareUpgradesOffersTheLeftoverAndUninstallsAnExtraCopy()
+        Const Base = "C:\Program Files\Java/"
+        Dim copies = {({"{26A24AE4-039D-4CA4-87B4-2F64180401F0}", "Java 8 Update 401 (64-bit)", "8.0.4010.7", "jre-1.8"}),
+                      ({"{5C1F2A3B-0017-0010-0000-000000000064}", "Java(TM) SE Development Kit 17.0.10 (64-bit)", "17.0.10.0", "jdk-17"})}
+        Dim uninstall = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\Uninstall")
+        For Each copy In copies
+            Using key = uninstall.CreateSubKey(copy(0))
+                key.SetValue("DisplayName", copy(1))
+                key.SetValue("DisplayVersion", copy(2))
+                key.SetValue("InstallLocation", Base & copy(3))
+                key.SetValue("UninstallString", "MsiExec.exe /I" & copy(0))
+            End Using
+        Next
+        Try
+            WithFiles({Base & "jre-1.8/java.exe", Base & "jdk-17/java.exe", Base & "jre1.8.0_301/java.exe"},
+                Sub() InUpgrades(Sub(view, form)
+                                     Dim copiesRow = Row(form, "Oracle® Java™ x64")
+                                     Assert.Contains("3 copies installed (1 leftover)", Stand.AllText(copiesRow))
+                                     ' Only the folder no install names is offered. Mono can't delete it: the catalog's
+                                     ' "C:\Program Files\Java" is a relative name here, never the folder's full parent path.
+                                     Dim seen = Stand.Answering(Sub() Stand.Find(Of Button)(copiesRow, "Remove Leftover…").PerformClick(), Function(text) "No")
+                                     Assert.Contains(seen, Function(t) t.Contains(Base & "jre1.8.0_301") AndAlso Not t.Contains("jre-1.8") AndAlso Not t.Contains("jdk-17"))
+                                     Assert.True(Directory.Exists(Base & "jre1.8.0_301"))
+
+                                     WithDialog(Of UninstallPickerForm)(Sub() Stand.Find(Of Button)(copiesRow, "Uninstall…").PerformClick(),
+                                         Sub(picker)
+                                             Assert.Contains("v17.0.10.0   (newest)", Stand.AllControls(picker).OfType(Of ListBox)().Single().Items(0).ToString())
+                                             seen = Stand.Answering(Sub() Stand.Find(Of Button)(picker, "Uninstall").PerformClick(), Function(text) "Yes")
+                                         End Sub)
+                                     Assert.Contains(seen, Function(t) t.Contains("Java 8 Update 401 (64-bit)  v8.0.4010.7"))
+                                     Assert.NotNull(Stand.WaitForCall("MsiExec /X{26A24AE4-039D-4CA4-87B4-2F64180401F0}"))
+                                     Assert.True(Pump(Function() Stand.AllText(form).Contains("Oracle® Java™ x64: re-checking versions…")))
+                                 End Sub))
+        Finally
+            For Each copy In copies
+                uninstall.DeleteSubKeyTree(copy(0))
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StartPageSoftwareUpgradesOpensStraightAtIt()
+        ' The tray (003) writes the page into the shared config before it starts the app.
+        Config.WriteValue("MAIN", "STARTPAGE", "SoftwareUpgrades")
+        Stand.WhileOpen(Sub() Program.Main({}),
+            Sub(window)
+                Assert.True(Pump(Function() Application.OpenForms.OfType(Of SoftwareUpgradesForm)().Any()))
+                Application.OpenForms.OfType(Of SoftwareUpgradesForm)().Single().Close()
+                Assert.True(Stand.AllControls(window).OfType(Of SystemUpkeepView)().Single().Visible)
+            End Sub)
+        Assert.Equal("", Config.ReadValue("MAIN", "STARTPAGE", "x"))
     End Sub
 
 #End Region
@@ -350,6 +457,29 @@ Public Class UpkeepJobTests
         Process.Start("chmod", "+x """ & target & """").WaitForExit()
         Return target
     End Function
+
+    ''' <summary>
+    ''' Runs the job from a new current folder holding the given empty files. Mono's directory calls read
+    ''' "C:\Program Files\…" up to the first "/" as one name, its other calls as folders: a link joins the two.
+    ''' </summary>
+    Private Shared Sub WithFiles(files As String(), job As Action)
+        Dim folder = Path.Combine(Path.GetTempPath(), "u13-" & Guid.NewGuid().ToString("N")) & "/"
+        For Each name In files
+            Dim real = folder & name.Replace("\", "/")
+            Dim top = name.Split("/"c)(0)
+            Process.Start("mkdir", "-p """ & real.Remove(real.LastIndexOf("/"c)) & """").WaitForExit()
+            Process.Start("touch", """" & real & """").WaitForExit()
+            Process.Start("ln", "-sfn """ & folder & top.Replace("\", "/") & """ """ & folder & top & """").WaitForExit()
+        Next
+        Dim here = Environment.CurrentDirectory
+        Environment.CurrentDirectory = folder
+        Try
+            job()
+        Finally
+            Environment.CurrentDirectory = here
+            Process.Start("rm", "-rf """ & folder & """").WaitForExit()
+        End Try
+    End Sub
 
     Private Shared Function Field(Of T)(target As Object, name As String) As T
         Return CType(target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target), T)
