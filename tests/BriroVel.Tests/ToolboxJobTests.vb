@@ -323,6 +323,59 @@ Public Class ToolboxJobTests
                   End Sub)
     End Sub
 
+    <Fact>
+    Public Sub BrowserHijackPoliciesAreCleared()
+        Using key = Registry.CurrentUser.CreateSubKey("SOFTWARE\Policies\Google\Chrome") : key.SetValue("HomepageLocation", "http://hijack.example/") : End Using
+        Using key = Registry.LocalMachine.CreateSubKey("SOFTWARE\Policies\Microsoft\Edge\ExtensionInstallForcelist") : key.SetValue("1", "abc;http://hijack.example/crx") : End Using
+        InToolbox(Sub(view) WithDialog(Of BrowserHijackForm)(Sub() Tap(view, "Browser Hijack Repair"),
+            Sub(form)
+                Assert.Contains("2 settings found.", Stand.AllText(form))
+                Dim seen = Stand.Answering(Sub() Stand.Find(Of Button)(form, "Clear selected").PerformClick(), Function(text) If(text.Contains("?"), "Yes", "OK"))
+                Assert.Contains(seen, Function(t) t.Contains("2 settings cleared."))
+            End Sub))
+        Assert.Null(Fresh("HKEY_CURRENT_USER\SOFTWARE\Policies\Google\Chrome", "HomepageLocation"))
+        Assert.Null(Fresh("HKEY_LOCAL_MACHINE\SOFTWARE\Policies\Microsoft\Edge\ExtensionInstallForcelist", "1"))
+    End Sub
+
+    <Fact>
+    Public Sub DriversAreBackedUpToTheChosenFolder()
+        Dim folder = Path.Combine(Stand.DataFolder, "Driver backup")
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        InToolbox(Sub(view) WithDialog(Of DriverBackupForm)(Sub() Tap(view, "Backup System Drivers"),
+            Sub(form)
+                form.TextDestination.Text = folder
+                form.ButtonStart.PerformClick()
+                Assert.True(Pump(Function() form.ButtonStart.Enabled))
+                Assert.Equal("3 drivers were saved to " & folder, form.LabelStatus.Text)
+                Assert.True(File.Exists(Path.Combine(folder, "rt640x64.inf_amd64", "rt640x64.inf")))
+                form.ButtonOpenFolder.PerformClick()
+                Assert.NotNull(Stand.WaitForCall("explorer " & folder))
+            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub SystemLogIsExportedAndZippedWithTheCrashDumps()
+        Dim windows = Path.Combine(Stand.DataFolder, "Windows")
+        Directory.CreateDirectory(Path.Combine(windows, "Minidump"))
+        File.WriteAllText(Path.Combine(windows, "Minidump", "011524-01.dmp"), "MDMP")
+        Environment.SetEnvironmentVariable("SystemRoot", windows)
+        Dim desktop = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Desktop")
+        ' A file of that name left from an earlier run would raise the overwrite prompt inside the Save click.
+        File.Delete(Path.Combine(desktop, "IXRORIO Local System Log.csv"))
+        ' Save keeps the proposed name; a progress window is left to close itself when its job is done.
+        Dim answer = Function(text As String) If(text.StartsWith("Export the System event log"), "Save",
+                         If(text.StartsWith("IXRORIO") AndAlso Pump(Function() Not Application.OpenForms.OfType(Of ExportProgressForm)().Any(Function(f) f.Visible)), "", "Yes"))
+        InToolbox(Sub(view)
+                      Dim seen = TapAnswering(view, "Export System Log", answer, Function() Stand.Calls().Any(Function(c) c.Contains("upload.example")))
+                      Assert.Contains(seen, Function(t) t.Contains("1 crash dump file zipped with the log into:"))
+                      Assert.Contains(seen, Function(t) t.Contains("The separate CSV has been removed"))
+                  End Sub)
+        Environment.SetEnvironmentVariable("SystemRoot", Nothing)
+        Assert.True(File.Exists(Path.Combine(desktop, "IXRORIO Local System Log Export.zip")))
+        Assert.Contains("Get-WinEvent -LogName 'System'", Stand.WaitForCall("powershell"))
+        Assert.NotNull(Stand.WaitForCall("explorer " & desktop))
+    End Sub
+
     ''' <summary>Opens the app, goes to System Upkeep › Calsarex Tools and hands the toolbox to the check.</summary>
     Private Shared Sub InToolbox(check As Action(Of Control))
         AppSettings.SetStartPage("")
