@@ -91,7 +91,7 @@ Public Class AppJobTests
                      Bar.Type(window, "quarzel")
                      Assert.Empty(Bar.Rows(window))
                      Bar.Press(Stand.Find(Of HintBox)(window), Keys.F5)
-                     Assert.True(Bar.WaitFor(Function() CBool(Bar.Field(window, "_ready"))))
+                     Assert.True(Stand.Pump(Function() CBool(Bar.Field(window, "_ready")), 15000))
                      Bar.Type(window, "quarzel")
                      Assert.Equal({"Quarzel Late"}, Bar.Rows(window))
                      Bar.Type(window, "*.pst")

@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Threading
 
 ''' <summary>Drives the search window as a user does: it opens as Program.Main opens it, then text is typed and keys pressed.</summary>
 Friend Module Bar
@@ -21,7 +20,7 @@ Friend Module Bar
         Try
             Stand.WhileOpen(Sub() Program.Main(),
                             Sub(window)
-                                WaitFor(Function() CBool(Field(window, "_ready")))
+                                Stand.Pump(Function() CBool(Field(window, "_ready")), 15000)
                                 check(CType(window, SearchWindow))
                             End Sub)
             after?.Invoke()
@@ -34,19 +33,8 @@ Friend Module Bar
     ''' <summary>The Desktop folder the window reads shortcuts from and looks inside documents in.</summary>
     Friend ReadOnly Property Desktop As String = Path.Combine(Stand.DataFolder, "Desktop")
 
-    ''' <summary>Keeps the window running until the condition holds, for fifteen seconds at most unless told.</summary>
-    Friend Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 15) As Boolean
-        For attempt = 1 To seconds * 50
-            If condition() Then Return True
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Next
-        Return condition()
-    End Function
-
     Friend Sub Pump(milliseconds As Integer)
-        Dim until = DateTime.Now.AddMilliseconds(milliseconds)
-        WaitFor(Function() DateTime.Now > until)
+        Stand.Pump(Function() False, milliseconds)
     End Sub
 
     ''' <summary>Types into the search box as the keyboard does (caret at the end) and waits for the search.</summary>

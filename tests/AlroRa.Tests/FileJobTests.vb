@@ -54,13 +54,13 @@ Public Class FileJobTests
                      End Using
                      Bar.Type(window, "text: ""quarzel plinth""")
                      ' Documents is the whole home folder under Mono, so this pass looks inside up to 25,000 files.
-                     Assert.True(Bar.WaitFor(Function() Bar.Rows(window).Any(), 120))
+                     Assert.True(Stand.Pump(Function() Bar.Rows(window).Any(), 120000))
                      Assert.Equal({"minutes.docx", "notes.txt"}, Bar.Rows(window).OrderBy(Function(name) name).ToArray())
                      ' With a name first, the files it lists are looked inside (none of them is on this disk).
                      ' The status is not read: under Mono a late progress line can replace the final one.
                      Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))
                      Bar.Type(window, "report content:quarzel")
-                     Assert.True(Bar.WaitFor(Function() Not Bar.Rows(window).Any()))
+                     Assert.True(Stand.Pump(Function() Not Bar.Rows(window).Any(), 15000))
                  End Sub)
     End Sub
 

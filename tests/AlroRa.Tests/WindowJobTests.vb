@@ -7,7 +7,7 @@ Public Class WindowJobTests
     Public Sub HelpOpensOnTheFirstStartAndTheQuestionMarkAndAnExampleRunsWhenClicked()
         Bar.Open(Sub(window)
                      Dim help = Stand.Find(Of HelpView)(window)
-                     Assert.True(Bar.WaitFor(Function() help.Visible))
+                     Assert.True(Stand.Pump(Function() help.Visible, 15000))
                      Assert.True(Settings.ReadFlag("INTRODUCED"))
                      Bar.FeedDisk(CType(Bar.Field(window, "_index"), FileIndex))
                      ' The third example, ext:pdf, in the middle of its row.

@@ -24,7 +24,7 @@ Public Class BackupHelpJobTests
         Config.DeleteSection("BackupProfiles")
         InSection("NavBackup",
             Sub(window As MainForm, view As BackupView)
-                InDialog(Of BackupProfileForm)(
+                WithDialog(Of BackupProfileForm)(
                     Sub() view.ButtonManageBackupProfiles.PerformClick(),
                     Sub(profiles)
                         Dim boxes = Stand.AllControls(profiles).OfType(Of TextBox)().ToList()
@@ -34,7 +34,7 @@ Public Class BackupHelpJobTests
                         folders.Items.Clear()
                         folders.Items.Add(source, True)
                         Stand.Find(Of CheckBox)(profiles, "Verify every copied file").Checked = True
-                        InDialog(Of BackupRunForm)(
+                        WithDialog(Of BackupRunForm)(
                             Sub() Stand.Find(Of Button)(profiles, "Back Up Now").PerformClick(),
                             Sub(run)
                                 Assert.True(Pump(Function() Summary(run).Contains("You'll need about 11 bytes of free space")))
@@ -63,12 +63,12 @@ Public Class BackupHelpJobTests
     Public Sub BackupRefusesAProfileWithNothingToDo()
         Dim run As New BackupRunForm(New BackupProfile With {.Name = "Empty"})
         Dim seen As List(Of String) = Nothing
-        InDialog(Of BackupRunForm)(Sub() run.ShowDialog(), Sub(f) seen = Stand.Answering(Sub() Stand.Find(Of Button)(f, "Start Backup").PerformClick(), Function(t) "OK"))
+        WithDialog(Of BackupRunForm)(Sub() run.ShowDialog(), Sub(f) seen = Stand.Answering(Sub() Stand.Find(Of Button)(f, "Start Backup").PerformClick(), Function(t) "OK"))
         Assert.Contains(seen, Function(t) t.Contains("This profile has no destination set."))
         Dim idle As New BackupProfile With {.Name = "None", .Destination = NewFolder("Out")}
         idle.Folders.Add(New BackupFolder With {.Path = NewFolder("In"), .Included = False})
         run = New BackupRunForm(idle)
-        InDialog(Of BackupRunForm)(Sub() run.ShowDialog(), Sub(f) seen = Stand.Answering(Sub() Stand.Find(Of Button)(f, "Start Backup").PerformClick(), Function(t) "OK"))
+        WithDialog(Of BackupRunForm)(Sub() run.ShowDialog(), Sub(f) seen = Stand.Answering(Sub() Stand.Find(Of Button)(f, "Start Backup").PerformClick(), Function(t) "OK"))
         Assert.Contains(seen, Function(t) t.Contains("Nothing is selected to back up."))
     End Sub
 
@@ -77,7 +77,7 @@ Public Class BackupHelpJobTests
         Dim target = NewFolder("Drivers")
         InSection("NavBackup",
             Sub(window As MainForm, view As BackupView)
-                InDialog(Of DriverBackupForm)(
+                WithDialog(Of DriverBackupForm)(
                     Sub() view.ButtonBackupDrivers.PerformClick(),
                     Sub(form)
                         Assert.Equal(SystemToolsService.DefaultDriverBackupFolder, form.TextDestination.Text)
@@ -237,7 +237,7 @@ Public Class BackupHelpJobTests
     Public Sub WifiConnectHelpOpensTheListAndSettings()
         InSection("NavHelpInfo",
             Sub(window As MainForm, view As HelpInfoView)
-                InDialog(Of WifiConnectHelpForm)(Sub() view.ButtonWifiConnectHelp.PerformClick(),
+                WithDialog(Of WifiConnectHelpForm)(Sub() view.ButtonWifiConnectHelp.PerformClick(),
                     Sub(help)
                         Assert.Contains("Step 5:   Type in your Wi-Fi password.", Stand.AllText(help))
                         Stand.Find(Of Button)(help, "Open Wi-Fi List").PerformClick()
@@ -252,7 +252,7 @@ Public Class BackupHelpJobTests
     Public Sub WifiPasswordViewerListsTheSavedNetworks()
         InSection("NavHelpInfo",
             Sub(window As MainForm, view As HelpInfoView)
-                InDialog(Of WifiPasswordForm)(Sub() view.ButtonWifiPasswordViewer.PerformClick(),
+                WithDialog(Of WifiPasswordForm)(Sub() view.ButtonWifiPasswordViewer.PerformClick(),
                     Sub(viewer)
                         Dim list = Stand.Find(Of ListView)(viewer)
                         Assert.True(Pump(Function() list.Items.Count > 0))
@@ -266,7 +266,7 @@ Public Class BackupHelpJobTests
     Public Sub PrinterDriverPagesOpenAfterAsking()
         InSection("NavHelpInfo",
             Sub(window As MainForm, view As HelpInfoView)
-                InDialog(Of PrinterDriversForm)(Sub() view.ButtonPrinterDrivers.PerformClick(),
+                WithDialog(Of PrinterDriversForm)(Sub() view.ButtonPrinterDrivers.PerformClick(),
                     Sub(printers)
                         Dim hp = Stand.AllControls(printers).OfType(Of Button)().First(Function(b) b.Text.StartsWith("HP"))
                         Dim seen = Stand.Answering(Sub() hp.PerformClick(), Function(t) "Yes")
@@ -283,7 +283,7 @@ Public Class BackupHelpJobTests
         Dim pc = Path.Combine(Stand.DataFolder, "pc.json")
         InSection("NavHelpInfo",
             Sub(window As MainForm, view As HelpInfoView)
-                InDialog(Of CloudflareDnsForm)(Sub() view.ButtonCloudflareDns.PerformClick(),
+                WithDialog(Of CloudflareDnsForm)(Sub() view.ButtonCloudflareDns.PerformClick(),
                     Sub(dns)
                         Dim modes = Stand.Find(Of ComboBox)(dns)
                         modes.SelectedIndex = 1
@@ -396,7 +396,7 @@ Public Class BackupHelpJobTests
     Public Sub UpdateWindowComparesBuildsAndVerifiesTheDownload()
         ' The About page keeps its Check for Updates button hidden (BuildActions), so the window is opened as that button would.
         Using beta = Published("betaversion.txt", "33"), size = Published("ixrorio_beta_filesize.txt", "999")
-            InDialog(Of UpdateForm)(Sub() Call New UpdateForm().ShowDialog(),
+            WithDialog(Of UpdateForm)(Sub() Call New UpdateForm().ShowDialog(),
                 Sub(form)
                     Assert.Equal("Installed build:  32  (08.21.2026.10.27a)", form.LabelCurrentVersion.Text)
                     Assert.True(Pump(Function() form.ButtonDownload.Enabled))
@@ -437,69 +437,11 @@ Public Class BackupHelpJobTests
             End Sub)
     End Sub
 
-    ''' <summary>Runs the opening action and, once a window of the type shows, hands it to the drive, then closes it.</summary>
-    Private Shared Sub InDialog(Of T As Form)(open As Action, drive As Action(Of T))
-        Dim failure As Exception = Nothing, shown = False
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick,
-                Sub()
-                    Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-                    If dialog Is Nothing Then Return
-                    timer.Stop()
-                    shown = True
-                    Try
-                        drive(dialog)
-                    Catch ex As Exception
-                        failure = ex
-                    End Try
-                    If Not dialog.IsDisposed Then dialog.Close()
-                End Sub
-            timer.Start()
-            open()
-        End Using
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-        Assert.True(shown)
-    End Sub
-
     ''' <summary>Starts the program with C: encrypted and answers its recovery-key offer with the card named, and OK to what follows.</summary>
     Private Shared Function AnswerOffer(choice As String, answered As Func(Of List(Of String), Boolean)) As List(Of String)
         Dim seen As New List(Of String)
         Stand.WhileOpen(Sub() Program.Main({}),
-            Sub(window) Choosing(Sub() Pump(Function() answered(seen), 20000), Function(t) If(t.Contains("This Drive Is Encrypted"), choice, "OK"), seen))
-        Return seen
-    End Function
-
-    ''' <summary>
-    ''' Stand.Answering for windows whose choices are cards rather than buttons: the control
-    ''' with the answered text is clicked. Texts seen go into the list given.
-    ''' </summary>
-    Private Shared Function Choosing(action As Action, answer As Func(Of String, String), Optional seen As List(Of String) = Nothing) As List(Of String)
-        seen = If(seen, New List(Of String))
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick,
-                Sub()
-                    For Each dialog In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not known.Contains(f) AndAlso f.Visible AndAlso f.Modal).ToList()
-                        known.Add(dialog)
-                        Dim message = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
-                        Dim text = dialog.Text & vbLf & If(message Is Nothing, "", CStr(message.GetValue(dialog)) & vbLf) & Stand.AllText(dialog)
-                        seen.Add(text)
-                        Dim choice = answer(text)
-                        Dim target = Stand.AllControls(dialog).FirstOrDefault(Function(c) c.Text.Replace("&", "") = choice)
-                        If TypeOf target Is Button Then
-                            DirectCast(target, Button).PerformClick()
-                            If DirectCast(target, Button).DialogResult <> DialogResult.None Then dialog.DialogResult = DirectCast(target, Button).DialogResult
-                        ElseIf target IsNot Nothing Then
-                            target.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
-                        Else
-                            dialog.Close()
-                        End If
-                    Next
-                End Sub
-            timer.Start()
-            action()
-            timer.Stop()
-        End Using
+            Sub(window) Stand.Answering(Sub() Pump(Function() answered(seen), 20000), Function(t) If(t.Contains("This Drive Is Encrypted"), choice, "OK"), seen))
         Return seen
     End Function
 
@@ -526,7 +468,7 @@ Public Class BackupHelpJobTests
     End Function
 
     Private Shared Function ClickAndWait(button As Button, condition As Func(Of Boolean), answer As Func(Of String, String)) As List(Of String)
-        Return Choosing(Sub()
+        Return Stand.Answering(Sub()
                                    button.PerformClick()
                                    Pump(condition, 20000)
                                End Sub, answer)
@@ -539,17 +481,6 @@ Public Class BackupHelpJobTests
         File.WriteAllText(path, content)
         Return New Undo(Sub() File.Delete(path))
     End Function
-
-    Private NotInheritable Class Undo
-        Implements IDisposable
-        Private ReadOnly _action As Action
-        Public Sub New(action As Action)
-            _action = action
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _action()
-        End Sub
-    End Class
 
 #End Region
 

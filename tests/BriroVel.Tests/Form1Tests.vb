@@ -9,17 +9,17 @@ Public Class Form1Tests
         WithForm1(
             Sub(form)
                 Assert.True(form.Visible)
-                Assert.True(WaitFor(Function() Not form.Label80.Visible))
+                Assert.True(Pump(Function() Not form.Label80.Visible, 5000))
                 Assert.False(form.ProgressBar16.Visible)
-                Assert.True(WaitFor(Function() Not form.Timer44.Enabled))
+                Assert.True(Pump(Function() Not form.Timer44.Enabled, 5000))
 
                 ' While the cover is up, Timer44 keeps it in front of what start-up brings forward.
                 form.Label80.Visible = True
                 form.Timer44.Enabled = True
                 form.FlowLayoutPanel2.BringToFront()
-                Assert.True(WaitFor(Function() form.Controls.GetChildIndex(form.Label80) <= 1))
+                Assert.True(Pump(Function() form.Controls.GetChildIndex(form.Label80) <= 1, 5000))
                 form.Label80.Visible = False
-                Assert.True(WaitFor(Function() Not form.Timer44.Enabled))
+                Assert.True(Pump(Function() Not form.Timer44.Enabled, 5000))
             End Sub)
     End Sub
 
@@ -99,14 +99,5 @@ Public Class Form1Tests
     Private Sub Raise(control As Control, method As String, e As EventArgs)
         control.GetType().GetMethod(method, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(control, {e})
     End Sub
-
-    Private Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        For attempt = 1 To 50
-            If condition() Then Return True
-            Threading.Thread.Sleep(100)
-            Application.DoEvents()
-        Next
-        Return False
-    End Function
 
 End Class

@@ -55,7 +55,7 @@ Public Class InfoJobTests
             Sub(view)
                 Dim row = Stand.AllControls(view).OfType(Of DriveStatusRow)().First()
                 Dim shown = ""
-                InDialog(Of SmartForm)(Sub() Invoke(row, "OnClick", EventArgs.Empty),
+                WithDialog(Of SmartForm)(Sub() Invoke(row, "OnClick", EventArgs.Empty),
                                        Sub(dialog) shown = If(Pump(Function() Stand.AllText(dialog).Contains("disk"), 15000), Stand.AllText(dialog), ""))
                 ' Under Mono the disk can't be opened (no kernel32): the form says why.
                 Assert.True(shown.Contains("could not be traced back to a physical disk") OrElse shown.Contains("could not be opened to read its SMART data"), shown)
@@ -278,7 +278,7 @@ Public Class InfoJobTests
         InSection("NavWindowsInfo",
             Sub(window As MainForm, view As WindowsInfoView)
                 Assert.True(Pump(Function() File.Exists(AppPaths.ServerDataFile), 20000))
-                InDialog(Of ActivationOptionsForm)(Sub() view.ButtonActivationOptions.PerformClick(),
+                WithDialog(Of ActivationOptionsForm)(Sub() view.ButtonActivationOptions.PerformClick(),
                     Sub(dialog)
                         For Each pair In {Tuple.Create(dialog.ButtonMedia10, "MediaCreationTool"), Tuple.Create(dialog.ButtonMedia11, "MediaCreationTool"),
                                           Tuple.Create(dialog.ButtonRufus, "rufus"), Tuple.Create(dialog.ButtonDesktopRestore, "DesktopRestore")}
@@ -295,7 +295,7 @@ Public Class InfoJobTests
     Public Sub LicenceFileToolsRunAfterConfirming()
         InSection("NavWindowsInfo",
             Sub(window As MainForm, view As WindowsInfoView)
-                InDialog(Of ActivationOptionsForm)(Sub() view.ButtonActivationOptions.PerformClick(),
+                WithDialog(Of ActivationOptionsForm)(Sub() view.ButtonActivationOptions.PerformClick(),
                     Sub(dialog)
                         dialog.ButtonReinstallLicense.PerformClick()
                         Dim declined = Stand.Answering(Sub() dialog.ButtonUninstallLicense.PerformClick(), Function(t) "No")
@@ -400,30 +400,6 @@ Public Class InfoJobTests
                 check(DirectCast(window, MainForm), view)
             End Sub)
         Assert.True(opened)
-    End Sub
-
-    ''' <summary>Runs the action that opens a modal dialog, hands the dialog to the check while it is open, then closes it.</summary>
-    Private Shared Sub InDialog(Of T As Form)(open As Action, check As Action(Of T))
-        Dim failure As Exception = Nothing, seen = False
-        Using timer As New Timer With {.Interval = 100}
-            AddHandler timer.Tick,
-                Sub()
-                    Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
-                    If dialog Is Nothing Then Return
-                    timer.Stop()
-                    seen = True
-                    Try
-                        check(dialog)
-                    Catch ex As Exception
-                        failure = ex
-                    End Try
-                    dialog.Close()
-                End Sub
-            timer.Start()
-            open()
-        End Using
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
-        Assert.True(seen)
     End Sub
 
     Private Shared Function Row(view As Control, text As String) As InfoRow

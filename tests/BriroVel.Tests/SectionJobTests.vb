@@ -476,17 +476,6 @@ Public Class SectionJobTests
         Return path
     End Function
 
-    Private NotInheritable Class Undo
-        Implements IDisposable
-        Private ReadOnly _action As Action
-        Public Sub New(action As Action)
-            _action = action
-        End Sub
-        Public Sub Dispose() Implements IDisposable.Dispose
-            _action()
-        End Sub
-    End Class
-
 #End Region
 
 End Class

@@ -9,23 +9,13 @@ Friend Module Ui
         Application.DoEvents()
     End Sub
 
-    Friend Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
-        Dim until = Date.Now.AddMilliseconds(milliseconds)
-        Do
-            Application.DoEvents()
-            If condition() Then Return True
-            Threading.Thread.Sleep(50)
-        Loop While Date.Now < until
-        Return condition()
-    End Function
-
     ''' <summary>Runs the opening action; once a T shows, hands it to the act and closes it.</summary>
     Friend Sub WithDialog(Of T As Form)(open As Action, act As Action(Of T))
         Dim failure As Exception = Nothing
         Dim done = False
         Using timer As New Timer With {.Interval = 100}
             AddHandler timer.Tick, Sub()
-                                       Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                                       Dim dialog = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
                                        If dialog Is Nothing OrElse done Then Return
                                        done = True
                                        timer.Stop()
@@ -34,7 +24,7 @@ Friend Module Ui
                                        Catch ex As Exception
                                            failure = ex
                                        End Try
-                                       dialog.Close()
+                                       If Not dialog.IsDisposed Then dialog.Close()
                                    End Sub
             timer.Start()
             open()
@@ -45,3 +35,15 @@ Friend Module Ui
     End Sub
 
 End Module
+
+''' <summary>Undoes what a test set up, when disposed.</summary>
+Friend NotInheritable Class Undo
+    Implements IDisposable
+    Private ReadOnly _action As Action
+    Public Sub New(action As Action)
+        _action = action
+    End Sub
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _action()
+    End Sub
+End Class

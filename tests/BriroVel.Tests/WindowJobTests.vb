@@ -68,7 +68,7 @@ Public Class WindowJobTests
                 PressKeyIn(input, Keys.Enter)
                 Dim upkeep = View(Of BriroVel.SystemUpkeepView)(window)
                 Assert.True(upkeep.Visible)
-                Assert.True(WaitFor(Function() window.Controls.OfType(Of Panel)().Any(Function(p) Not p.Enabled AndAlso p.BackColor = CType(ThemeValue("Accent"), Color))))
+                Assert.True(Pump(Function() window.Controls.OfType(Of Panel)().Any(Function(p) Not p.Enabled AndAlso p.BackColor = CType(ThemeValue("Accent"), Color))))
 
                 ' A Network Information row opens the Network window at that item's page.
                 input.Text = "reset winsock"
@@ -222,7 +222,7 @@ Public Class WindowJobTests
         Serve("downloads.example/download/ixrorio/ixrorio13/messagerelease.txt", "Alert posted")
         WhileMainOpen(
             Sub(window)
-                Assert.True(WaitFor(Function() window.NavAlerts.ForeColor = CType(ThemeValue("DangerText"), Color)))
+                Assert.True(Pump(Function() window.NavAlerts.ForeColor = CType(ThemeValue("DangerText"), Color)))
                 Dim rightClick As New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)
                 GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(window.NavAlerts, {rightClick})
                 ClickLabel(window.NavAlerts)
@@ -236,7 +236,7 @@ Public Class WindowJobTests
     Public Sub TheSoftwareDatabaseFollowsTheServerAndRefusesAFileWithoutItsVersion()
         File.WriteAllText(BriroVel.AppPaths.ServerDataFile, "[MAIN]" & vbCrLf & "VERSION23=23.01.01" & vbCrLf)
         Serve("downloads.example/download/ixrorio/ixrorio23/IXRORIOData.ini", "[MAIN]" & vbCrLf & "VERSION23=23.12.24" & vbCrLf & "SERVERUPDATE.TXT=12/24/2026" & vbCrLf)
-        WhileMainOpen(Sub(window) Assert.True(WaitFor(Function() File.ReadAllText(BriroVel.AppPaths.ServerDataFile).Contains("VERSION23=23.12.24"))))
+        WhileMainOpen(Sub(window) Assert.True(Pump(Function() File.ReadAllText(BriroVel.AppPaths.ServerDataFile).Contains("VERSION23=23.12.24"))))
         Serve("downloads.example/download/ixrorio/ixrorio23/IXRORIOData.ini", "[MAIN]" & vbCrLf & "TECH2=Nobody" & vbCrLf)
         RunMain(3)
         Assert.Contains("VERSION23=23.12.24", File.ReadAllText(BriroVel.AppPaths.ServerDataFile))
@@ -250,7 +250,7 @@ Public Class WindowJobTests
         ' A "closed" from an earlier window may still land first; this run's pings start at "open".
         Dim sent = Function() If(File.Exists(pings), File.ReadAllLines(pings).SkipWhile(Function(line) Not line.StartsWith("open ")).ToArray(), {})
         RunMain(2)
-        Assert.True(WaitFor(Function() sent().Length = 2))
+        Assert.True(Pump(Function() sent().Length = 2))
         Assert.StartsWith("open id=" & id & " version=23.00.0826 build=32 ", sent()(0))
         Assert.StartsWith("closed id=" & id, sent()(1))
         Assert.All(sent(), Sub(line) Assert.EndsWith(" signed", line))
@@ -259,7 +259,7 @@ Public Class WindowJobTests
         File.Delete(pings)
         Try
             RunMain(2)
-            WaitFor(Function() False, 1)
+            Pump(Function() False, 1000)
             Assert.False(File.Exists(pings))
         Finally
             Config.DeleteKey("MAIN", "USAGEHEARTBEAT")
@@ -412,18 +412,6 @@ Public Class WindowJobTests
     Private Shared Sub PressKeyIn(field As Control, keyData As Keys)
         GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(field, {New KeyEventArgs(keyData)})
     End Sub
-
-    ''' <summary>Pumps the window's messages until the condition holds or the seconds pass.</summary>
-    Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 10) As Boolean
-        Dim until = DateTime.UtcNow.AddSeconds(seconds)
-        Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
-        Do
-            If condition() Then Return True
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop While DateTime.UtcNow < until
-        Return condition()
-    End Function
 
     ''' <summary>The server stand-in's answer for one address (https://host/path), until the test ends.</summary>
     Private Sub Serve(address As String, text As String)

@@ -19,7 +19,7 @@ Public Class UpkeepTests
                     Dim dialogs = Stand.Answering(
                         Sub()
                             scan.PerformClick()
-                            Wizard.WaitFor(Function() scan.Enabled)
+                            Pump(Function() scan.Enabled)
                         End Sub, Function(text) "OK")
                     Assert.Contains("found more than one Disk Cleanup", Assert.Single(dialogs))
                     Stand.Find(Of Button)(window, "Next").PerformClick()

@@ -11,13 +11,13 @@ Public Class WifiTests
         Try
             Wizard.Open(Of IxmeRio.WifiStep)(
                 Sub(window, wifi)
-                    Assert.True(Wizard.WaitFor(Function() Stand.AllText(wifi).Contains("Your device isn't online yet.")))
+                    Assert.True(Pump(Function() Stand.AllText(wifi).Contains("Your device isn't online yet.")))
                     Stand.Find(Of Button)(wifi, "Open Wi-Fi List").PerformClick()
                     Assert.Equal("explorer ms-availablenetworks:", Stand.WaitForCall("explorer"))
 
                     Environment.SetEnvironmentVariable("CALSAREX_SERVER", server)
                     Stand.Find(Of Button)(wifi, "Check Again").PerformClick()
-                    Assert.True(Wizard.WaitFor(Function() Stand.AllText(wifi).Contains("Great news — your device is online!")))
+                    Assert.True(Pump(Function() Stand.AllText(wifi).Contains("Great news — your device is online!")))
                     Assert.False(Stand.Find(Of Button)(wifi, "Open Wi-Fi List").Visible)
                 End Sub)
         Finally

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Threading
 
 ''' <summary>Walks the wizard as a user does, on a settings file that starts and ends empty.</summary>
 Public Module Wizard
@@ -21,7 +20,7 @@ Public Module Wizard
                     Dim nextButton = Stand.Find(Of Button)(window, "Next")
                     While Not Stand.AllControls(window).OfType(Of T)().Any()
                         If Stand.AllControls(window).OfType(Of IxmeRio.WarrantyStep)().Any() Then Stand.Find(Of Button)(window, "No").PerformClick()
-                        WaitFor(Function() nextButton.Enabled)
+                        Pump(Function() nextButton.Enabled)
                         nextButton.PerformClick()
                     End While
                     check(window, Stand.AllControls(window).OfType(Of T)().Single())
@@ -30,16 +29,6 @@ Public Module Wizard
             File.Delete(Settings)
         End Try
     End Sub
-
-    ''' <summary>Keeps the window running for up to ten seconds until the condition holds.</summary>
-    Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        For attempt = 1 To 500
-            If condition() Then Return True
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Next
-        Return condition()
-    End Function
 
     ''' <summary>The settings file's [MAIN] lines, "KEY=value" each.</summary>
     Public Function Saved() As String()

@@ -25,9 +25,9 @@ Public Class StartTests
         Tracker.Run(Sub(tray, window)
                         window.ButtonHide.PerformClick()
                         settings.WriteValue("MAIN", "PCSUPTIMESIZE", "1")
-                        Assert.True(Tracker.WaitFor(Function() window.Visible))
+                        Assert.True(Pump(Function() window.Visible))
                         settings.WriteValue("MAIN", "PCSUPTIMESIZE", "3")
-                        Assert.True(Tracker.WaitFor(Function() window.LabelBootValue.Text = "1"))
+                        Assert.True(Pump(Function() window.LabelBootValue.Text = "1"))
                     End Sub, "PCSUPTIME1ST=1", "CLOSEWITHOUTCRASH=1", "HOWMANTBOOT=7")
     End Sub
 
@@ -36,7 +36,7 @@ Public Class StartTests
         Tracker.Run(Sub(tray, window)
                         Assert.Equal(Theme.LightTheme.WindowBack, window.BackColor)
                         Call New IniFile(AppPaths.ConfigFile).WriteValue("MAIN", "DARKMODE", "ON")
-                        Assert.True(Tracker.WaitFor(Function() window.BackColor = Theme.DarkTheme.WindowBack))
+                        Assert.True(Pump(Function() window.BackColor = Theme.DarkTheme.WindowBack))
                     End Sub, "DARKMODE=OFF")
     End Sub
 
@@ -63,7 +63,7 @@ Public Class StartTests
         Directory.CreateDirectory(AppPaths.ConfigDirectory)
         File.WriteAllLines(AppPaths.ConfigFile, {"[MAIN]"})
         Using tracker = Process.Start(New ProcessStartInfo("mono", """" & Path.Combine(AppContext.BaseDirectory, "ValdeTia Active.exe") & """ /tray") With {.UseShellExecute = False})
-            Assert.True(JalraRen.Tests.Tracker.WaitFor(Function() File.ReadAllText(AppPaths.ConfigFile).Contains("CLOSEWITHOUTCRASH=0")))
+            Assert.True(Pump(Function() File.ReadAllText(AppPaths.ConfigFile).Contains("CLOSEWITHOUTCRASH=0")))
             command?.Invoke()
             Assert.True(tracker.WaitForExit(15000))
         End Using

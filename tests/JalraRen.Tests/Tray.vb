@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Reflection
-Imports System.Threading
 Imports JalraRen
 
 ''' <summary>Starts the tracker as Program.Main does, on a settings file the test writes and removes.</summary>
@@ -59,18 +58,8 @@ Public Module Tracker
     Friend Function Click(item As ToolStripMenuItem, answer As Func(Of String, String), Optional done As Func(Of Boolean) = Nothing) As List(Of String)
         Return Stand.Answering(Sub()
                                    item.PerformClick()
-                                   If done IsNot Nothing Then WaitFor(done)
+                                   If done IsNot Nothing Then Pump(done)
                                End Sub, answer)
-    End Function
-
-    ''' <summary>Keeps the message loop running for up to ten seconds until the condition holds.</summary>
-    Friend Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        For attempt = 1 To 500
-            If condition() Then Return True
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Next
-        Return condition()
     End Function
 
     ''' <summary>Copies the tools stand-in into the search folder under a program's name.</summary>

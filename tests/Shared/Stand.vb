@@ -37,10 +37,11 @@ Public Module Stand
     ''' <summary>
     ''' Runs an action on the UI thread while every modal dialog it opens (message boxes included) is
     ''' read and answered: the answer function gets the dialog's whole text and picks the button by
-    ''' its text. Returns the texts of the dialogs seen, in order.
+    ''' its text, or the choice card (any other control) of that text where no button has it. Returns
+    ''' the texts of the dialogs seen, in order, as they come into the list given.
     ''' </summary>
-    Public Function Answering(action As Action, Optional answer As Func(Of String, String) = Nothing) As List(Of String)
-        Dim seen As New List(Of String)
+    Public Function Answering(action As Action, Optional answer As Func(Of String, String) = Nothing, Optional seen As List(Of String) = Nothing) As List(Of String)
+        seen = If(seen, New List(Of String))
         Dim known As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)())
         Using timer As New System.Windows.Forms.Timer With {.Interval = 100}
             AddHandler timer.Tick,
@@ -53,11 +54,14 @@ Public Module Stand
                         Dim text = dialog.Text & vbLf & If(message Is Nothing, "", CStr(message.GetValue(dialog)) & vbLf) & AllText(dialog)
                         seen.Add(text)
                         Dim choice = If(answer Is Nothing, Nothing, answer(text))
-                        Dim button = AllControls(dialog).OfType(Of Button)().FirstOrDefault(
-                            Function(b) choice IsNot Nothing AndAlso b.Text.Replace("&", "") = choice)
-                        If button IsNot Nothing Then
+                        Dim named = AllControls(dialog).Where(Function(c) Not String.IsNullOrEmpty(choice) AndAlso c.Text.Replace("&", "") = choice).ToList()
+                        Dim target = If(named.OfType(Of Button)().FirstOrDefault(), named.FirstOrDefault())
+                        If TypeOf target Is Button Then
+                            Dim button = DirectCast(target, Button)
                             button.PerformClick()
-                            If TypeOf button Is Button AndAlso CType(button, Button).DialogResult <> DialogResult.None Then dialog.DialogResult = CType(button, Button).DialogResult
+                            If button.DialogResult <> DialogResult.None Then dialog.DialogResult = button.DialogResult
+                        ElseIf target IsNot Nothing Then
+                            target.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
                         Else
                             dialog.Close()
                         End If
@@ -95,6 +99,17 @@ Public Module Stand
         End Using
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
+
+    ''' <summary>Keeps the message loop running until the condition holds or the milliseconds pass.</summary>
+    Public Function Pump(condition As Func(Of Boolean), Optional milliseconds As Integer = 10000) As Boolean
+        Dim until = Date.Now.AddMilliseconds(milliseconds)
+        Do
+            Application.DoEvents()
+            If condition() Then Return True
+            Threading.Thread.Sleep(50)
+        Loop While Date.Now < until
+        Return condition()
+    End Function
 
     ''' <summary>The first control of the given type and text under a window.</summary>
     Public Function Find(Of T As Control)(root As Control, Optional text As String = Nothing) As T
