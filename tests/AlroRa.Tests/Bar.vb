@@ -34,7 +34,8 @@ Friend Module Bar
     Friend ReadOnly Property Desktop As String = Path.Combine(Stand.DataFolder, "Desktop")
 
     Friend Sub Pump(milliseconds As Integer)
-        Stand.Pump(Function() False, milliseconds)
+        ' None at all after a click that closes the window (see Click).
+        If milliseconds > 0 Then Stand.Pump(Function() False, milliseconds)
     End Sub
 
     ''' <summary>Types into the search box as the keyboard does (caret at the end) and waits for the search.</summary>
