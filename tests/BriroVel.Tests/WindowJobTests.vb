@@ -368,8 +368,10 @@ Public Class WindowJobTests
     ''' one) until its window first waits for input, by when it has asked who runs it.
     ''' </summary>
     Private Shared Function WithoutAdministratorRights(start As Func(Of Boolean)) As Boolean
-        ' The display is opened while the test's own rights still stand.
+        ' The display is opened while the test's own rights still stand. The desktop is one that user
+        ' can save to, or the start would stop first to warn that it can't.
         Dim screen = SystemInformation.WorkingArea
+        Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Path.GetTempPath())
         Using timer As New Timer With {.Interval = 1}
             AddHandler timer.Tick, Sub()
                                        timer.Stop()
@@ -381,6 +383,7 @@ Public Class WindowJobTests
                 Return start()
             Finally
                 seteuid(0)
+                Environment.SetEnvironmentVariable("XDG_DESKTOP_DIR", Nothing)
             End Try
         End Using
     End Function
