@@ -175,5 +175,9 @@ Friend Module AppScanService
                            Dim securityCenter = FindExecutable(SecurityExecutables, progress)
                            Report(progress, ScanField.Security, If(String.IsNullOrEmpty(securityCenter), "windowsdefender:", securityCenter))
                        End Sub).ConfigureAwait(False)
+        ' The reports go to the caller's thread as posts. When the scan is over before the caller
+        ' comes to its Await, that Await would go on at once, ahead of them; yielding queues the
+        ' rest behind them.
+        Await Task.Yield()
     End Function
 End Module

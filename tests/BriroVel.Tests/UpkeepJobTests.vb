@@ -251,10 +251,16 @@ Public Class UpkeepJobTests
         InUpgrades(Sub(view, form)
                        Dim vlc = Row(form, "VLC® Media Player")
                        Dim install = Stand.Find(Of Button)(vlc, "Install")
-                       install.PerformClick()
-                       Assert.Equal("Cancel", install.Text)
-                       ' The second click comes while the download still waits on the server.
-                       install.PerformClick()
+                       ' The server is held, so the download still waits on it when the second click comes.
+                       Dim server = Environment.GetEnvironmentVariable("CALSAREX_SERVER_PID")
+                       Process.Start("kill", "-STOP " & server).WaitForExit()
+                       Try
+                           install.PerformClick()
+                           Assert.Equal("Cancel", install.Text)
+                           install.PerformClick()
+                       Finally
+                           Process.Start("kill", "-CONT " & server).WaitForExit()
+                       End Try
                        Assert.True(Pump(Function() Stand.AllText(form).Contains("VLC® Media Player: cancelled")))
                        Assert.Equal("Install", install.Text)
                        Assert.True(Stand.Find(Of Button)(Row(form, VcName), "Update").Enabled)
