@@ -218,8 +218,8 @@ Public Class BackupHelpJobTests
     <Fact>
     Public Sub DesktopIconsForThisAppAndSearch()
         Dim links = {"Calsarex Computers", "Calsarex Search"}.Select(Function(n) Path.Combine(AppPaths.DesktopDirectory, n & ".lnk")).ToArray()
+        ' The build gathers the suite's programs beside the main app, Calsarex Search among them.
         Dim search = Path.Combine(AppContext.BaseDirectory, "Calsarex Search.exe")
-        File.WriteAllText(search, "")
         InSection("NavHelpInfo",
             Sub(window As MainForm, view As HelpInfoView)
                 Dim seen = ClickAndWait(view.ButtonCreateIxrorioIcon, Function() File.Exists(links(1)), Function(t) If(t.Contains("Calsarex Search icon as well"), "Yes", "OK"))
@@ -227,7 +227,6 @@ Public Class BackupHelpJobTests
             End Sub)
         Assert.Contains("TargetPath=" & Application.ExecutablePath, File.ReadAllText(links(0)))
         Assert.Contains("TargetPath=" & search, File.ReadAllText(links(1)))
-        File.Delete(search)
         For Each link In links
             File.Delete(link)
         Next
