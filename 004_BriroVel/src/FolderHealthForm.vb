@@ -107,8 +107,10 @@ Partial Friend Class FolderHealthForm
         ' The Finally restores the cursor even when Inspect throws.
         Dim prior = Cursor
         Cursor = Cursors.WaitCursor
+        Dim checked As Boolean = False
         Try
             _findings = FolderHealth.Inspect()
+            checked = True
         Catch ex As Exception
             _findings = New List(Of FolderHealth.Finding)()
             _status.Text = "The folders could not be checked: " & ex.Message
@@ -145,9 +147,12 @@ Partial Friend Class FolderHealthForm
         ' blocking finding.
         _fixButton.Enabled = desktopMarked
 
+        ' The all-clear only when the check ran; a failed check's text stands.
         If _findings.Count = 0 Then
-            _status.Text = "Every folder is where Windows puts it, and this program can save to all of them."
-            _detail.Text = "Nothing to report. Desktop, Documents, Downloads, Pictures and Music are all in the user profile and all accept a file from this program."
+            If checked Then
+                _status.Text = "Every folder is where Windows puts it, and this program can save to all of them."
+                _detail.Text = "Nothing to report. Desktop, Documents, Downloads, Pictures and Music are all in the user profile and all accept a file from this program."
+            End If
         Else
             ' For example, 3 findings with 1 blocking gives "3 things found · 1 stopping this
             ' program working".

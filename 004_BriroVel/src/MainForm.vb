@@ -865,6 +865,16 @@ Partial Friend Class MainForm
             Close()
             Return
         End If
+        ' A Pre-Set armed the setup wizard for this start: it opens in place of this copy, and its
+        ' Finish page opens the app again.
+        If AppSettings.OobePending Then
+            AppSettings.OobePending = False
+            Dim wizard = AppPaths.FindSuiteExe("IxmeRio.exe")
+            If wizard IsNot Nothing AndAlso ProcessRunner.LaunchTool(wizard) IsNot Nothing Then
+                Close()
+                Return
+            End If
+        End If
         DesktopWatch.Begin(Me)
         ' Remove download folders left behind by earlier updates.
         SystemToolsService.RemoveBetaDownloadFolder()

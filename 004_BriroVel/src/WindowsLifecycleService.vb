@@ -28,7 +28,7 @@ Friend Module WindowsLifecycleService
     Private Const FirstPreviewBuild As Integer = 26201
     ' Windows 10 22H2, the build Extended Security Updates carry on until EsuEnd.
     Private Const EsuBuild As Integer = 19045
-    Private ReadOnly EsuEnd As Date = #10/14/2026#
+    Private ReadOnly EsuEnd As Date = #10/12/2027#
     Private Const LifecycleUrl As String = "https://learn.microsoft.com/en-us/lifecycle/products/"
 
     ' End of support by build; ServerEnd holds the builds whose server edition ends on another day.

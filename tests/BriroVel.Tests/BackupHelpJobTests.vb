@@ -387,7 +387,7 @@ Public Class BackupHelpJobTests
             Assert.Contains("SystemPropertiesProtection ", Stand.Calls())
             Assert.Equal(AppSettings.InstallDate.Value.Date, Date.Today)
         Finally
-            Config.DeleteKey("MAIN", "OOBEPENDING") ' armed, it would open the setup wizard at every later start
+            Config.DeleteKey("MAIN", "OOBEPENDING") ' armed, the next start would open the setup wizard in place of the app
         End Try
     End Sub
 

@@ -232,6 +232,19 @@ Public Class InfoJobTests
     End Sub
 
     <Fact>
+    Public Sub AnEnrolledWindows10PcIsSupportedUntilTheDateItsEsuRowStates()
+        Using os = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion") : os.SetValue("CurrentBuild", "19045") : End Using
+        Using esu = Registry.CurrentUser.CreateSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\Windows\ConsumerESU") : esu.SetValue("ESUEligibility", 3) : End Using
+        Try
+            Dim status = WindowsLifecycleService.GetCurrentStatus()
+            Assert.True(status.UsingEsu)
+            Assert.Equal(New Date(2027, 10, 12), status.EndOfSupport.Value) ' "Security updates through October 12, 2027"
+        Finally
+            Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\Microsoft\Windows NT\CurrentVersion\Windows\ConsumerESU")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ProductKeysShowCopyAndHide()
         Const Installed = "VK7JG-NPHTM-C97JM-9MPGT-3V66T"
         Using os = Registry.LocalMachine.CreateSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion")

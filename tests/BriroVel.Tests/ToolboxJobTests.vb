@@ -338,6 +338,16 @@ Public Class ToolboxJobTests
     End Sub
 
     <Fact>
+    Public Sub FolderLocationsSaysSoWhenItsCheckFails()
+        ' The check asks shell32, which Mono lacks: it fails, and the page must not read all clear.
+        InToolbox(Sub(view) WithDialog(Of FolderHealthForm)(Sub() Tap(view, "Folder Locations"),
+            Sub(form)
+                Assert.Contains("The folders could not be checked: ", Stand.AllText(form))
+                Assert.DoesNotContain("Every folder is where Windows puts it", Stand.AllText(form))
+            End Sub))
+    End Sub
+
+    <Fact>
     Public Sub DriversAreBackedUpToTheChosenFolder()
         Dim folder = Path.Combine(Stand.DataFolder, "Driver backup")
         If Directory.Exists(folder) Then Directory.Delete(folder, True)
