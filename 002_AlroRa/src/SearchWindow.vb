@@ -279,6 +279,12 @@ Friend Class SearchWindow
     ''' </summary>
     Protected Overrides Sub WndProc(ByRef m As Message)
         MyBase.WndProc(m)
+        ' While the user moves or resizes the window the scale check waits, and runs at the end.
+        If m.Msg = Native.WmEnterSizeMove Then _inSizeMove = True
+        If m.Msg = Native.WmExitSizeMove Then
+            _inSizeMove = False
+            EnsureDisplayScale()
+        End If
         If m.Msg <> Native.WmDpiChanged Then Return
         If IsHandleCreated Then BeginInvoke(New Action(AddressOf EnsureDisplayScale))
         SettleAfterDisplayChange()
@@ -1514,6 +1520,8 @@ Friend Class SearchWindow
                 AddFilesUnder(folder, candidates)
                 If candidates.Count >= ContentCeiling Then Exit For
             Next
+            ' A folder can lie inside another (see DefaultScope): each file is looked inside once.
+            candidates = candidates.Distinct(StringComparer.OrdinalIgnoreCase).ToList()
         Else
             ' App rows carry no string Tag and are never candidates. Folder rows stand for every
             ' searchable file beneath them.
@@ -1952,8 +1960,9 @@ Friend Class SearchWindow
     Private Shared Function DefaultScope() As List(Of String)
         Dim folders As New List(Of String)()
 
-        ' The Documents folder may sit under OneDrive, so the same files can be reached twice. A
-        ' missing folder comes back as an empty path, which the walk's catch ignores.
+        ' The Documents folder may sit under OneDrive (and under Mono it is the home folder, which
+        ' holds the others), so the same files can be reached twice; FilterByContent keeps each
+        ' once. A missing folder comes back as an empty path, which the walk's catch ignores.
         folders.Add(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         folders.Add(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments))
 

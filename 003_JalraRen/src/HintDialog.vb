@@ -146,7 +146,7 @@ Friend Class HintDialog
                     Dim txt As String = If(isWarn, ln.Replace(WarnMarker, "").Trim(), ln)
                     ' a warning header leaves room on the left for the icon
                     Dim s = TextRenderer.MeasureText(txt, hFont, New Size(width, Integer.MaxValue),
-                                                     TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding)
+                                                     TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix)
                     ' 5 px above the text (it is drawn at y + 5) and 5 px below it.
                     Dim boxH = s.Height + 10                                ' each header sits in a box
                     If g IsNot Nothing Then
@@ -164,7 +164,7 @@ Friend Class HintDialog
                             If(isWarn, New Rectangle(26, y + 5, width - 26, s.Height),
                                        New Rectangle(0, y + 5, width, s.Height))
                         TextRenderer.DrawText(g, txt, hFont, txtR, textCol,
-                                              TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding)
+                                              TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix)
                         If isWarn Then
                             ' If creating the icon font or drawing the glyph throws, the header is
                             ' still drawn, only without the icon.
@@ -183,11 +183,11 @@ Friend Class HintDialog
                     y += boxH + BlockGap
                 Else
                     Dim s = TextRenderer.MeasureText(ln, Font, New Size(width, Integer.MaxValue),
-                                                     TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding)
+                                                     TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix)
                     If g IsNot Nothing Then
                         TextRenderer.DrawText(g, ln, Font, New Rectangle(0, y, width, s.Height),
                                               textCol,
-                                              TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding)
+                                              TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix)
                     End If
                     ' 6 px follow each step paragraph. Example: a step that wraps to two 17 px
                     ' lines advances y by 40.

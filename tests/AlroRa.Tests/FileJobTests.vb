@@ -64,4 +64,36 @@ Public Class FileJobTests
                  End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ADocumentReachedThroughTwoFoldersIsSearchedAndCountedOnce()
+        ' Under Mono Documents is the home folder, so Downloads is reached through both.
+        Dim downloads = Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Downloads")).FullName
+        File.WriteAllText(Path.Combine(downloads, "plan.txt"), "the plinth budget")
+        Try
+            Bar.Open(Sub(window)
+                         Dim before = DocumentsSearched(window, "plinth budget")
+                         File.WriteAllText(Path.Combine(downloads, "spare.txt"), "")
+                         Assert.Equal(before + 1, DocumentsSearched(window, "plinth budg"))
+                     End Sub)
+        Finally
+            Directory.Delete(downloads, True)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Looks inside documents for the phrase, found in plan.txt alone; how many documents the pass
+    ''' looked inside. Its count is read once the list holds the find, from the closing line or
+    ''' (under Mono, where it can come after and replace that line) its last progress line.
+    ''' </summary>
+    Private Shared Function DocumentsSearched(window As SearchWindow, phrase As String) As Integer
+        Bar.Type(window, "")
+        Bar.Type(window, "text:" & phrase)
+        Dim shown As Text.RegularExpressions.Match = Nothing
+        Assert.True(Stand.Pump(Function()
+                                   shown = Text.RegularExpressions.Regex.Match(Bar.Status(window), "of ([\d,]+) (documents|files)")
+                                   Return shown.Success AndAlso Bar.Rows(window).SequenceEqual({"plan.txt"})
+                               End Function, 120000))
+        Return Integer.Parse(shown.Groups(1).Value.Replace(",", ""))
+    End Function
+
 End Class
