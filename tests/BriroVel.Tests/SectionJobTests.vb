@@ -18,7 +18,7 @@ Public Class SectionJobTests
     <Fact>
     Public Sub ObteRiaStartsTheClientAndEndsWithIt()
         Dim shortcut = PlaceShortcut()
-        Using client = RunningClient("ObteRia SOS"), place = ClientExe("ObteRia SOS.exe")
+        Using client = RunningClient("ObteRia SOS"), place = StandInBeside("ObteRia SOS.exe")
             InSection("NavObteRia",
                 Sub(window As MainForm, view As ObteRiaView)
                     Dim seen = Stand.Answering(
@@ -83,7 +83,7 @@ Public Class SectionJobTests
     <Fact>
     Public Sub EndSessionEndsTheRemoteProcesses()
         Dim shortcut = PlaceShortcut()
-        Using client = RunningClient("ObteRia SOS_T"), place = ClientExe("ObteRia SOS_T.exe")
+        Using client = RunningClient("ObteRia SOS_T"), place = StandInBeside("ObteRia SOS_T.exe")
             InSection("NavObteRia",
                 Sub(window As MainForm, view As ObteRiaView)
                     Stand.Answering(Sub()
@@ -446,13 +446,6 @@ Public Class SectionJobTests
         Dim path = IO.Path.Combine(Stand.DataFolder, "www", "messagerelease.txt")
         Directory.CreateDirectory(IO.Path.GetDirectoryName(path))
         File.WriteAllText(path, marker)
-        Return New Undo(Sub() File.Delete(path))
-    End Function
-
-    ''' <summary>A copy of the tools stand-in where the program looks for the remote client.</summary>
-    Private Shared Function ClientExe(name As String) As IDisposable
-        Dim path = IO.Path.Combine(AppContext.BaseDirectory, name)
-        File.Copy(IO.Path.Combine(Environment.GetEnvironmentVariable("CALSAREX_STUBS_BIN"), "explorer.exe"), path, True)
         Return New Undo(Sub() File.Delete(path))
     End Function
 

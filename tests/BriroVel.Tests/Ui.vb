@@ -34,6 +34,20 @@ Friend Module Ui
         If failure IsNot Nothing Then Throw failure
     End Sub
 
+    ''' <summary>
+    ''' A copy of the tools stand-in, which records its starts, under a program's name where the app
+    ''' looks for it (beside itself); a program the build placed there is kept aside and put back.
+    ''' </summary>
+    Friend Function StandInBeside(name As String) As IDisposable
+        Dim path = IO.Path.Combine(AppContext.BaseDirectory, name), kept = path & ".kept"
+        If IO.File.Exists(path) Then IO.File.Move(path, kept)
+        IO.File.Copy(IO.Path.Combine(Environment.GetEnvironmentVariable("CALSAREX_STUBS_BIN"), "explorer.exe"), path)
+        Return New Undo(Sub()
+                            IO.File.Delete(path)
+                            If IO.File.Exists(kept) Then IO.File.Move(kept, path)
+                        End Sub)
+    End Function
+
 End Module
 
 ''' <summary>Undoes what a test set up, when disposed.</summary>

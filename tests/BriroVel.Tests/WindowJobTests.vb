@@ -182,22 +182,15 @@ Public Class WindowJobTests
 
     <Fact>
     Public Sub AfterAPreSetTheNextStartOpensTheSetupWizardInstead()
-        ' The tools stand-in, in the wizard's place, records its start; the wizard's own code is
-        ' loaded before its file makes way.
-        Dim wizard = Path.Combine(AppContext.BaseDirectory, "IxmeRio.exe")
+        ' The wizard's own code is loaded before its file makes way for the stand-in.
         Reflection.Assembly.Load("IxmeRio")
-        File.Move(wizard, wizard & ".real")
-        File.Copy(Path.Combine(Environment.GetEnvironmentVariable("CALSAREX_STUBS_BIN"), "explorer.exe"), wizard)
         Config.WriteValue("MAIN", "OOBEPENDING", "ON")
         Stand.ClearCalls()
-        Try
+        Using StandInBeside("IxmeRio.exe")
             Assert.True(RunMain(10))
             Assert.NotNull(Stand.WaitForCall("IxmeRio"))
             Assert.False(RunMain(3))
-        Finally
-            File.Delete(wizard)
-            File.Move(wizard & ".real", wizard)
-        End Try
+        End Using
     End Sub
 
     <Fact>
