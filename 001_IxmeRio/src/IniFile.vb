@@ -37,7 +37,7 @@ Friend NotInheritable Class IniFile
             ' and nothing is cached.
             Dim data = Load()
             Dim values As Dictionary(Of String, String) = Nothing
-            If data.TryGetValue(section, values) Then
+            If data IsNot Nothing AndAlso data.TryGetValue(section, values) Then
                 Dim value As String = Nothing
                 If values.TryGetValue(key, value) Then Return value
             End If
@@ -55,6 +55,7 @@ Friend NotInheritable Class IniFile
         SyncLock _ioLock
             Dim data = Load()
             Dim values As Dictionary(Of String, String) = Nothing
+            If data Is Nothing Then Return
             If Not data.TryGetValue(section, values) Then
                 values = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
                 data(section) = values
@@ -68,20 +69,21 @@ Friend NotInheritable Class IniFile
         SyncLock _ioLock
             Dim data = Load()
             Dim values As Dictionary(Of String, String) = Nothing
-            If data.TryGetValue(section, values) AndAlso values.Remove(key) Then Save(data)
+            If data IsNot Nothing AndAlso data.TryGetValue(section, values) AndAlso values.Remove(key) Then Save(data)
         End SyncLock
     End Sub
 
     Friend Sub DeleteSection(section As String)
         SyncLock _ioLock
             Dim data = Load()
-            If data.Remove(section) Then Save(data)
+            If data IsNot Nothing AndAlso data.Remove(section) Then Save(data)
         End SyncLock
     End Sub
 
     Friend Sub WriteSection(section As String, values As IEnumerable(Of KeyValuePair(Of String, String)))
         SyncLock _ioLock
             Dim data = Load()
+            If data Is Nothing Then Return
             Dim replacement As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             For Each pair In values
                 Dim value = If(pair.Value, String.Empty)
@@ -99,7 +101,9 @@ Friend NotInheritable Class IniFile
         Dim data As New Dictionary(Of String, Dictionary(Of String, String))(StringComparer.OrdinalIgnoreCase)
         If Not File.Exists(_path) Then Return data
         Dim current As Dictionary(Of String, String) = Nothing
-        For Each raw In ReadAllLinesShared(_path)
+        Dim lines = ReadAllLinesShared(_path)
+        If lines Is Nothing Then Return Nothing
+        For Each raw In lines
             Dim line = raw.Trim()
             ' Comments and blank lines are not kept, because Save rewrites the file from the
             ' parsed data alone.
@@ -152,9 +156,9 @@ Friend NotInheritable Class IniFile
                 Threading.Thread.Sleep(RetryDelayMs)
             End Try
         Next
-        ' After 6 failed tries (about 240 ms of waiting), the file is treated as empty, so callers
-        ' receive their defaults.
-        Return Array.Empty(Of String)()
+        ' After 6 failed tries (about 240 ms of waiting), the file is treated as unreadable, so
+        ' reads receive their defaults and writes are dropped.
+        Return Nothing
     End Function
 
     Private Shared Sub WriteAtomic(filePath As String, contents As String)
