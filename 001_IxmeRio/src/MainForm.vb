@@ -92,8 +92,13 @@ Friend Class MainForm
         ShowStep(0)
     End Sub
 
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        RemoveHandler ThemeManager.ThemeChanged, AddressOf OnThemeChanged
+        MyBase.OnFormClosed(e)
+    End Sub
+
     Private Sub OnThemeChanged()
-        ' ThemeChanged is a shared event that can fire after this form is closed.
+        ' OnFormClosed removes this handler; a form disposed without being closed still has it.
         If IsDisposed Then Return
         _dots.Invalidate()
     End Sub
