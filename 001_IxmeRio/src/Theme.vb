@@ -509,9 +509,9 @@ Friend Class ServiceIcon
         Dim g As Graphics = e.Graphics
         Dim t As Theme = ThemeManager.Current
         Dim r As New Rectangle(0, 0, Width - 1, Height - 1)
-        ' GlyphInset takes 12 px from each side, so anything under 20 px would leave no room for a
+        ' GlyphInset takes 12 px from each side, so anything of 24 px or less would leave no room for a
         ' glyph. At the default 46 px the glyph body is 21 x 21 at (12, 12).
-        If r.Width < 20 OrElse r.Height < 20 Then Return
+        If r.Width <= GlyphInset * 2 OrElse r.Height <= GlyphInset * 2 Then Return
         g.SmoothingMode = SmoothingMode.AntiAlias
 
         Using tile As GraphicsPath = ShapePainter.RoundedPath(r, TileRadius)
