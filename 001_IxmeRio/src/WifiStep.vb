@@ -123,6 +123,7 @@ Friend Class WifiStep
         End If
 
         _checking = True
+        RaiseCanContinueChanged()
         _recheck.Enabled = False
         _state.Text = "Checking your device's connection…"
 
