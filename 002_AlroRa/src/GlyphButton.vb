@@ -60,7 +60,9 @@ Friend NotInheritable Class GlyphButton
         Using ring As New Pen(ForeColor, weight)
             e.Graphics.DrawEllipse(ring, circle)
         End Using
-        TextRenderer.DrawText(e.Graphics, "?", New Font("Segoe UI", 8.0F, FontStyle.Bold), circle, ForeColor,
-                              TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPadding)
+        Using glyphFont As New Font("Segoe UI", 8.0F, FontStyle.Bold)
+            TextRenderer.DrawText(e.Graphics, "?", glyphFont, circle, ForeColor,
+                                  TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter Or TextFormatFlags.NoPadding)
+        End Using
     End Sub
 End Class
