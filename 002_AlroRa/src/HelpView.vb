@@ -108,9 +108,10 @@ Friend NotInheritable Class HelpView
         _hotLine = -1
         ' Widths are measured before the repaint so the paint uses the new content.
         Measure()
-        ' Repeats the paint offsets: PadY 18 plus FactHeight 52, then the warning band and the
-        ' heading. LineAt depends on this, so it must change whenever OnPaint's layout changes.
-        _linesTop = 70 + If(_warning.Length > 0, WarningHeight, 0) + HeadingHeight
+        ' Repeats the paint offsets: PadY 18 plus FactHeight 52 when there are facts, then the
+        ' warning band and the heading. LineAt depends on this, so it must change whenever
+        ' OnPaint's layout changes.
+        _linesTop = PadY + If(_facts.Count > 0, FactHeight, 0) + If(_warning.Length > 0, WarningHeight, 0) + HeadingHeight
         Invalidate()
     End Sub
 
