@@ -8,6 +8,7 @@ NotInheritable Friend Class HintBox
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     Friend Property Hint As String = String.Empty
     Private _deleting As Boolean
+    Private _wasEmpty As Boolean = True
     Friend Sub New()
 
         BorderStyle = BorderStyle.None
@@ -62,7 +63,9 @@ NotInheritable Friend Class HintBox
 
         MyBase.OnTextChanged(e)
         ' Only a change between empty and non-empty affects whether the hint shows.
-        If TextLength <= 1 Then Invalidate()
+        Dim isEmpty As Boolean = TextLength = 0
+        If isEmpty <> _wasEmpty Then Invalidate()
+        _wasEmpty = isEmpty
     End Sub
     Protected Overrides Sub WndProc(ByRef m As Message)
 
