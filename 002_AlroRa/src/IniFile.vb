@@ -164,10 +164,11 @@ Friend NotInheritable Class IniFile
                 End Using
                 End Using
             Catch ex As IOException
+                If attempt = RetryAttempts Then Throw
                 Thread.Sleep(RetryDelayMs)
             End Try
         Next
-        ' When every attempt fails, the file reads as empty.
+        ' When every attempt fails, the last error is thrown, so this is not reached.
         Return Array.Empty(Of String)()
     End Function
 
@@ -202,6 +203,7 @@ Friend NotInheritable Class IniFile
         Catch ex As Exception
 
         End Try
+        Throw New IOException("The INI file could not be replaced: " & filePath)
     End Sub
 
     ''' <summary>
