@@ -145,7 +145,7 @@ Friend Class HintDialog
                     ' are drawn exactly as written.
                     Dim txt As String = If(isWarn, ln.Replace(WarnMarker, "").Trim(), ln)
                     ' a warning header leaves room on the left for the icon
-                    Dim s = TextRenderer.MeasureText(txt, hFont, New Size(width, Integer.MaxValue),
+                    Dim s = TextRenderer.MeasureText(txt, hFont, New Size(If(isWarn, width - 26, width), Integer.MaxValue),
                                                      TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPadding Or TextFormatFlags.NoPrefix)
                     ' 5 px above the text (it is drawn at y + 5) and 5 px below it.
                     Dim boxH = s.Height + 10                                ' each header sits in a box
