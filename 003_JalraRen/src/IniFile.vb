@@ -37,7 +37,13 @@ Friend NotInheritable Class IniFile
 
     Friend Function ReadValue(section As String, key As String, Optional defaultValue As String = "") As String
         SyncLock _ioLock
-            Dim data As Dictionary(Of String, Dictionary(Of String, String)) = Load()
+            Dim data As Dictionary(Of String, Dictionary(Of String, String)) = Nothing
+            Try
+                data = Load()
+            Catch ex As IOException
+                ' A file still locked after every attempt reads as the default; only writes fail.
+                Return defaultValue
+            End Try
             Dim sectionData As Dictionary(Of String, String) = Nothing
             If data.TryGetValue(section, sectionData) Then
                 Dim value As String = Nothing
@@ -168,12 +174,13 @@ Friend NotInheritable Class IniFile
                         Return reader.ReadToEnd().Replace(vbCrLf, vbLf).Split({ControlChars.Lf}, StringSplitOptions.None)
                     End Using
                 End Using
-            Catch ex As IOException
+            Catch ex As IOException When attempt < RetryAttempts OrElse Not File.Exists(filePath)
                 System.Threading.Thread.Sleep(RetryDelayMs)
             End Try
         Next
-        ' After six failed attempts, about 240 ms of waiting in all, the file reads as having
-        ' no lines.
+        ' When the file is gone after six attempts, about 240 ms of waiting in all, it reads as
+        ' having no lines. Any other failure on the last attempt is thrown: ReadValue gives its
+        ' default, and a write fails before it can save.
         Return Array.Empty(Of String)()
     End Function
 
@@ -201,6 +208,7 @@ Friend NotInheritable Class IniFile
             If File.Exists(tempPath) Then File.Delete(tempPath)
         Catch ex As Exception
         End Try
+        Throw New IOException("The INI file could not be replaced: " & filePath)
     End Sub
 
 End Class
