@@ -412,10 +412,12 @@ Friend NotInheritable Class UpkeepMenu
                 If sawTool AndAlso Not active Then
                     checker.Stop()
                     checker.Dispose()
+                    If startedProcess IsNot Nothing Then startedProcess.Dispose()
                     HintDialog.CloseFloating(token)
                 ElseIf Not sawTool AndAlso ticks >= 100 Then
                     checker.Stop()
                     checker.Dispose()
+                    If startedProcess IsNot Nothing Then startedProcess.Dispose()
                 End If
             End Sub
         checker.Start()
