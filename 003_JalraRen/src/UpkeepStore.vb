@@ -86,7 +86,8 @@ Friend Module UpkeepStore
 
         ' Current culture is tried before invariant, so a date written by RecordRun reads back as
         ' written; the lenient parses catch anything else.
-        If Date.TryParseExact(raw, formats, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
+        If Date.TryParseExact(raw, CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
+           Date.TryParseExact(raw, formats, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
            Date.TryParseExact(raw, formats, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
            Date.TryParse(raw, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
            Date.TryParse(raw, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces, parsed) Then
