@@ -152,15 +152,16 @@ Friend Module AppSettings
     End Property
 
     Friend Function GetUpkeepLastRun(taskKey As String) As Date?
-        Return ParseFlexibleDate(_ini.ReadValue(Section, taskKey, ""))
+        Return ParseFlexibleDate(_ini.ReadValue(Section, taskKey, ""), shortDateFirst:=True)
     End Function
 
     ''' <summary>
     ''' Trims whitespace and surrounding double quotes. Blank, "None" or unparseable input gives
-    ''' Nothing. The listed formats are tried in the current culture and then the invariant
-    ''' culture, before free parsing. Only the date part is returned.
+    ''' Nothing. With shortDateFirst the current culture's short date pattern, which the setters
+    ''' write, is tried first; then the listed formats in the current culture and then the
+    ''' invariant culture, before free parsing. Only the date part is returned.
     ''' </summary>
-    Private Function ParseFlexibleDate(raw As String) As Date?
+    Private Function ParseFlexibleDate(raw As String, Optional shortDateFirst As Boolean = False) As Date?
         If raw Is Nothing Then Return Nothing
         raw = raw.Trim().Trim(""""c).Trim()
         If raw.Length = 0 OrElse raw.Equals("None", StringComparison.OrdinalIgnoreCase) Then Return Nothing
@@ -170,7 +171,8 @@ Friend Module AppSettings
             "M/d/yyyy h:mm:ss tt", "yyyy-MM-dd HH:mm:ss"}
 
         Dim parsed As Date
-        If Date.TryParseExact(raw, formats, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
+        If (shortDateFirst AndAlso Date.TryParseExact(raw, CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed)) OrElse
+           Date.TryParseExact(raw, formats, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
            Date.TryParseExact(raw, formats, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
            Date.TryParse(raw, CultureInfo.CurrentCulture, DateTimeStyles.AllowWhiteSpaces, parsed) OrElse
            Date.TryParse(raw, CultureInfo.InvariantCulture, DateTimeStyles.AllowWhiteSpaces, parsed) Then
