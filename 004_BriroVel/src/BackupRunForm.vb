@@ -255,10 +255,11 @@ Friend Class BackupRunForm
     End Sub
 
     Private Sub BackupRunForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        ' The size estimate is cancelled on every close attempt, before the running check.
-        _sizeCancel?.Cancel()
-
-        If Not _running Then Return
+        ' The size estimate is cancelled only once the close goes ahead.
+        If Not _running Then
+            _sizeCancel?.Cancel()
+            Return
+        End If
 
         Dim answer = MessageBox.Show(Me, "The backup is still running. Stop it and close?",
                                      "Backup Now", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
@@ -268,6 +269,7 @@ Friend Class BackupRunForm
             ' The window closes while the runner winds down. ButtonStart_Click checks IsDisposed
             ' before touching controls.
             _cancel?.Cancel()
+            _sizeCancel?.Cancel()
         End If
     End Sub
 
