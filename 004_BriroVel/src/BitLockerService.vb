@@ -166,9 +166,12 @@ Friend Module BitLockerService
         Dim ids = Regex.Matches(bdeOut, "\{[0-9A-Fa-f]{8}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{4}-[0-9A-Fa-f]{12}\}")
         Dim keys As New List(Of String)()
         For i As Integer = 0 To passwords.Count - 1
-            ' Ids and passwords are paired by position; passwords beyond the last matched id are
-            ' labelled "Recovery password".
-            Dim idText As String = If(i < ids.Count, ids(i).Value, "Recovery password")
+            ' Each password is labelled with the nearest id listed before it; a password with no id
+            ' before it is labelled "Recovery password".
+            Dim idText As String = "Recovery password"
+            For Each m As Match In ids
+                If m.Index < passwords(i).Index Then idText = m.Value
+            Next
             keys.Add(idText & " : " & passwords(i).Value)
         Next
 
