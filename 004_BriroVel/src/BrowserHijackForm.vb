@@ -113,12 +113,14 @@ Friend Class BrowserHijackForm
         ' Restored in Finally, so a failed scan does not leave the wait cursor showing.
         Dim waitCursor = Cursor
         Cursor = Cursors.WaitCursor
+        Dim scanFailed As Boolean = False
         Try
             _findings = BrowserPolicyService.Scan()
         Catch ex As Exception
             ' On failure the list is emptied, so no old rows can be ticked and cleared.
             _findings = New List(Of BrowserPolicyService.Finding)
             _status.Text = "The registry could not be read: " & ex.Message
+            scanFailed = True
         Finally
             Cursor = waitCursor
         End Try
@@ -144,7 +146,9 @@ Friend Class BrowserHijackForm
         ' With no findings there is nothing to clear, so the button is off.
         _clearButton.Enabled = _findings.Count > 0
 
-        If _findings.Count = 0 Then
+        If scanFailed Then
+            ' The error text set in the Catch stays on show.
+        ElseIf _findings.Count = 0 Then
             _status.Text = "Nothing found. No policy is controlling the home page, search engine or new tab on this PC."
         Else
             _status.Text = $"{_findings.Count} setting{If(_findings.Count = 1, "", "s")} found. Untick anything set by your workplace, then click Clear selected."
