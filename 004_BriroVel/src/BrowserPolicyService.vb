@@ -285,10 +285,36 @@ Friend Module BrowserPolicyService
             ' Waits at most 30 seconds. A wait failure is ignored.
             p.WaitForExit(30000)
         Catch ex As Exception
+        Finally
+            p.Dispose()
         End Try
 
-        r.Cleared += elevated.Count
+        ' Each machine-wide item counts as cleared only if it is gone from HKLM.
+        For Each item In chosen
+            If Not item.MachineWide Then Continue For
+            If StillPresent(item) Then
+                r.Failed += 1
+            Else
+                r.Cleared += 1
+            End If
+        Next
         Return r
+    End Function
+
+    Private Function StillPresent(item As Finding) As Boolean
+        Try
+            Using key = Registry.LocalMachine.OpenSubKey(item.KeyPath)
+                If key Is Nothing Then Return False
+                If item.IsBranch Then
+                    Using branch = key.OpenSubKey(item.ValueName)
+                        Return branch IsNot Nothing
+                    End Using
+                End If
+                Return key.GetValue(item.ValueName) IsNot Nothing
+            End Using
+        Catch ex As Exception
+            Return True
+        End Try
     End Function
 
     Private Function ClearInProcess(item As Finding) As Boolean
