@@ -35,7 +35,7 @@ Friend Module DesktopTrouble
                     "pointed at it.") & vbCrLf & vbCrLf &
                 "Fix: right-click Desktop in File Explorer, choose Properties, " &
                 "then the Location tab, then Restore Default. That points the " &
-                "desktop back at C:\Users\" & Environment.UserName & "\Desktop, " &
+                "desktop back at " & IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "Desktop") & ", " &
                 "where the icons already are."
         End If
 
