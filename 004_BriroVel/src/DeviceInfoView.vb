@@ -446,9 +446,12 @@ Partial Friend Class DeviceInfoView
         If _volatileBusy Then Exit Sub
         _volatileBusy = True
         Try
+            Dim source = _snapshot
             Dim info = Await DeviceInfoService.GetVolatileAsync()
-            ' A failed reload may have cleared _snapshot while this read was pending.
-            If IsDisposed OrElse _snapshot Is Nothing Then Exit Sub
+            ' A reload may be running, or may have replaced or cleared _snapshot, while this read
+            ' was pending.
+            If IsDisposed OrElse _refreshing OrElse _snapshot Is Nothing OrElse
+               _snapshot IsNot source Then Exit Sub
             ' The lists are refilled in place, so later ticks and RefreshVolumeSpace see the new
             ' drives.
             _snapshot.Drives.Clear()
