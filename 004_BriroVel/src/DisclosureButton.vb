@@ -117,6 +117,7 @@ Friend NotInheritable Class DisclosureButton
     Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
         MyBase.OnMouseUp(e)
         If e.Button <> MouseButtons.Left Then Return
+        If Not ClientRectangle.Contains(e.Location) Then Return
         Toggle()
     End Sub
 
