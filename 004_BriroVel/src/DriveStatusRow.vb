@@ -165,13 +165,13 @@ Friend Class DriveStatusRow
     ''' <summary>
     ''' Faithful to PaintStacked's geometry: the drive line wrapped to the in-surface text
     ''' width, the surface's top and bottom padding, and the badge row when there is a
-    ''' pill to show.
+    ''' pill or a padlock to show.
     ''' </summary>
     Private Function SurfaceHeight() As Integer
         Dim lineHeight As Integer = Me.MeasureWrapped(Me.Text, Me.StackedTextWidth())
-        ' This is the same empty-caption test PaintStacked uses before drawing the pill. A drive
-        ' with no caption loses the whole badge row, not just the pill.
-        Dim badgeRowHeight As Integer = If(Me.BadgeWidth() > 0, Me.BadgeSpacing + Me.BadgeHeight, 0)
+        ' The badge row is kept whenever PaintStacked draws the pill or the padlock in it. A drive
+        ' with no caption and no encryption loses the whole badge row, not just the pill.
+        Dim badgeRowHeight As Integer = If(Me.BadgeWidth() > 0 OrElse Me._encrypted, Me.BadgeSpacing + Me.BadgeHeight, 0)
         ' At 100% scaling, with a 17-pixel line and a caption, the surface is 10 * 2 + 17 + (8 +
         ' 20) = 65 pixels tall.
         Return Me.SurfacePadV * 2 + lineHeight + badgeRowHeight
