@@ -13,6 +13,10 @@ Module DriveWipeService
     ' does not compress and cannot be filled cheaply with repeated data.
     Private Const BufferSize As Integer = 1024 * 1024
 
+    ' FAT32 cannot hold a file of 4 GiB or more, so the fill is spread over
+    ' temp files no larger than this.
+    Private Const MaxFileBytes As Long = UInteger.MaxValue
+
     Friend NotInheritable Class WipeProgress
         Friend Property PercentComplete As Integer
         Friend Property BytesWritten As Long
@@ -108,16 +112,20 @@ Module DriveWipeService
 
         ' A new GUID in the name keeps the file apart from anything already on the volume. If the
         ' name did exist, CreateNew throws rather than overwriting it.
-        Dim tempPath As String = Path.Combine(driveRoot, "Calsarex_Cleaning_" & Guid.NewGuid().ToString("N") & ".tmp")
+        Dim tempPaths As New List(Of String)()
         Dim buffer(BufferSize - 1) As Byte
         Dim written As Long = 0
         Try
+          Do While written < target AndAlso info.AvailableFreeSpace > SafetyMarginBytes
+            Dim tempPath As String = Path.Combine(driveRoot, "Calsarex_Cleaning_" & Guid.NewGuid().ToString("N") & ".tmp")
+            tempPaths.Add(tempPath)
+            Dim fileWritten As Long = 0
             Using fs As New FileStream(tempPath, FileMode.CreateNew, FileAccess.Write, FileShare.None,
                                        BufferSize, FileOptions.SequentialScan Or FileOptions.Asynchronous)
                 ' Free space is read on every pass, so the loop also stops if something else fills
                 ' the volume first. The check comes before the write, so the volume can end up to
                 ' one buffer (1 MiB) under the margin.
-                Do While written < target AndAlso info.AvailableFreeSpace > SafetyMarginBytes
+                Do While written < target AndAlso info.AvailableFreeSpace > SafetyMarginBytes AndAlso fileWritten + BufferSize <= MaxFileBytes
                     cancellation.ThrowIfCancellationRequested()
                     RandomNumberGenerator.Fill(buffer)
                     Await fs.WriteAsync(buffer, 0, buffer.Length, cancellation).ConfigureAwait(False)
@@ -125,6 +133,7 @@ Module DriveWipeService
                     ' the percentage is clamped for that reason. Example: a 2.5 MiB target takes
                     ' three passes (3 MiB) and reports 100, not 120.
                     written += buffer.Length
+                    fileWritten += buffer.Length
                     progress?.Report(New WipeProgress() With {
                         .BytesWritten = written,
                         .BytesTotal = target,
@@ -135,15 +144,18 @@ Module DriveWipeService
                 ' late cancellation cannot stop the last buffered bytes going out.
                 Await fs.FlushAsync(Threading.CancellationToken.None).ConfigureAwait(False)
             End Using
+          Loop
         Finally
             ' Deleting the temp file is best-effort. IO errors are swallowed so
             ' the caller sees a clean cancel rather than an unhandled exception
             ' on the button click.
+            For Each tempPath As String In tempPaths
             Try
                 If File.Exists(tempPath) Then File.Delete(tempPath)
             Catch ioEx As IOException
                 ' temp cleanup is best-effort
             End Try
+            Next
         End Try
     End Function
 
