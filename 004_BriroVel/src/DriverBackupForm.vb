@@ -30,6 +30,7 @@ Friend Class DriverBackupForm
         AddHandler _tailTimer.Tick, AddressOf OnTailTick
         ' The timer is not in the components container, so the form disposes of it itself.
         AddHandler Disposed, Sub() _tailTimer.Dispose()
+        AddHandler Disposed, Sub() _runProc?.Dispose()
     End Sub
 
     Private Sub DriverBackupForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -126,6 +127,7 @@ Friend Class DriverBackupForm
         Dim proc As Process = SystemToolsService.StartDriverExport(destination, _outputFile)
         If proc Is Nothing Then Return
 
+        _runProc?.Dispose()
         _runProc = proc
         EnterRunningState()
         _tailTimer.Start()
