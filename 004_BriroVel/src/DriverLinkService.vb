@@ -250,8 +250,8 @@ Friend Module DriverLinkService
             If maker.StartsWith(entry.Key, System.StringComparison.OrdinalIgnoreCase) Then Return entry.Value
         Next
         Dim name As String = maker
-        For Each suffix As String In {" Inc.", " Inc", " Corporation", " Corp.", " Corp", " Ltd.", " Ltd",
-                                      " CO., LTD.", " COMPUTER INC.", " Computer Inc", " GmbH", " LLC"}
+        For Each suffix As String In {" CO., LTD.", " COMPUTER INC.", " Computer Inc", " Inc.", " Inc", " Corporation",
+                                      " Corp.", " Corp", " Ltd.", " Ltd", " GmbH", " LLC"}
             If name.EndsWith(suffix, System.StringComparison.OrdinalIgnoreCase) Then
                 name = name.Substring(0, name.Length - suffix.Length).Trim()
             End If
