@@ -102,7 +102,12 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
-
+            Try
+                WritePrivateProfileString("MAIN", "PCSUPTIMESIZE", "0", TextBox2.Text)
+            Catch
+            End Try
+            Timer43.Enabled = True
+            MessageBox.Show("An error occured: " & ex.Message, "BriroVel")
         End Try
 
     End Sub
@@ -121,7 +126,7 @@ Partial Public Class Form1
                 If TextBox3.Text = "9600" Then
                     System.Diagnostics.Process.Start("sysdm.cpl")
                 Else
-                    If TextBox3.Text = "9400" Then
+                    If TextBox3.Text = "9400" OrElse TextBox3.Text = "9200" Then
                         System.Diagnostics.Process.Start("sysdm.cpl")
                     Else
                         System.Diagnostics.Process.Start("ms-settings:about")
@@ -402,8 +407,22 @@ Partial Public Class Form1
         Dim ImageURL23 As String = TextBox23.Text
         Dim ImageLocation23 As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\EvnoVio\" & TextBox24.Text
         AddHandler webClient.DownloadProgressChanged, AddressOf Download_ProgressChanged5
+        AddHandler webClient.DownloadFileCompleted, AddressOf DesktopRestoreDownload_Completed
+        Err.Clear()
         webClient.DownloadFileAsync(New Uri(ImageURL23), ImageLocation23)
-        Timer24.Enabled = True
+        If Err.Number = 0 Then
+            Timer24.Enabled = True
+        Else
+            Button78.Text = "Desktop Restore Software"
+            MessageBox.Show("An error occured trying to download Desktop Restore Software, Please try again.", "BriroVel")
+        End If
+    End Sub
+    Private Sub DesktopRestoreDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            Timer24.Enabled = False
+            Button78.Text = "Desktop Restore Software"
+            MessageBox.Show("An error occured trying to download Desktop Restore Software, Please try again.", "BriroVel")
+        End If
     End Sub
     Private Sub Timer24_Tick(sender As Object, e As EventArgs) Handles Timer24.Tick
         If ProgressBar7.Value = 100 Then
@@ -443,8 +462,22 @@ Partial Public Class Form1
         Dim ImageURL25 As String = TextBox23.Text
         Dim ImageLocation25 As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\EvnoVio\" & TextBox24.Text
         AddHandler webClient.DownloadProgressChanged, AddressOf Download_ProgressChanged6
+        AddHandler webClient.DownloadFileCompleted, AddressOf RufusDownload_Completed
+        Err.Clear()
         webClient.DownloadFileAsync(New Uri(ImageURL25), ImageLocation25)
-        Timer26.Enabled = True
+        If Err.Number = 0 Then
+            Timer26.Enabled = True
+        Else
+            Button77.Text = "Rufus Software"
+            MessageBox.Show("An error occured trying to download Rufus Software, Please try again.", "BriroVel")
+        End If
+    End Sub
+    Private Sub RufusDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            Timer26.Enabled = False
+            Button77.Text = "Rufus Software"
+            MessageBox.Show("An error occured trying to download Rufus Software, Please try again.", "BriroVel")
+        End If
     End Sub
     Private Sub Timer26_Tick(sender As Object, e As EventArgs) Handles Timer26.Tick
         If ProgressBar6.Value = 100 Then
