@@ -638,8 +638,10 @@ Partial Public Class Form1
         Dim fileName As String = (Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\autoruns.exe")
         Dim myWebClient As New WebClient()
         AddHandler myWebClient.DownloadProgressChanged, AddressOf Download_ProgressChanged8
-        ' The WebClient is not kept anywhere. Completion is seen only when Timer38 polls
-        ' ProgressBar10 for 100.
+        AddHandler myWebClient.DownloadFileCompleted, AddressOf Autoruns_DownloadCompleted
+        ' The WebClient is not kept anywhere. Success is seen only when Timer38 polls
+        ' ProgressBar10 for 100. A failed download is handled in Autoruns_DownloadCompleted.
+        ProgressBar10.Value = 0
         myWebClient.DownloadFileAsync(New Uri(remoteUri), fileName)
         Timer38.Enabled = True
     End Sub
@@ -652,8 +654,16 @@ Partial Public Class Form1
                 Button21.Text = "Autoruns"
                 Process.Start("" & (Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\autoruns.exe" & ""))
             Catch ex As Exception
-
+                MessageBox.Show("An error occured trying to run Autoruns, Please download it again.", "BriroVel")
             End Try
+        End If
+    End Sub
+
+    Private Sub Autoruns_DownloadCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer38.Enabled = False
+            Button21.Text = "Autoruns"
+            MessageBox.Show("An error occured while downloading Autoruns, Please try again.", "BriroVel")
         End If
     End Sub
 
@@ -667,6 +677,7 @@ Partial Public Class Form1
         Dim fileName As String = (Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\procexp.exe.exe")
         Dim myWebClient As New WebClient()
         AddHandler myWebClient.DownloadProgressChanged, AddressOf Download_ProgressChanged9
+        ProgressBar11.Value = 0
         myWebClient.DownloadFileAsync(New Uri(remoteUri), fileName)
         Timer40.Enabled = True
     End Sub
