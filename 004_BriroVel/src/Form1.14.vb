@@ -42,7 +42,7 @@ Partial Public Class Form1
                     Dim p As String = "https://docs.microsoft.com/en-us/lifecycle/products/windows-7"
                     Process.Start(p)
                 Else
-                    If (TextBox3.Text = "9400") Then
+                    If (TextBox3.Text = "9200") Then
                         Dim p As String = "https://docs.microsoft.com/en-us/lifecycle/products/windows-8"
                         Process.Start(p)
                     Else
