@@ -525,16 +525,19 @@ Partial Public Class Form1
             ' The six checks are independent Ifs, not an ElseIf chain. Any single missing path
             ' disables the dashboard and the Button60 to Button62 task buttons and shows Panel23,
             ' and every check that matches runs in turn.
+            Dim SetupOpen As Boolean = Panel23.Visible
             If DUL2 = "" Then
                 Panel21.Enabled = False
                 Button60.Enabled = False
                 Button61.Enabled = False
                 Button62.Enabled = False
-                ' While Panel21 stays visible, these boxes are filled from the file again on every
-                ' tick. Text typed into them is replaced until the file holds all three paths.
-                TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
-                TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
-                TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                ' These boxes are filled from the file only on the tick that opens Panel23, so
+                ' text typed into them is kept while the setup panel stays open.
+                If Not SetupOpen Then
+                    TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
+                    TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
+                    TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                End If
                 Panel23.Visible = True
                 ' Panel23's position and size are set each time any of the checks matches, so the
                 ' setup panel always opens at the same place over the dashboard.
@@ -549,9 +552,11 @@ Partial Public Class Form1
                 Button60.Enabled = False
                 Button61.Enabled = False
                 Button62.Enabled = False
-                TextBox33.Text = ""
-                TextBox34.Text = ""
-                TextBox35.Text = ""
+                If Not SetupOpen Then
+                    TextBox33.Text = ""
+                    TextBox34.Text = ""
+                    TextBox35.Text = ""
+                End If
                 Panel23.Visible = True
                 Panel23.Location = New Point(174, 257)
                 Panel23.Size = New Size(652, 354)
@@ -561,9 +566,11 @@ Partial Public Class Form1
                 Button60.Enabled = False
                 Button61.Enabled = False
                 Button62.Enabled = False
-                TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
-                TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
-                TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                If Not SetupOpen Then
+                    TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
+                    TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
+                    TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                End If
                 Panel23.Visible = True
                 Panel23.Location = New Point(174, 257)
                 Panel23.Size = New Size(652, 354)
@@ -573,9 +580,11 @@ Partial Public Class Form1
                 Button60.Enabled = False
                 Button61.Enabled = False
                 Button62.Enabled = False
-                TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
-                TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
-                TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                If Not SetupOpen Then
+                    TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
+                    TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
+                    TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                End If
                 Panel23.Visible = True
                 Panel23.Location = New Point(174, 257)
                 Panel23.Size = New Size(652, 354)
@@ -585,9 +594,11 @@ Partial Public Class Form1
                 Button60.Enabled = False
                 Button61.Enabled = False
                 Button62.Enabled = False
-                TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
-                TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
-                TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                If Not SetupOpen Then
+                    TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
+                    TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
+                    TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                End If
                 Panel23.Visible = True
                 Panel23.Location = New Point(174, 257)
                 Panel23.Size = New Size(652, 354)
@@ -597,9 +608,11 @@ Partial Public Class Form1
                 Button60.Enabled = False
                 Button61.Enabled = False
                 Button62.Enabled = False
-                TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
-                TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
-                TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                If Not SetupOpen Then
+                    TextBox33.Text = ReadINI("MAIN", "DUL2", TextBox2.Text)
+                    TextBox34.Text = ReadINI("MAIN", "DSL2", TextBox2.Text)
+                    TextBox35.Text = ReadINI("MAIN", "AVL2", TextBox2.Text)
+                End If
                 Panel23.Visible = True
                 Panel23.Location = New Point(174, 257)
                 Panel23.Size = New Size(652, 354)
