@@ -138,7 +138,7 @@ Partial Public Class Form1
             System.Diagnostics.Process.Start(Application.StartupPath & "\IXRORIO_RAA_3.exe")
 
         Catch ex As Exception
-
+            MessageBox.Show("Unable to start Uptime: " & ex.Message, "BriroVel")
         End Try
 
 
@@ -204,15 +204,14 @@ Partial Public Class Form1
         value2 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "Calsarex Uptime", Nothing)
 
 
-        ' The second check below overwrites this label, so only the WOW6432Node Run entry decides
-        ' what is shown.
+        ' The second check below shows monitoring disabled only when neither Run entry exists.
         If value = "" Then
             Label83.Text = "Monitoring Disabled"
         Else
             Label83.Text = "Start Date: " & TMONITORDATE & " | Days: " & TMONITORDAYS & " | " & MonitoringHr & ":" & MonitoringMin & ":" & MonitoringSec
         End If
 
-        If value2 = "" Then
+        If value2 = "" AndAlso value = "" Then
             Label83.Text = "Monitoring Disabled"
         Else
             Label83.Text = "Start Date: " & TMONITORDATE & " | Days: " & TMONITORDAYS & " | " & MonitoringHr & ":" & MonitoringMin & ":" & MonitoringSec
