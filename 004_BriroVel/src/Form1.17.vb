@@ -35,6 +35,7 @@ Partial Public Class Form1
         Dim Path As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\wushowhide.diagcab"
         Dim webClient As New WebClient()
         AddHandler webClient.DownloadProgressChanged, AddressOf Download_ProgressChanged10
+        AddHandler webClient.DownloadFileCompleted, AddressOf ShowHideDownload_Completed
         webClient.DownloadFileAsync(New Uri(urlAddress), Path)
         Timer46.Enabled = True
     End Sub
@@ -46,8 +47,16 @@ Partial Public Class Form1
                 Button116.Text = "Show | Hide Updates"
                 Process.Start(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\wushowhide.diagcab")
             Catch ex As Exception
-
+                MessageBox.Show("Unable to open wushowhide.diagcab.", "BriroVel")
             End Try
+        End If
+    End Sub
+
+    Private Sub ShowHideDownload_Completed(sender As Object, e As AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer46.Enabled = False
+            Button116.Text = "Show | Hide Updates"
+            MessageBox.Show("The download did not complete. Please try again.", "BriroVel")
         End If
     End Sub
 
@@ -72,6 +81,7 @@ Partial Public Class Form1
         Dim Path As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\NetworkShare.exe"
         Dim webClient As New WebClient()
         AddHandler webClient.DownloadProgressChanged, AddressOf Download_ProgressChanged11
+        AddHandler webClient.DownloadFileCompleted, AddressOf NetworkShareDownload_Completed
         webClient.DownloadFileAsync(New Uri(urlAddress), Path)
         Timer48.Enabled = True
     End Sub
@@ -85,6 +95,14 @@ Partial Public Class Form1
             Catch ex As Exception
 
             End Try
+        End If
+    End Sub
+
+    Private Sub NetworkShareDownload_Completed(sender As Object, e As AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer48.Enabled = False
+            Button118.Text = "Network Share"
+            MessageBox.Show("The download did not complete. Please try again.", "BriroVel")
         End If
     End Sub
 
@@ -112,7 +130,7 @@ Partial Public Class Form1
     Private Sub Button121_Click(sender As Object, e As EventArgs) Handles Button121.Click
         Try
             Clipboard.Clear()
-            Clipboard.SetText("powercfg.exe –restoredefaultschemes")
+            Clipboard.SetText("powercfg.exe -restoredefaultschemes")
             Dim Proc As New Process
             Proc.StartInfo.FileName = "c:\windows\system32\cmd.exe"
             Proc.StartInfo.Verb = "runas"
