@@ -152,6 +152,7 @@ Partial Public Class Form1
 
             Call WritePrivateProfileString("MAIN", "FIRSTRUN", "1", TextBox2.Text)
             Call Close()
+            Exit Sub
         End If
 
         ' The presence of the Program Files (x86) folder is taken to mean a 64-bit Windows.
