@@ -41,6 +41,11 @@ Partial Public Class Form1
             Dim betaFileSizeClient As New WebClient()
             Dim betaFileSizeText As String = messageClient.DownloadString(betaFileSizeAddress)
             TextBox44.Text = betaFileSizeText
+            versionClient.Dispose()
+            betaClient.Dispose()
+            messageClient.Dispose()
+            fileSizeClient.Dispose()
+            betaFileSizeClient.Dispose()
 
             TextBox9.Text = ReadINI("MAIN", "MESSAGERELEASE", TextBox2.Text)
             ' "None" is treated as no message having been stored yet. Storing the current message
@@ -50,7 +55,7 @@ Partial Public Class Form1
                 TextBox9.Text = TextBox10.Text
             End If
             If TextBox49.Text = "1" Then
-                If TextBox6.Text > TextBox4.Text Then
+                If IsNewerVersion(TextBox6.Text, TextBox4.Text) Then
                     ' With late binding, "1" + 1 adds numerically and gives "2". This block then
                     ' stops matching "1", so the upgrade steps run once until TextBox49 is set
                     ' back to "1".
@@ -292,7 +297,7 @@ Partial Public Class Form1
                         If Label4.BackColor = Color.Red Then
                         Else
                             Label4.BackColor = SystemColors.Control
-                            Label5.ForeColor = Color.Black
+                            Label4.ForeColor = Color.Black
                         End If
                         Label5.BackColor = SystemColors.Control
                         Label5.ForeColor = Color.Black
@@ -414,6 +419,7 @@ Partial Public Class Form1
         ' The site is probed on every tick, not just every 10th. This is what sets the offline
         ' state that Label14_Click tests.
         If IsHttpsAvailable("https://www.updates.example") Then
+            Label260.Text = "Your device is online"
             ' The counter restarts at 0 after each refresh, so Button5_Click runs on every 10th
             ' consecutive online tick. Going offline also resets it to 0, and the count starts
             ' over.
@@ -449,6 +455,7 @@ Partial Public Class Form1
         ' Timer5 resumes watching only after this download attempt. If the file is still missing,
         ' Button7 retries on each Timer5 tick.
         Timer5.Enabled = True
+        Timer4.Enabled = False
     End Sub
 
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
@@ -635,5 +642,18 @@ Partial Public Class Form1
         Button155.TabStop = False
         Button168.TabStop = False
     End Sub
+
+    Private Function IsNewerVersion(candidate As String, current As String) As Boolean
+        Dim candidateParts As String() = candidate.Trim().Split("."c)
+        Dim currentParts As String() = current.Trim().Split("."c)
+        For i As Integer = 0 To Math.Max(candidateParts.Length, currentParts.Length) - 1
+            Dim a As Long = 0
+            Dim b As Long = 0
+            If i < candidateParts.Length AndAlso Not Long.TryParse(candidateParts(i), a) Then Return candidate > current
+            If i < currentParts.Length AndAlso Not Long.TryParse(currentParts(i), b) Then Return candidate > current
+            If a <> b Then Return a > b
+        Next
+        Return False
+    End Function
 
 End Class
