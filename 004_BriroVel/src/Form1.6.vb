@@ -264,6 +264,7 @@ Partial Public Class Form1
     Private Sub Button14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button14.Click
         Clipboard.Clear()
         Clipboard.SetText(Label90.Text)
+        Label103.Text = "Product Key Copied to Clipboard"
         FlowLayoutPanel2.Location = New Point(515, 53)
         FlowLayoutPanel2.Size = New Size(310, 556)
         FlowLayoutPanel2.Visible = True
@@ -288,7 +289,7 @@ Partial Public Class Form1
         ListBox1.Items.Add("")
         ListBox1.Items.Add("Installed Product Key: " & Label90.Text)
         ListBox1.Items.Add("(BIOS OEM Product Key): " & Label97.Text)
-        folder = Environ("USERPROFILE") & "\desktop\"
+        folder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\"
         ' StreamWriter overwrites any existing file of that name on the desktop.
         Dim sw As New StreamWriter(folder & "Your Windows Product Key.txt")
         For Each item In ListBox1.Items
@@ -448,7 +449,7 @@ Partial Public Class Form1
                 Button44.Text = "Turn Autorun Off"
             End If
 
-            If sAll_32 = "" Then
+            If sAll = "" AndAlso sAll_32 = "" Then
                 Button44.Text = "Turn Autorun On"
             Else
                 Button44.Text = "Turn Autorun Off"
@@ -460,7 +461,7 @@ Partial Public Class Form1
                 Button117.Text = "Turn Uptime Off"
             End If
 
-            If sAll_P_32 = "" Then
+            If sAll_P = "" AndAlso sAll_P_32 = "" Then
                 Button117.Text = "Turn Uptime On"
             Else
                 Button117.Text = "Turn Uptime Off"
