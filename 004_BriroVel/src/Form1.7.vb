@@ -806,10 +806,10 @@ Partial Public Class Form1
 
         ' The built-in defrag tool, given as one of the listed paths or as the bare file name,
         ' and an empty path get the compact layout. That layout is 51 pixels high with the
-        ' labels at y 15 and Button114 hidden. Only these exact spellings match. Under the
-        ' default binary comparison, a path with any other capitalisation falls through to the
-        ' tall layout.
-        If EXE2 = "c:\windows\system32\dfrgui.exe" Then
+        ' labels at y 15 and Button114 hidden. The full path matches in any capitalisation.
+        ' The bare file name matches only as spelled here; any other capitalisation of it
+        ' falls through to the tall layout.
+        If String.Equals(EXE2, "c:\windows\system32\dfrgui.exe", StringComparison.OrdinalIgnoreCase) Then
             Me.Panel36.Size = New Size(615, 51)
             Me.Label213.Location = New Point(215, 15)
             Me.Label219.Location = New Point(403, 15)
