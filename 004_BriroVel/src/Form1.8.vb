@@ -207,7 +207,7 @@ Partial Public Class Form1
                 Label175.Text = "32-bit operating system | " + "x64-based processor"
             End If
         End If
-        If TextBox31.Text = "86" Then
+        If TextBox31.Text = "32" Then
             If Label22.Text = "86" Then
                 Label175.Text = "32-bit operating system | " + "x86-based processor" + vbCrLf
             End If
