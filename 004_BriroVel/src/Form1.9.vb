@@ -114,6 +114,7 @@ Partial Public Class Form1
         Dim destFileNamePath As String = System.Environment.GetEnvironmentVariable("USERPROFILE") & "\downloads\BriroVel Setup (Release)\SetupIXRORIO.exe"
         Dim clientPC As New WebClient()
         AddHandler clientPC.DownloadProgressChanged, AddressOf Download_ProgressChanged1
+        AddHandler clientPC.DownloadFileCompleted, AddressOf Download_Completed1
         clientPC.DownloadFileAsync(New Uri(fileLinkString), destFileNamePath)
         Timer13.Enabled = True
     End Sub
@@ -131,13 +132,30 @@ Partial Public Class Form1
     Private Sub Timer11_Tick(sender As Object, e As EventArgs) Handles Timer11.Tick
         On Error Resume Next
         Timer11.Enabled = False
-        My.Computer.FileSystem.DeleteFile(TextBox16.Text & "\IXRORIOData.ini")
         Dim fileLinkString As String = "https://www.parkstech.example/download/ixrorio/ixrorio13/IXRORIOData.ini"
-        Dim destFileNamePath As String = TextBox16.Text & "\IXRORIOData.ini"
+        Dim destFileNamePath As String = TextBox16.Text & "\IXRORIOData.ini.tmp"
         Dim clientPC As New WebClient()
         AddHandler clientPC.DownloadProgressChanged, AddressOf Download_ProgressChanged2
+        AddHandler clientPC.DownloadFileCompleted, AddressOf Download_Completed2
         clientPC.DownloadFileAsync(New Uri(fileLinkString), destFileNamePath)
         Timer15.Enabled = True
+    End Sub
+    Private Sub Download_Completed1(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
+        If e.Error Is Nothing AndAlso Not e.Cancelled Then
+            ProgressBar2.Value = 100
+        Else
+            Timer13.Enabled = False
+            Button46.Text = "Download IXRORIO Release"
+        End If
+    End Sub
+    Private Sub Download_Completed2(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
+        Try
+            If e.Error Is Nothing AndAlso Not e.Cancelled Then
+                My.Computer.FileSystem.MoveFile(TextBox16.Text & "\IXRORIOData.ini.tmp", TextBox16.Text & "\IXRORIOData.ini", True)
+            End If
+        Catch ex As Exception
+            Debug.Print(ex.ToString())
+        End Try
     End Sub
     Sub Download_ProgressChanged(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs)
         Try
@@ -272,12 +290,7 @@ Partial Public Class Form1
         ixrorioAutoRunValue = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\Microsoft\Windows\CurrentVersion\Run\", "BriroVel", Nothing)
         Dim ixrorioAutoRunValue2 As Object
         ixrorioAutoRunValue2 = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\WOW6432Node\Microsoft\Windows\CurrentVersion\Run\", "BriroVel", Nothing)
-        If ixrorioAutoRunValue = "" Then
-            Button44.Text = "Turn Autorun On"
-        Else
-            Button44.Text = "Turn Autorun Off"
-        End If
-        If ixrorioAutoRunValue2 = "" Then
+        If ixrorioAutoRunValue = "" AndAlso ixrorioAutoRunValue2 = "" Then
             Button44.Text = "Turn Autorun On"
         Else
             Button44.Text = "Turn Autorun Off"
