@@ -262,8 +262,8 @@ Public Class Form11
             Panel1.Visible = True
             Panel2.Visible = False
 
-            Button166.Enabled = False
-            Button167.Enabled = True
+            Button166.Enabled = True
+            Button167.Enabled = False
 
             Return
         End If
@@ -305,6 +305,7 @@ Public Class Form11
             Dim startTime As DateTime = DateTime.Now
             Dim lastUpdateTime As DateTime = DateTime.Now
             Dim totalBytesWritten As Long = 0
+            Dim initialFreeSpace As Long = Math.Max(drive.AvailableFreeSpace - minFreeSpace, 1)
 
             ' FileMode.Create truncates a fill file with the same name if one already exists.
             Using fs As New FileStream(tempFile, FileMode.Create, FileAccess.Write)
@@ -328,7 +329,7 @@ Public Class Form11
                     totalBytesWritten += chunkSize
 
                     ' Calculate progress
-                    Dim freeSpace As Long = Math.Max(drive.TotalFreeSpace - minFreeSpace, 1)
+                    Dim freeSpace As Long = initialFreeSpace
                     ' For example, 200 MB written with 800 MB counted as free gives 25. The next
                     ' line caps the value at 100 because ProgressBar.Value throws above Maximum.
                     Dim progressPercent As Integer = CInt((totalBytesWritten / freeSpace) * 100)
@@ -370,6 +371,10 @@ Public Class Form11
             End If
 
         Catch ex As Exception
+            Try
+                If File.Exists($"{selectedDrive}\Calsarex_Cleaning.tmp") Then File.Delete($"{selectedDrive}\Calsarex_Cleaning.tmp")
+            Catch
+            End Try
             MessageBox.Show("Error Erasing Drive", "BriroVel", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Finally
             ' Reset UI
@@ -408,6 +413,11 @@ Public Class Form11
     ''' </summary>
     Private Sub Form11_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         cancelFlag = True
+        If driveWatcher IsNot Nothing Then
+            driveWatcher.Stop()
+            driveWatcher.Dispose()
+            driveWatcher = Nothing
+        End If
         Form1.WindowState = FormWindowState.Normal
     End Sub
 

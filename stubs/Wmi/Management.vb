@@ -107,6 +107,12 @@ Namespace System.Management
 
         Public Sub Start()
         End Sub
+
+        Public Sub [Stop]()
+        End Sub
+
+        Public Sub Dispose()
+        End Sub
     End Class
 
 End Namespace
