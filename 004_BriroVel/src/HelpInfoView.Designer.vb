@@ -400,7 +400,7 @@ Partial Class HelpInfoView
         ' ButtonWifiConnectHelp
         ' 
         ButtonWifiConnectHelp.Font = New Font("Segoe UI", 9.0F)
-        ButtonWifiConnectHelp.Location = New Point(768, 20)
+        ButtonWifiConnectHelp.Location = New Point(610, 20)
         ButtonWifiConnectHelp.Name = "ButtonWifiConnectHelp"
         ButtonWifiConnectHelp.Size = New Size(150, 35)
         ButtonWifiConnectHelp.Text = "Wi-Fi Connect Help"
