@@ -433,9 +433,6 @@ Friend Partial Class HelpInfoView
         ' currently on the server (or that it could not be reached) - and the countdown
         ' to the next check.
         ShowDatabaseLines(status)
-        ShowCountdowns()
-        ' Re-lay the cards for the new text.
-        LayoutCards()
         If status.Reached Then
             ' A failed refresh keeps the old database, so its failure note replaces the
             ' availability notice.
@@ -447,6 +444,9 @@ Friend Partial Class HelpInfoView
                 SetDatabaseState("A newer software database (" & status.ServerVersion & ") is available.", True)
             End If
         End If
+        ShowCountdowns()
+        ' Re-lay the cards for the new text.
+        LayoutCards()
     End Sub
 
     ' Shows the two second lines on the Software Database banner: the local database
@@ -638,6 +638,7 @@ Friend Partial Class HelpInfoView
             End If
         Catch ex As Exception
             problem = ex
+            SetDatabaseState("The software database could not be checked. " & ex.Message, True)
         Finally
             _databaseChecking = False
         End Try
@@ -855,8 +856,12 @@ Friend Partial Class HelpInfoView
         End If
     End Function
 
+    ' True when the last desktop repair and its retried shortcut made a shortcut.
+    Private _repairMade As Boolean
+
     ' Applies the suggested desktop repair and then retries the shortcut.
     Private Async Function RepairDesktopThenRetry(displayName As String, target As String, description As String) As Threading.Tasks.Task
+        _repairMade = False
         Dim suggested = DesktopRepair.Suggestion()
         Dim problem = DesktopRepair.Apply(suggested)
         If problem.Length > 0 Then
@@ -869,6 +874,7 @@ Friend Partial Class HelpInfoView
         End If
 
         Dim resulting = Await ShortcutService.CreateDesktopShortcutAsync(displayName, target, "", description)
+        _repairMade = resulting.Length > 0
 
         If IsDisposed Then Return
 
@@ -906,7 +912,7 @@ Friend Partial Class HelpInfoView
                                           DesktopRepair.Describe(DesktopRepair.Suggestion()), "Create Icon", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                 If ask <> DialogResult.Yes Then Return False
                 Await RepairDesktopThenRetry(displayName, target, description)
-                Return True
+                Return _repairMade
             End If
 
             Dim result = Await ShortcutService.CreateDesktopShortcutAsync(displayName, target, "", description)
