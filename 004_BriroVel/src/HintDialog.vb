@@ -54,7 +54,9 @@ Partial Friend Class HintDialog
     ' Returns the rendered body height. A Nothing graphics argument measures
     ' without drawing, so the measurement and the draw agree exactly.
     Private Function LayoutBody(g As Graphics, width As Integer) As Integer
-        Dim y As Integer = 0
+        ' The draw pass starts at the panel's scroll offset so the body moves with the scrollbar.
+        Dim top As Integer = If(g IsNot Nothing, PanelBody.AutoScrollPosition.Y, 0)
+        Dim y As Integer = top
         ' An empty body measures as 0, so FitToContent sizes the panel for just its +2 slack.
         If String.IsNullOrEmpty(_body) Then Return 0
 
@@ -76,7 +78,7 @@ Partial Friend Class HintDialog
                     ' A WarnMarker in the title adds a warning icon.
                     Dim isWarn As Boolean = (line.IndexOf(WarnMarker) >= 0)
                     Dim label As String = If(isWarn, line.Replace(WarnMarker, "").Trim(), line)
-                    Dim lsz As Size = TextRenderer.MeasureText(label, headerFont, New Size(width, Integer.MaxValue), TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPrefix)
+                    Dim lsz As Size = TextRenderer.MeasureText(label, headerFont, New Size(If(isWarn, width - 26, width), Integer.MaxValue), TextFormatFlags.HorizontalCenter Or TextFormatFlags.WordBreak Or TextFormatFlags.NoPrefix)
                     ' 5px of padding above the label (text starts at y + 5) and 5px below.
                     Dim boxH As Integer = lsz.Height + 10
                     If g IsNot Nothing Then
@@ -118,7 +120,7 @@ Partial Friend Class HintDialog
                 End If
             Next
         End Using
-        Return y
+        Return y - top
     End Function
 
     ' Warning color: bright yellow on dark themes so the warning reads
