@@ -116,7 +116,8 @@ Friend Class InfoRow
         DoubleBuffered = True ' Rendering.
         BackColor = Color.Transparent ' Colour.
         Tag = "theme:static" ' Theme.
-        Font = New Font("Segoe UI", 9.75!)
+        _ownFont = New Font("Segoe UI", 9.75!)
+        Font = _ownFont
         Height = NaturalHeight
         SetStyle(ControlStyles.ResizeRedraw, True) ' Style.
         TabStop = False
@@ -147,7 +148,7 @@ Friend Class InfoRow
         Set(value As Boolean)
             If _isLink = value Then Return
             _isLink = value
-            SetStyle(ControlStyles.StandardClick, value)
+            SetStyle(ControlStyles.StandardClick, True)
             TabStop = value ' Navigation.
             Invalidate()
         End Set
@@ -368,14 +369,15 @@ Friend Class InfoRow
     End Sub
 
     Protected Overrides Sub OnClick(e As EventArgs)
-        ' Keyboard activation reaches here with no press, so it relies on the button recorded
-        ' last; the Left default lets Enter or Space through before any mouse press.
-        If _pressedButton <> MouseButtons.Left Then Return
+        ' Keyboard activation reaches here with no press and no mouse arguments, so only a mouse
+        ' click is held to the button recorded last.
+        Dim fromMouse = TypeOf e Is MouseEventArgs
+        If fromMouse AndAlso _pressedButton <> MouseButtons.Left Then Return
 
-        ' The hotspot test uses the last position recorded by a move or press, not a live one. A
-        ' click in the gutter copies and never raises Click, so a link row's handlers stay silent
-        ' there.
-        If HasCopyableValue AndAlso InCopyZone(_pointer) Then
+        ' The hotspot test applies to mouse clicks only and uses the last position recorded by a
+        ' move or press, not a live one. A click in the gutter copies and never raises Click, so a
+        ' link row's handlers stay silent there.
+        If fromMouse AndAlso HasCopyableValue AndAlso InCopyZone(_pointer) Then
             CopyValue()
         Else
             ' A plain row with a copyable value copies it on any click.
@@ -415,6 +417,7 @@ Friend Class InfoRow
 
     Private _copied As Boolean
     Private _copyTimer As Timer
+    Private _ownFont As Font
 
     Protected Overrides Sub Dispose(disposing As Boolean)
         If disposing AndAlso _copyTimer IsNot Nothing Then
@@ -424,6 +427,10 @@ Friend Class InfoRow
             _copyTimer = Nothing
         End If
         MyBase.Dispose(disposing)
+        If disposing AndAlso _ownFont IsNot Nothing Then
+            _ownFont.Dispose()
+            _ownFont = Nothing
+        End If
     End Sub
 
 #End Region
