@@ -69,6 +69,7 @@ Friend NotInheritable Class IniFile
     Friend Function ReadValue(section As String, key As String, Optional defaultValue As String = "") As String
         SyncLock _ioLock
             Dim sections = Load()
+            If sections Is Nothing Then Return defaultValue
             Dim values As Dictionary(Of String, String) = Nothing
             If sections.TryGetValue(section, values) Then
                 Dim value As String = Nothing
@@ -92,6 +93,7 @@ Friend NotInheritable Class IniFile
         End If
         SyncLock _ioLock
             Dim sections = Load()
+            If sections Is Nothing Then Return
             Dim values As Dictionary(Of String, String) = Nothing
             If Not sections.TryGetValue(section, values) Then
                 values = New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
@@ -109,6 +111,7 @@ Friend NotInheritable Class IniFile
     Friend Sub DeleteKey(section As String, key As String)
         SyncLock _ioLock
             Dim sections = Load()
+            If sections Is Nothing Then Return
             Dim values As Dictionary(Of String, String) = Nothing
             If sections.TryGetValue(section, values) AndAlso values.Remove(key) Then Save(sections)
         End SyncLock
@@ -121,6 +124,7 @@ Friend NotInheritable Class IniFile
     Friend Sub DeleteSection(section As String)
         SyncLock _ioLock
             Dim sections = Load()
+            If sections Is Nothing Then Return
             If sections.Remove(section) Then Save(sections)
         End SyncLock
     End Sub
@@ -133,6 +137,7 @@ Friend NotInheritable Class IniFile
     Friend Sub WriteSection(section As String, values As IEnumerable(Of KeyValuePair(Of String, String)))
         SyncLock _ioLock
             Dim sections = Load()
+            If sections Is Nothing Then Return
             Dim replacement As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             For Each pair In values
                 Dim value = If(pair.Value, String.Empty)
@@ -151,7 +156,9 @@ Friend NotInheritable Class IniFile
         If Not File.Exists(_path) Then Return sections
 
         Dim current As Dictionary(Of String, String) = Nothing
-        For Each line In ReadAllLinesShared(_path)
+        Dim lines = ReadAllLinesShared(_path)
+        If lines Is Nothing Then Return Nothing
+        For Each line In lines
             Dim trimmed = line.Trim()
             If trimmed.Length = 0 OrElse trimmed.StartsWith(";"c) OrElse trimmed.StartsWith("#"c) Then Continue For
 
@@ -204,7 +211,7 @@ Friend NotInheritable Class IniFile
                 Thread.Sleep(RetryDelayMs)
             End Try
         Next
-        Return Array.Empty(Of String)()
+        Return Nothing
     End Function
 
     ' Replaces filePath as the SINGLE final step, through a temporary sibling, so the
