@@ -302,7 +302,7 @@ Partial Class MainForm
         ' 
         ' FlowHeader
         ' 
-        FlowHeader.Anchor = AnchorStyles.Top Or AnchorStyles.Left
+        FlowHeader.Anchor = AnchorStyles.Top Or AnchorStyles.Right
         FlowHeader.AutoSize = True
         FlowHeader.AutoSizeMode = AutoSizeMode.GrowAndShrink
         FlowHeader.BackColor = Color.FromArgb(CByte(36), CByte(86), CByte(164))
