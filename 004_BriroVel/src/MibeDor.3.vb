@@ -484,6 +484,9 @@ Partial Friend Class MibeDor
             Try
                 ProcessRunner.LaunchTool(savedPath, New String() {})
             Catch ex As Exception
+                MessageBox.Show(Me,
+                    friendlyName & " could not be started: " & ex.Message,
+                    friendlyName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
         Else
             MessageBox.Show(Me,
