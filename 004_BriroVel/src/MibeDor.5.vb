@@ -260,8 +260,13 @@ Partial Friend Class MibeDor
         Try
             result = Await WindowsUpdateRepairService.RunAsync()
         Catch ex As Exception
-            ' A thrown exception leaves result as Nothing, which ends below without a message.
+            ' A thrown exception is reported here and leaves result as Nothing, which ends below.
             result = Nothing
+            If Not Me.IsDisposed Then
+                Me.Cursor = originalCursor
+                MessageBox.Show(Me, "Windows Update could not be reset: " & ex.Message,
+                                "Repair Windows Update", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End If
         Finally
             ' The control may have been disposed while the reset was running.
             If Not Me.IsDisposed Then
