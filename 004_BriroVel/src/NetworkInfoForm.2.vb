@@ -116,8 +116,8 @@ Partial Friend Class NetworkInfoForm
         LabelLegendReceive.AutoSize = False
         LabelTrafficUp.AutoSize = False
         LabelTrafficDown.AutoSize = False
-        Dim trafficTop As Integer = LabelLegendSend.Bottom + Me.LogicalToDeviceUnits(2)
         LabelLegendSend.SetBounds(pad, legendTop, halfW, LabelLegendSend.Height)
+        Dim trafficTop As Integer = LabelLegendSend.Bottom + Me.LogicalToDeviceUnits(2)
         LabelTrafficUp.SetBounds(pad, trafficTop, halfW, LabelTrafficUp.Height)
         LabelLegendReceive.SetBounds(pad + halfW, legendTop, halfW, LabelLegendReceive.Height)
         LabelTrafficDown.SetBounds(pad + halfW, trafficTop, halfW, LabelTrafficDown.Height)
