@@ -1,6 +1,8 @@
 Partial Class NetworkInfoForm
     Inherits System.Windows.Forms.Form
 
+    Private _pastUsageRequest As Integer
+
     ' ==================================================================
     '   Speed test, recent app usage and online status, plus the repair
     '   buttons.
@@ -128,6 +130,8 @@ Partial Class NetworkInfoForm
     ' ==================================================================
     Private Async Sub RefreshPastUsage()
         Dim usages = New UsageBreakdown()
+        Me._pastUsageRequest += 1
+        Dim request = Me._pastUsageRequest
         Dim range = Me.ComboUsageRange.SelectedIndex
         Dim window As NetworkInfoService.UsageWindow
         ' No selection (index -1) falls to Case Else and reads the last 30 days.
@@ -150,6 +154,7 @@ Partial Class NetworkInfoForm
             rows = New List(Of NetworkInfoService.AppUsage)()
         End Try
         If Me.IsDisposed Then Return
+        If request <> Me._pastUsageRequest Then Return ' A newer range request has replaced this one.
         Me._pastUsageRows = rows
         Dim totalBytes As Long = rows.Sum(Function(r) r.TotalBytes)
         ' A zero total, including a failed read, shows "--" rather than "0".
