@@ -56,7 +56,7 @@ Friend Class NotesView
     ''' </summary>
     Friend Sub RefreshView() Implements IRefreshableView.RefreshView
         If _loaded Then Return
-        ' Set before the read, so a failed read is not retried on later refreshes.
+        ' Set before the read, so a missing file is not retried on later refreshes.
         _loaded = True
 
         _loading = True
@@ -64,8 +64,12 @@ Friend Class NotesView
             Try
                 _saved = File.ReadAllText(AppPaths.NotesFile)
                 TextNotes.Text = _saved
+            Catch ex As FileNotFoundException
+            Catch ex As DirectoryNotFoundException
             Catch ex As IOException
+                _loaded = False
             Catch ex As UnauthorizedAccessException
+                _loaded = False
             End Try
         Finally
             _loading = False
