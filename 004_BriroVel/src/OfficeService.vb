@@ -324,6 +324,9 @@ Friend Module OfficeService
                             If displayName.IndexOf("Microsoft Office", StringComparison.OrdinalIgnoreCase) < 0 Then Continue For
                             If displayName.IndexOf("MUI", StringComparison.OrdinalIgnoreCase) >= 0 Then Continue For
                             If displayName.IndexOf("Language", StringComparison.OrdinalIgnoreCase) >= 0 Then Continue For
+                            ' Only an entry whose version matches this install root is used.
+                            Dim displayVersion = TryCast(subKey.GetValue("DisplayVersion"), String)
+                            If displayVersion Is Nothing OrElse Not displayVersion.StartsWith(version & ".", StringComparison.Ordinal) Then Continue For
                             ' Requiring a known year means ApplySupport can always derive a
                             ' release from the name returned here.
                             If YearIn(displayName).Length = 0 Then Continue For
