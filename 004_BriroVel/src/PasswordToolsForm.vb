@@ -287,8 +287,10 @@ Friend Class PasswordToolsForm
 
         _password = TextPassword.Text
         UpdateAnalysis()
+        Dim caret As Integer = TextPassword.SelectionStart
         ' Passes True because the box is editable only while characters are shown.
         ColourPassword(True)
+        TextPassword.Select(caret, 0)
     End Sub
 
     Private Sub TextPassword_KeyPress(sender As Object, e As KeyPressEventArgs) Handles TextPassword.KeyPress
@@ -449,11 +451,14 @@ Friend Class PasswordToolsForm
         ThemeManager.SetTextStatus(LabelBreachResult, ThemeManager.StatusKind.Neutral)
 
         Try
-            Dim result = Await PwnedPasswordsService.CheckAsync(_password)
+            Dim checkedPassword As String = _password
+            Dim result = Await PwnedPasswordsService.CheckAsync(checkedPassword)
 
             ' The form can be closed while the request is pending, so controls are not touched
             ' after disposal.
             If IsDisposed Then Return
+            ' The password may have changed while the request was pending; the result belongs to the old one.
+            If checkedPassword <> _password Then Return
 
             If Not result.Completed Then
                 LabelBreachResult.Text = result.Problem
