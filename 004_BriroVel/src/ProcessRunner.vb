@@ -139,8 +139,9 @@ Friend Module ProcessRunner
         info.Arguments = JoinArguments(arguments)
         Using p As New Process With {.StartInfo = info}
             p.Start()
+            Dim errorTask = p.StandardError.ReadToEndAsync()
             Dim output As String = p.StandardOutput.ReadToEnd()
-            Dim errors As String = p.StandardError.ReadToEnd()
+            Dim errors As String = errorTask.GetAwaiter().GetResult()
             p.WaitForExit()
             Return New ProcessResult With {.ExitCode = p.ExitCode, .StandardOutput = output, .StandardError = errors}
         End Using
