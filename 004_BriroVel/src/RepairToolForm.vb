@@ -51,6 +51,7 @@ Friend Class RepairToolForm
         AddHandler _tailTimer.Tick, AddressOf OnTailTick
         ' The timer is not in the components container, so it is disposed here.
         AddHandler Me.Disposed, Sub() _tailTimer.Dispose()
+        AddHandler Me.Disposed, Sub() If _runProc IsNot Nothing Then _runProc.Dispose()
     End Sub
 
     Private Sub RepairToolForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -256,6 +257,7 @@ Friend Class RepairToolForm
         Dim proc = ProcessRunner.StartElevatedToLogFile(command, _outputFile)
         ' If nothing started, the window stays idle with Run enabled.
         If proc Is Nothing Then Return
+        If _runProc IsNot Nothing Then _runProc.Dispose()
         _runProc = proc
         EnterRunningState()
         _tailTimer.Start()
