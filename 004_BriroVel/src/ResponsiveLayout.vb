@@ -46,10 +46,10 @@ Friend NotInheritable Class ResponsiveLayout
         _wideColumnCount = Math.Max(1, table.ColumnCount)
         _wideRowCount = Math.Max(1, table.RowCount)
 
-        ' Let the layout engine own the table height so it can grow once
-        ' the cards collapse into a stacked column.
+        ' Dock to the top so the width follows the host while the pinned
+        ' height can grow once the cards collapse into a stacked column.
         table.AutoSize = False
-        table.Dock = DockStyle.Fill
+        table.Dock = DockStyle.Top
 
         ' Designed cell assignments, in reading order.
         For Each ctrl As Control In table.Controls
@@ -148,7 +148,7 @@ Friend NotInheritable Class ResponsiveLayout
                 _table.SetColumn(cell.Control, 0)
                 _table.SetRow(cell.Control, i)
                 _table.SetColumnSpan(cell.Control, 1)
-                _table.SetRowSpan(cell.Control, Math.Max(1, cell.RowSpan))
+                _table.SetRowSpan(cell.Control, 1)
             Next
         Else
             _table.ColumnCount = _wideColumnCount
@@ -545,7 +545,7 @@ Friend Module SearchHighlighter
         ' The band is 2 px thick; when no hole fits, the region stays the filled rounded
         ' shape.
         Dim inner = Rectangle.Inflate(outer, -2, -2)
-        Using ringRegion As New Region(RoundedPath(outer, 6))
+        Using outerPath = RoundedPath(outer, 6), ringRegion As New Region(outerPath)
             If inner.Width > 0 AndAlso inner.Height > 0 Then
                 Using hole = RoundedPath(inner, 5)
                     ringRegion.Exclude(hole)
