@@ -362,18 +362,22 @@ Friend Class SearchBox
 
         Dim titleBounds As New Rectangle(e.Bounds.Left + IconLeft, e.Bounds.Top + 4,
             e.Bounds.Width - 20, 18)
-        TextRenderer.DrawText(e.Graphics, match.Title, New Font("Segoe UI", 9.75F, FontStyle.Bold),
-            titleBounds, theme.TextPrimary,
-            TextFormatFlags.EndEllipsis Or TextFormatFlags.VerticalCenter)
+        Using titleFont As New Font("Segoe UI", 9.75F, FontStyle.Bold)
+            TextRenderer.DrawText(e.Graphics, match.Title, titleFont,
+                titleBounds, theme.TextPrimary,
+                TextFormatFlags.EndEllipsis Or TextFormatFlags.VerticalCenter)
+        End Using
 
         Dim path As String = match.Location
         ' Detail must not be Nothing. An empty Detail drops the separator.
         If match.Detail.Length > 0 Then path &= "   ·   " & match.Detail
         Dim pathBounds As New Rectangle(e.Bounds.Left + IconLeft, e.Bounds.Top + 20,
             e.Bounds.Width - 20, 16)
-        TextRenderer.DrawText(e.Graphics, path, New Font("Segoe UI", 8.5F),
-            pathBounds, theme.TextMuted,
-            TextFormatFlags.EndEllipsis Or TextFormatFlags.VerticalCenter)
+        Using pathFont As New Font("Segoe UI", 8.5F)
+            TextRenderer.DrawText(e.Graphics, path, pathFont,
+                pathBounds, theme.TextMuted,
+                TextFormatFlags.EndEllipsis Or TextFormatFlags.VerticalCenter)
+        End Using
     End Sub
 
 End Class
