@@ -374,6 +374,10 @@ Friend Class SetupForm
         _scanning = True
         SetControlsEnabled(False)
         _status.Text = ""
+        ' Each path is kept aside so a row the scan leaves empty gets its earlier value back.
+        Dim previousDul = _dul.Text
+        Dim previousDsl = _dsl.Text
+        Dim previousAvl = _avl.Text
         ' A repeated scan starts each path clean.
         _dul.Text = ""
         _dsl.Text = ""
@@ -396,6 +400,9 @@ Friend Class SetupForm
             If Not IsDisposed Then _status.Text = "The scan could not be completed."
         Finally
             _scanning = False
+            RestoreIfBlank(_dul, "DUL2", previousDul)
+            RestoreIfBlank(_dsl, "DSL2", previousDsl)
+            RestoreIfBlank(_avl, "AVL2", previousAvl)
             If Not IsDisposed Then
                 _scanButton.EndProgress()
                 SetControlsEnabled(True)
@@ -404,5 +411,15 @@ Friend Class SetupForm
         ' The announcement runs only after the Finally block, so the bar has ended and the rows
         ' are enabled again before the modal message opens.
         If finished AndAlso Not IsDisposed Then AnnounceExtraCleaners()
+    End Sub
+
+    ''' <summary>Puts a path back when the scan left its row empty; once the form is closed
+    ''' the stored value is put back instead.</summary>
+    Private Sub RestoreIfBlank(box As TextBox, key As String, previous As String)
+        If Not IsDisposed Then
+            If box.Text.Trim().Length = 0 Then box.Text = previous
+        ElseIf _ini.ReadValue("MAIN", key, "").Trim().Length = 0 Then
+            SaveKey(key, previous)
+        End If
     End Sub
 End Class
