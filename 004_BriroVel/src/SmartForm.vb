@@ -8,6 +8,7 @@ Friend Class SmartForm
     Private ReadOnly _diskNumber As Integer
     Private ReadOnly _caption As String
     Private _busy As Boolean
+    Private _pending As Boolean
     Private _report As SmartService.SmartReport
     Private _sizing As Boolean
     Private _normalisedWidths As Integer() = {58, 58, 72}
@@ -425,9 +426,13 @@ Friend Class SmartForm
     'one in the same shape (#210).
     Private Async Sub LoadReport()
         ' Refresh and a change of pool selection both start a read; a second call while one is
-        ' running is dropped.
-        If _busy Then Return
+        ' running is held and made once that read ends.
+        If _busy Then
+            _pending = True
+            Return
+        End If
         _busy = True
+        _pending = False
         ButtonRefresh.Enabled = False
         ' The placeholder only shows before the first report. A refresh leaves the last report on
         ' screen until the new one arrives.
@@ -469,6 +474,7 @@ Friend Class SmartForm
             If Not IsDisposed Then
                 ButtonRefresh.Enabled = True
                 _busy = False
+                If _pending Then LoadReport()
             End If
         End Try
     End Sub
