@@ -611,18 +611,22 @@ Module SmartService
     ' driver supports IOCTL_ATA_PASS_THROUGH.
     Private Function AtaPassThroughPage(handle As SafeFileHandle, feature As Byte) As Byte()
         Dim data(567) As Byte
-        BitConverter.GetBytes(CUShort(56)).CopyTo(data, 0) ' Length
+        ' DataBufferOffset is pointer-sized, so the header is 48 bytes in a 64-bit process and 40
+        ' in a 32-bit one, with the current task file in its last 8 bytes.
+        Dim is64 As Boolean = IntPtr.Size = 8
+        Dim taskFile As Integer = If(is64, 40, 32)
+        BitConverter.GetBytes(CUShort(If(is64, 48, 40))).CopyTo(data, 0) ' Length
         BitConverter.GetBytes(CUShort(3)).CopyTo(data, 2)  ' In
         BitConverter.GetBytes(512).CopyTo(data, 8)
-        BitConverter.GetBytes(10L).CopyTo(data, 16)
-        BitConverter.GetBytes(56L).CopyTo(data, 32)        ' DataOffset
-        data(48) = feature
-        data(49) = 1
-        data(50) = 1
-        data(51) = &H4F
-        data(52) = &HC2
-        data(53) = &HA0
-        data(54) = &HB0
+        BitConverter.GetBytes(10).CopyTo(data, 12)
+        If is64 Then BitConverter.GetBytes(56L).CopyTo(data, 24) Else BitConverter.GetBytes(56).CopyTo(data, 20) ' DataOffset
+        data(taskFile) = feature
+        data(taskFile + 1) = 1
+        data(taskFile + 2) = 1
+        data(taskFile + 3) = &H4F
+        data(taskFile + 4) = &HC2
+        data(taskFile + 5) = &HA0
+        data(taskFile + 6) = &HB0
 
         Dim returned As Integer
         ' The same array is both request and reply, so the page is copied back from DataOffset,
