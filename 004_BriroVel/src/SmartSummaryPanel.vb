@@ -184,7 +184,7 @@ Friend Class SmartSummaryPanel
             ' 150) = 150.
             Dim valueWidth As Integer = Math.Min(Dp(BaseValueColumn), width \ 2)
             TextRenderer.DrawText(g, check.Caption, Font,
-                New Rectangle(textLeft, top, width - valueWidth - dot, rowHeight),
+                New Rectangle(textLeft, top, width - valueWidth - dot - Dp(BaseParagraphGap), rowHeight),
                 theme.TextSecondary, RowFlags)
             TextRenderer.DrawText(g, check.Value, ValueFont,
                 New Rectangle(left + width - valueWidth, top, valueWidth, rowHeight),
