@@ -509,11 +509,13 @@ Friend Module SoftwareUpdaterService
         If Not ini.Exists() Then Return Nothing
         Dim link = CleanValue(ini.ReadValue("MAIN", downloadKey & ".URL", ""))
         If link.Length = 0 Then Return Nothing
+        Dim file = CleanValue(ini.ReadValue("MAIN", downloadKey & ".FILENAME", ""))
+        If file = "" Then file = DeriveFileName(link)
         Return New SoftwareItem With {
             .Key = downloadKey,
             .DisplayName = displayName,
             .Url = link,
-            .FileName = CleanValue(ini.ReadValue("MAIN", downloadKey & ".FILENAME", "")),
+            .FileName = file,
             .SizeText = CleanValue(ini.ReadValue("MAIN", downloadKey & ".SIZE", ""))}
     End Function
 
@@ -666,8 +668,9 @@ Friend Module SoftwareUpdaterService
 
     Friend Async Function RunInstallerAndWaitAsync(installerPath As String) As Task
         Dim startInfo As New System.Diagnostics.ProcessStartInfo(installerPath) With {.UseShellExecute = True}
-        Dim proc = System.Diagnostics.Process.Start(startInfo)
-        If proc IsNot Nothing Then Await proc.WaitForExitAsync()
+        Using proc = System.Diagnostics.Process.Start(startInfo)
+            If proc IsNot Nothing Then Await proc.WaitForExitAsync()
+        End Using
     End Function
 
     Friend Async Function DownloadAndInstallAsync(item As SoftwareItem, progress As IProgress(Of Integer)) As Task(Of String)
