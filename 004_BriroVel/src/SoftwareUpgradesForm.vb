@@ -495,7 +495,12 @@ Partial Friend Class SoftwareUpgradesForm
     End Sub
 
     Private Sub PopulateList(Optional preFetched As List(Of SoftwareUpdaterService.SoftwareItem) = Nothing)
+        Dim oldControls(_list.Controls.Count - 1) As Control
+        _list.Controls.CopyTo(oldControls, 0)
         _list.Controls.Clear()
+        For Each old As Control In oldControls
+            DisposeWithFonts(old)
+        Next
         _rowProgress.Clear()
         _rowParts.Clear()
         _rowItems.Clear()
@@ -535,6 +540,18 @@ Partial Friend Class SoftwareUpgradesForm
         End If
     End Sub
 
+    Private Shared Sub DisposeWithFonts(ctl As Control)
+        Dim fonts As New List(Of Font)()
+        If TypeOf ctl Is Label Then fonts.Add(ctl.Font)
+        For Each child As Control In ctl.Controls
+            If TypeOf child Is Label Then fonts.Add(child.Font)
+        Next
+        ctl.Dispose()
+        For Each f As Font In fonts
+            f.Dispose()
+        Next
+    End Sub
+
     Private Sub UpdateHeaderCount()
         If _items Is Nothing OrElse _items.Count = 0 Then Return
         Dim withUpdate As Integer = 0
@@ -572,7 +589,7 @@ Partial Friend Class SoftwareUpgradesForm
             If _rowRun.TryGetValue(row, extra) Then extra.Enabled = Not busy
             If _rowLeftover.TryGetValue(row, extra) Then extra.Enabled = Not busy
             Dim cb As CheckBox = Nothing
-            If _rowChecks.TryGetValue(row, cb) Then cb.Enabled = Not busy
+            If _rowChecks.TryGetValue(row, cb) Then cb.Enabled = Not busy AndAlso Not _rowItems(row).DetectOnly
         Next
         _winget.Enabled = Not busy
         If busy Then
@@ -801,6 +818,7 @@ Partial Friend Class SoftwareUpgradesForm
                         verb.Invalidate()
                     End Sub)
                 Dim downloadOk As Boolean = False
+                Dim keptElsewhere As Boolean = False
                 Try
                     Dim downloadedPath As String = Await SoftwareUpdaterService.DownloadAsync(item, report, cts.Token)
                     ' The installer may be about to replace something that is running,
@@ -823,7 +841,8 @@ Partial Friend Class SoftwareUpgradesForm
                     downloadOk = True
                     ' When the downloads could not be kept on the Desktop, say where they went instead.
                     Dim savedTo As String = SoftwareUpdaterService.DownloadFolder
-                    If Not savedTo.StartsWith(AppPaths.DesktopDirectory, StringComparison.OrdinalIgnoreCase) Then
+                    keptElsewhere = Not String.Equals(IO.Path.GetDirectoryName(savedTo), AppPaths.ShellDesktop(), StringComparison.OrdinalIgnoreCase)
+                    If keptElsewhere Then
                         _status.Text = item.DisplayName & ": installed — files kept in " & savedTo & "  (" & DesktopTrouble.ShortExplanation() & ")"
                     End If
                 Catch ex As OperationCanceledException
@@ -845,7 +864,7 @@ Partial Friend Class SoftwareUpgradesForm
                 ' would otherwise stay disabled.
                 _busy = False
                 If downloadOk Then
-                    _status.Text = item.DisplayName & ": done — re-checking versions…"
+                    If Not keptElsewhere Then _status.Text = item.DisplayName & ": done — re-checking versions…"
                     PopulateList()
                 Else
                     ' After a cancel or failure the row keeps its controls and gets its original
