@@ -365,7 +365,7 @@ Partial Class SystemUpkeepView
         ' 
         LabelRestoreNotice.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
         LabelRestoreNotice.Font = New Font("Segoe UI", 9.75F)
-        LabelRestoreNotice.Location = New Point(15, 330)
+        LabelRestoreNotice.Location = New Point(15, 387)
         LabelRestoreNotice.Name = "LabelRestoreNotice"
         LabelRestoreNotice.Size = New Size(878, 22)
         LabelRestoreNotice.TabIndex = 7
@@ -378,7 +378,7 @@ Partial Class SystemUpkeepView
         FlowActions.Controls.Add(ButtonSystemRestore)
         FlowActions.Controls.Add(ButtonWinGet)
         FlowActions.Controls.Add(ButtonMelmeRio)
-        FlowActions.Location = New Point(15, 360)
+        FlowActions.Location = New Point(15, 417)
         FlowActions.Name = "FlowActions"
         FlowActions.Size = New Size(878, 84)
         FlowActions.TabIndex = 8
