@@ -12,7 +12,7 @@ Friend Class SystemUpkeepView
     Private Const RedDaysCleanup As Integer = 16
     Private Const RedDaysStore As Integer = 8
     Private Const RedDaysDefrag As Integer = 16
-    Private Const RedDaysSecurity As Integer = 8
+    Private Const RedDaysSecurity As Integer = 16
 
     ''' <summary>
     ''' These keys name the stored last-run dates. Renaming one makes its task read as "Never"
