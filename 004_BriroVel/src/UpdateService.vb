@@ -222,6 +222,7 @@ Friend NotInheritable Class UpdateService
 
         Catch ex As TaskCanceledException
 
+            If Not cancellation.IsCancellationRequested Then LastRefreshProblem = ServerUnreachable
             Return False
         End Try
     End Function
