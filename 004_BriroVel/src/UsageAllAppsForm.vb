@@ -152,7 +152,7 @@ Friend Class UsageAllAppsForm
                     .Detail = $"{BackupRunner.FormatBytes(r.BytesSent)} sent, {BackupRunner.FormatBytes(r.BytesReceived)} received" & If(r.AttributionId.Length > 0, Environment.NewLine & r.AttributionId, "")
                 }))
         ' Stored only after SetRows, so an index into _ordered is the same row's index in _list.
-        ' LoadIcons and its FindIndex depend on that match.
+        ' LoadIcons depends on that match.
         _ordered = ordered
         LayoutContent()
     End Sub
@@ -193,10 +193,11 @@ Friend Class UsageAllAppsForm
             If loaded IsNot Nothing Then
                 _resolved(key) = loaded
                 ' SetIcon tolerates a stale index (the list may be re-sorted
-                ' underneath us), so locate our row by key at delivery time.
-                Dim located = _ordered.FindIndex(Function(r) KeyFor(r) = key)
-                ' Repaint is deferred here and batched below.
-                If located >= 0 Then _list.SetIcon(located, loaded, repaint:=False)
+                ' underneath us), so locate every row with our key at delivery time.
+                For located = 0 To _ordered.Count - 1
+                    ' Repaint is deferred here and batched below.
+                    If String.Equals(KeyFor(_ordered(located)), key, StringComparison.OrdinalIgnoreCase) Then _list.SetIcon(located, loaded, repaint:=False)
+                Next
 
                 pushed += 1
                 ' Coalesce repaints so a full window of icons costs a handful of
@@ -369,7 +370,7 @@ Friend Class UsageListPanel
                 ' CInt rounds to nearest. Width 400 and share 0.004 give 2, which the stub rule
                 ' below raises to 6 when barHeight is 3.
                 Dim fillWidth = CInt(barRect.Width * share)
-                If fillWidth > 0 Then
+                If share > 0 Then
                     ' Keep a visible stub for anything greater than zero, even
                     ' when it is a fraction of a percent of the peak, so an app
                     ' that did use data never reads as having used none.
