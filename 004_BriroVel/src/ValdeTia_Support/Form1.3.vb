@@ -474,7 +474,7 @@ Partial Public Class Form1
             Else
                 ' The query is the model text followed by " drivers". Shell execute then opens the
                 ' URL in the default browser.
-                Dim url As String = "https://www.google.com/search?q=" & Label141.Text & " drivers"
+                Dim url As String = "https://www.google.com/search?q=" & Uri.EscapeDataString(Label141.Text & " drivers")
                 Process.Start(url)
             End If
         End If
