@@ -195,6 +195,10 @@ Partial Public Class Form1
         On Error Resume Next
         Timer32.Enabled = False
         DateTimePicker1.Value = Label44.Text
+        ' Must follow the picker assignment, because its ValueChanged handler enables both buttons
+        ' again.
+        Button10.Enabled = False
+        Button9.Enabled = False
         CheckBox1.Checked = False
         CheckBox2.Checked = False
         CheckBox3.Checked = False
