@@ -115,6 +115,8 @@ Friend Module WinGetService
                 End If
             Catch ex As Exception
                 ' Already gone or access denied — harmless, the install dialog proceeds either way
+            Finally
+                p.Dispose()
             End Try
         Next
 
@@ -471,7 +473,7 @@ Friend Module WinGetService
         }
 
         Try
-            Dim proc = Process.Start(psi)
+            Using proc = Process.Start(psi)
             ' Both streams are read before waiting for exit. A full, undrained pipe would
             ' otherwise block winget and the wait would never end.
             Dim outTask = proc.StandardOutput.ReadToEndAsync()
@@ -480,6 +482,7 @@ Friend Module WinGetService
             Dim outText = Await outTask
             Dim errText = Await errTask
             Return (proc.ExitCode, outText, errText)
+            End Using
         Catch ex As Exception
             ' If winget cannot start, the result is -1 with empty output, so ParseUpgrade and
             ' ParseSearch return empty lists rather than failing.
@@ -507,7 +510,7 @@ Friend Module WinGetService
         }
 
         Try
-            Dim proc = Process.Start(psi)
+            Using proc = Process.Start(psi)
             ' stderr is drained in the background while stdout is read chunk by chunk below, so
             ' neither pipe can fill up and stall winget.
             Dim errTask = proc.StandardError.ReadToEndAsync()
@@ -626,6 +629,7 @@ Friend Module WinGetService
             Dim errText = Await errTask
             Await proc.WaitForExitAsync()
             Return (proc.ExitCode, outAll.ToString(), errText)
+            End Using
         Catch ex As Exception
             Return (-1, "", "Could not run winget: " & ex.Message)
         End Try
