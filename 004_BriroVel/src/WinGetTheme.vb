@@ -130,9 +130,9 @@ Module WinGetTheme
     ''' <summary>Apply the active theme palette to a Form + every descendant control.</summary>
     Public Sub ApplyToForm(ByVal f As Form)
         If f Is Nothing Then Return
+        Apply(f)
         f.BackColor = FormBack
         f.ForeColor = TextColor
-        Apply(f)
     End Sub
 
     ''' <summary>Apply grid styling using the live theme palette.</summary>
