@@ -1135,9 +1135,7 @@ Friend Class WinGetUpdatesForm
                             titleLbl.Text = "Software Updates"
                             RefreshGrid()
                             ' Restore the normal update summary line
-                            countInfoLabel.Text = If(allPackages.Count = 0,
-                                             "Available updates: 0 — everything is up to date",
-                                             "Available updates: " & allPackages.Count)
+                            UpdateCountLabel()
                             countInfoLabel.ForeColor = WinGetTheme.SubtleText
                         End If
                         Exit Sub
@@ -1215,9 +1213,7 @@ Friend Class WinGetUpdatesForm
 
                     RefreshGrid()
 
-                    countInfoLabel.Text = If(allPackages.Count = 0,
-                                                     "Available updates: 0 — everything is up to date",
-                                                     "Available updates: " & allPackages.Count)
+                    UpdateCountLabel()
                     countInfoLabel.ForeColor = WinGetTheme.SubtleText
 
                 End If
