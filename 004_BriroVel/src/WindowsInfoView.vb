@@ -568,6 +568,7 @@ Partial Friend Class WindowsInfoView
         For Each r As OfficeRow In _officeRows
             For Each l As Label In {r.Caption, r.Value}
                 _officeCard.Controls.Remove(l)
+                _designedTabStops.Remove(l)
                 l.Dispose()
             Next
         Next
@@ -727,9 +728,14 @@ Partial Friend Class WindowsInfoView
     ' -----------------------------------------------------------------
 
     Friend Sub RefreshView() Implements IRefreshableView.RefreshView
+        ShowOffice()
         ApplyOfficePresence()
-        ' Office presence is rechecked on every refresh; everything below loads only once.
-        If _loaded Then Return
+        ' The Office rows and presence are rechecked on every refresh; everything below loads
+        ' only once.
+        If _loaded Then
+            SyncLayout()
+            Return
+        End If
         _loaded = True
 
         Dim status = WindowsLifecycleService.GetCurrentStatus()
@@ -827,6 +833,7 @@ Partial Friend Class WindowsInfoView
         _biosText = If(KeysHidden, HiddenKeyText, If(_biosKey.Length > 0, _biosKey, "Not detected"))
         ButtonCopyBios.Visible = _biosKey.Length > 0 AndAlso Not KeysHidden
         CardActivation.Invalidate()
+        SyncLayout()
     End Sub
 
     ''' <summary>
@@ -941,6 +948,9 @@ Partial Friend Class WindowsInfoView
     ''' repaints the card.
     ''' </summary>
     Private Sub ShowCopied(icon As Button)
+        If _copiedIcon IsNot Nothing AndAlso _copiedIcon IsNot icon AndAlso Not _copiedIcon.IsDisposed Then
+            _copiedIcon.Visible = True
+        End If
         _copiedIcon = icon
         icon.Visible = False
         ' Restarting the timer gives a full 1.4 seconds from the latest copy.
