@@ -51,13 +51,15 @@ Module WindowsUpdateRepairService
         Return sb.ToString()
     End Function
 
-    ' The ground truth, checked from this process: is each update folder gone or empty yet?
+    ' The ground truth, checked from this process: is each update folder moved aside, gone or
+    ' empty? The services are running again by now and may already have recreated the folders.
     Private Function Verify() As RepairOutcome
         For Each folder In TargetFolders()
             Try
                 If Not IO.Directory.Exists(folder) Then Continue For
-                ' A missing folder counts as repaired, but one that exists and still has entries
-                ' does not.
+                If IO.Directory.Exists(folder & ".ixrorio.old") Then Continue For
+                ' A missing folder or one moved aside counts as repaired, but one that exists,
+                ' was not moved aside and still has entries does not.
                 If IO.Directory.GetFileSystemEntries(folder).Length > 0 Then
                     Return RepairOutcome.Incomplete
                 End If
@@ -86,7 +88,7 @@ Module WindowsUpdateRepairService
     End Sub
 
     Friend Enum RepairOutcome
-        ' Both update folders are gone or empty.
+        ' Both update folders are moved aside, gone or empty.
         Completed
         ' The UAC prompt was declined.
         Cancelled
