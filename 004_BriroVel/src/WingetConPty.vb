@@ -323,6 +323,7 @@ Public Async Function TryRunAsync(arguments As String, onProgress As Action(Of I
     Dim pi As New PROCESS_INFORMATION()
     Dim exitCode As UInteger
     Dim ownedServer As Boolean = False
+    Dim codeRead As Boolean = False
     Dim sink As New StringBuilder()
     Dim dbg As New StringBuilder()
     Try
@@ -337,8 +338,8 @@ Public Async Function TryRunAsync(arguments As String, onProgress As Action(Of I
         Dim rcode As Integer = CreatePseudoConsole(New COORD With {.X = 160, .Y = 50}, hIRead, hWrite, 0, hPC)
         dbg.AppendLine($"CreatePseudoConsole -> 0x{rcode:X} (0=ok)")
         If rcode <> 0 Then Throw New Win32Exception($"CreatePseudoConsole -> 0x{rcode:X}")
-        ' From here the Finally block closes the console and the pipe ends unless the normal
-        ' path has already closed the console.
+        ' From here the Finally block closes the console unless the normal path has already
+        ' closed it; the pipe ends are closed on every path.
         ownedServer = True
 
         ' The reader runs on its own background thread with its own copy of the read end.
@@ -394,7 +395,9 @@ Public Async Function TryRunAsync(arguments As String, onProgress As Action(Of I
             ' Cleared so the Finally block does not close the console a second time.
             ownedServer = False
             ' code stays -1 if the exit code cannot be read.
-            If GetExitCodeProcess(pi.hProcess, exitCode) Then code = CInt(exitCode)
+            codeRead = GetExitCodeProcess(pi.hProcess, exitCode)
+            ' HRESULT failure codes above Int32.MaxValue keep their bits and read as negative.
+            If codeRead Then code = BitConverter.ToInt32(BitConverter.GetBytes(exitCode), 0)
             dbg.AppendLine($"child exit code = {code}")
         Finally
             DeleteProcThreadAttributeList(pInfo)
@@ -411,15 +414,15 @@ Public Async Function TryRunAsync(arguments As String, onProgress As Action(Of I
         If hThread <> IntPtr.Zero Then CloseHandle(hThread)
         If ownedServer Then
             If hPC <> IntPtr.Zero Then ClosePseudoConsole(hPC)
-            If hRead <> IntPtr.Zero Then CloseHandle(hRead)
-            If hWrite <> IntPtr.Zero Then CloseHandle(hWrite)
-            If hIRead <> IntPtr.Zero Then CloseHandle(hIRead)
-            If hIWrite <> IntPtr.Zero Then CloseHandle(hIWrite)
         End If
+        If hRead <> IntPtr.Zero Then CloseHandle(hRead)
+        If hWrite <> IntPtr.Zero Then CloseHandle(hWrite)
+        If hIRead <> IntPtr.Zero Then CloseHandle(hIRead)
+        If hIWrite <> IntPtr.Zero Then CloseHandle(hIWrite)
     End Try
-    ' True means a non-negative exit code was read, not that winget succeeded; callers must
-    ' check the code too.
-    Return (code >= 0, code)
+    ' True means the exit code was read, not that winget succeeded; callers must check the code
+    ' too.
+    Return (codeRead, code)
 End Function
 
 End Module
