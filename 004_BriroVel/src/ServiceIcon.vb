@@ -63,8 +63,9 @@ Friend Class ServiceIcon
         Dim g As Graphics = e.Graphics
         Dim theme As Theme = ThemeManager.Current
         Dim tile As New Rectangle(0, 0, Width - 1, Height - 1)
-        ' A tile under 20 px on either side draws nothing, not even its background.
-        If tile.Width < 20 OrElse tile.Height < 20 Then Return
+        ' A tile of 24 px or less on either side, too small for the glyph inset, draws nothing, not
+        ' even its background.
+        If tile.Width <= GlyphInset * 2 OrElse tile.Height <= GlyphInset * 2 Then Return
 
         g.SmoothingMode = SmoothingMode.AntiAlias
         Using path As GraphicsPath = ShapePainter.RoundedPath(tile, TileRadius)
