@@ -604,10 +604,12 @@ Friend Class SystemUpkeepView
                                     If everSeen AndAlso gone >= 5 Then
                                         poller.Stop()
                                         poller.Dispose()
+                                        If proc IsNot Nothing Then proc.Dispose()
                                         HintDialog.CloseFloating(token)
                                     ElseIf Not everSeen AndAlso ticks >= 100 Then
                                         poller.Stop()
                                         poller.Dispose()
+                                        If proc IsNot Nothing Then proc.Dispose()
                                     End If
                                 End Sub
         poller.Start()
