@@ -52,7 +52,7 @@ Partial Public Class Form1
             Form6.Close()
             Form8.Close()
             Form12.Close()
-            ' Only these four values of TextBox3 start wuapp.exe. Any other value, including an
+            ' Only these five values of TextBox3 start wuapp.exe. Any other value, including an
             ' empty box, opens the Settings page by URI.
             If TextBox3.Text = "7600" Then
                 Process.Start("wuapp.exe")
@@ -63,7 +63,7 @@ Partial Public Class Form1
                     If TextBox3.Text = "9600" Then
                         Process.Start("wuapp.exe")
                     Else
-                        If TextBox3.Text = "9400" Then
+                        If TextBox3.Text = "9400" OrElse TextBox3.Text = "9200" Then
                             Process.Start("wuapp.exe")
                         Else
                             Process.Start("ms-settings:windowsupdate")
