@@ -572,7 +572,7 @@ Partial Public Class Form1
     Private Sub Label223_Click(sender As Object, e As EventArgs) Handles Label223.Click
 
         Dim dsl2 As String = ReadINI("MAIN", "DSL2", TextBox2.Text)
-        If dsl2 = "c:\windows\system32\dfrgui.exe" Then
+        If String.Equals(dsl2, "c:\windows\system32\dfrgui.exe", StringComparison.OrdinalIgnoreCase) Then
             Panel36.Size = New Point(615, 51)
             Label213.Location = New Point(215, 15)
             Label219.Location = New Point(403, 15)
@@ -658,8 +658,22 @@ Partial Public Class Form1
         Dim ImageURL28 As String = TextBox23.Text
         Dim ImageLocation28 As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\" & TextBox24.Text
         AddHandler webClient.DownloadProgressChanged, AddressOf Download_ProgressChanged7
+        AddHandler webClient.DownloadFileCompleted, AddressOf HealthCheckDownload_Completed
+        Err.Clear()
         webClient.DownloadFileAsync(New Uri(ImageURL28), ImageLocation28)
-        Timer29.Enabled = True
+        If Err.Number = 0 Then
+            Timer29.Enabled = True
+        Else
+            Button80.Text = "Windows® 11 Sytem requirements"
+            MessageBox.Show("An error occured trying to download Windows® 11 Sytem requirements, Please try again.", "BriroVel")
+        End If
+    End Sub
+    Private Sub HealthCheckDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing Then
+            Timer29.Enabled = False
+            Button80.Text = "Windows® 11 Sytem requirements"
+            MessageBox.Show("An error occured trying to download Windows® 11 Sytem requirements, Please try again.", "BriroVel")
+        End If
     End Sub
 
 
