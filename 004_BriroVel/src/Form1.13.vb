@@ -567,14 +567,14 @@ Partial Public Class Form1
 
     Private Sub Button19_Click(sender As Object, e As EventArgs) Handles Button19.Click
         Try
-            My.Computer.FileSystem.CreateDirectory(Environ("USERPROFILE") & "\desktop\Driver_Backup\")
+            My.Computer.FileSystem.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Driver_Backup\")
 
 
             Dim processRec As New Process
             processRec.StartInfo.FileName = "c:\windows\system32\cmd.exe"
             ' The export runs elevated in its own console, which /c closes when it is done. The
             ' message below is shown right after launch, before any driver has been copied.
-            processRec.StartInfo.Arguments = "/c Dism.exe /online /export-driver /destination:" & Environ("USERPROFILE") & "\desktop\Driver_Backup"
+            processRec.StartInfo.Arguments = "/c Dism.exe /online /export-driver /destination:" & Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Driver_Backup"
             processRec.StartInfo.Verb = "runas"
             processRec.StartInfo.UseShellExecute = True
             processRec.Start()
@@ -677,6 +677,7 @@ Partial Public Class Form1
         Dim fileName As String = (Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\procexp.exe.exe")
         Dim myWebClient As New WebClient()
         AddHandler myWebClient.DownloadProgressChanged, AddressOf Download_ProgressChanged9
+        AddHandler myWebClient.DownloadFileCompleted, AddressOf ProcessExplorer_DownloadCompleted
         ProgressBar11.Value = 0
         myWebClient.DownloadFileAsync(New Uri(remoteUri), fileName)
         Timer40.Enabled = True
@@ -690,7 +691,16 @@ Partial Public Class Form1
                 Button106.Text = "Process Explorer"
                 Process.Start("" & (Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\procexp.exe.exe" & ""))
             Catch ex As Exception
+                MessageBox.Show("An error occured trying to run Process Explorer, Please download it again.", "BriroVel")
             End Try
+        End If
+    End Sub
+
+    Private Sub ProcessExplorer_DownloadCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer40.Enabled = False
+            Button106.Text = "Process Explorer"
+            MessageBox.Show("An error occured while downloading Process Explorer, Please try again.", "BriroVel")
         End If
     End Sub
 
