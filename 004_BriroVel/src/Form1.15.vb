@@ -621,10 +621,10 @@ Partial Public Class Form1
             ' This reads the same DSL2 key as above. It decides whether the extra defragmenter
             ' button is needed.
             Dim DSL3 As String = ReadINI("MAIN", "DSL2", TextBox2.Text)
-            ' The comparisons are exact and case-sensitive. Only these listed spellings of the
-            ' built-in defragmenter's path collapse the row; any other casing, another path, or
-            ' "None" falls to the Else and shows Button114.
-            If DSL3 = "c:\windows\system32\dfrgui.exe" Then
+            ' The built-in defragmenter's full path matches in any capitalisation; the bare file
+            ' name matches only as spelled here. Another path or "None" falls to the Else and
+            ' shows Button114.
+            If String.Equals(DSL3, "c:\windows\system32\dfrgui.exe", StringComparison.OrdinalIgnoreCase) Then
                 ' Compact layout: the row shrinks to 51 pixels high and the labels move up to y
                 ' 15, because Button114 is hidden.
                 Panel36.Size = New Size(615, 51)
