@@ -93,7 +93,7 @@ Partial Public Class Form1
                 Button118.Text = "Network Share"
                 Process.Start(Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\NetworkShare.exe")
             Catch ex As Exception
-
+                MessageBox.Show("Unable to open NetworkShare.exe.", "BriroVel")
             End Try
         End If
     End Sub
