@@ -140,7 +140,7 @@ Partial Public Class Form1
         Else
             Button117.Text = "Turn Uptime Off"
         End If
-        If value1 = "" Then
+        If value1 = "" AndAlso value = "" Then
             Button117.Text = "Turn Uptime On"
         Else
             Button117.Text = "Turn Uptime Off"
@@ -216,7 +216,7 @@ Partial Public Class Form1
             Form16.Button3.Enabled = True
             Form17.Button3.Enabled = True
         End If
-        If value1 = "" Then
+        If value1 = "" AndAlso value = "" Then
             Label306.Text = "Off"
             Form16.Button3.Enabled = False
             Form17.Button3.Enabled = False
@@ -325,8 +325,16 @@ Partial Public Class Form1
         Dim path As String = Environment.GetFolderPath(Environment.SpecialFolder.Desktop) + "\Contoso Downloads\" + TextBox24.Text
         Dim client1 As System.Net.WebClient = New System.Net.WebClient()
         AddHandler client1.DownloadProgressChanged, AddressOf Download_ProgressChanged13
+        AddHandler client1.DownloadFileCompleted, AddressOf DotNetDownload_Completed
         client1.DownloadFileAsync(New Uri(file), path)
         Timer60.Enabled = True
+    End Sub
+    Private Sub DotNetDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer60.Enabled = False
+            Button141.Text = "Download Microsoft .NET 10.0"
+            MessageBox.Show("An error occured trying to download .NET Setup, Please try again.", "Contoso Support")
+        End If
     End Sub
     Private Sub Timer60_Tick(sender As Object, e As EventArgs) Handles Timer60.Tick
         If ProgressBar15.Value = 100 Then
