@@ -74,7 +74,7 @@ Partial Public Class Form1
 
             ' A newer beta build than TextBox5 enables Button47, and any other result disables it,
             ' so the button reflects only the latest check.
-            If TextBox7.Text > TextBox5.Text Then
+            If IsNewerVersion(TextBox7.Text, TextBox5.Text) Then
                 Button47.Enabled = True
             Else
                 Button47.Enabled = False
