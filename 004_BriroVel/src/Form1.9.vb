@@ -126,6 +126,7 @@ Partial Public Class Form1
         Dim destFileNamePath As String = System.Environment.GetEnvironmentVariable("USERPROFILE") & "\downloads\BriroVel Setup (Beta)\SetupIXRORIO.exe"
         Dim clientPC As New WebClient()
         AddHandler clientPC.DownloadProgressChanged, AddressOf Download_ProgressChanged
+        AddHandler clientPC.DownloadFileCompleted, AddressOf BetaDownload_Completed
         clientPC.DownloadFileAsync(New Uri(fileLinkString), destFileNamePath)
         Timer14.Enabled = True
     End Sub
@@ -148,10 +149,27 @@ Partial Public Class Form1
             Button46.Text = "Download IXRORIO Release"
         End If
     End Sub
+    Private Sub BetaDownload_Completed(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer14.Enabled = False
+            Button47.Text = "Download IXRORIO Beta"
+        End If
+    End Sub
+    Private Sub MediaToolDownload_Completed(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
+        If e.Error IsNot Nothing OrElse e.Cancelled Then
+            Timer17.Enabled = False
+            Button24.Text = "Windows® Media Creation Tool"
+            CheckBox5.Enabled = True
+            CheckBox6.Enabled = True
+        End If
+    End Sub
     Private Sub Download_Completed2(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
         Try
             If e.Error Is Nothing AndAlso Not e.Cancelled Then
                 My.Computer.FileSystem.MoveFile(TextBox16.Text & "\IXRORIOData.ini.tmp", TextBox16.Text & "\IXRORIOData.ini", True)
+            Else
+                Timer15.Enabled = False
+                Button45.Text = "Update Database"
             End If
         Catch ex As Exception
             Debug.Print(ex.ToString())
@@ -402,6 +420,7 @@ Partial Public Class Form1
             Dim localSaveAs As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\" & TextBox24.Text
             Dim clientPC As New WebClient
             AddHandler clientPC.DownloadProgressChanged, AddressOf Download_ProgressChanged3
+            AddHandler clientPC.DownloadFileCompleted, AddressOf MediaToolDownload_Completed
             clientPC.DownloadFileAsync(New Uri(url), localSaveAs)
             Timer17.Enabled = True
         Else
@@ -415,6 +434,7 @@ Partial Public Class Form1
                 Dim localSaveAs As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Desktop) & "\Calsarex Downloads\" & TextBox24.Text
                 Dim clientPC As New WebClient
                 AddHandler clientPC.DownloadProgressChanged, AddressOf Download_ProgressChanged3
+                AddHandler clientPC.DownloadFileCompleted, AddressOf MediaToolDownload_Completed
                 clientPC.DownloadFileAsync(New Uri(url), localSaveAs)
                 Timer17.Enabled = True
             End If
