@@ -290,6 +290,8 @@ Public Class Form11
             Return
         End If
 
+        ' FAT32 holds no file of 4 GiB or more, so the fill is spread over numbered files.
+        Dim fillFiles As New List(Of String)
         Try
             Dim drive As New DriveInfo(selectedDrive)
             ' The buffer runs from index 0 to chunkSize - 1, so its length equals chunkSize, which
@@ -300,6 +302,7 @@ Public Class Form11
             Dim minFreeSpace As Long = 500 * 1024 * 1024 ' Leave 500 MB free
             ' The fill file sits at the drive root, e.g. "D:\Calsarex_Cleaning.tmp".
             Dim tempFile As String = $"{selectedDrive}\Calsarex_Cleaning.tmp"
+            fillFiles.Add(tempFile)
             Dim rng As New RNGCryptoServiceProvider()
             Dim randomBytes(chunkSize - 1) As Byte
             Dim startTime As DateTime = DateTime.Now
@@ -308,7 +311,8 @@ Public Class Form11
             Dim initialFreeSpace As Long = Math.Max(drive.AvailableFreeSpace - minFreeSpace, 1)
 
             ' FileMode.Create truncates a fill file with the same name if one already exists.
-            Using fs As New FileStream(tempFile, FileMode.Create, FileAccess.Write)
+            Dim fs As New FileStream(tempFile, FileMode.Create, FileAccess.Write)
+            Try
                 While True
                     ' cancelFlag is set by the Cancel button and by closing the form, and both
                     ' only reach here through DoEvents. Stopping lets the current chunk finish,
@@ -325,6 +329,14 @@ Public Class Form11
 
                     ' Write random data
                     rng.GetBytes(randomBytes)
+                    ' The next chunk goes to a new file, e.g. "D:\Calsarex_Cleaning1.tmp", once it
+                    ' would take this one past FAT32's largest file.
+                    If fs.Position + chunkSize > UInteger.MaxValue Then
+                        fs.Dispose()
+                        tempFile = $"{selectedDrive}\Calsarex_Cleaning{fillFiles.Count}.tmp"
+                        fillFiles.Add(tempFile)
+                        fs = New FileStream(tempFile, FileMode.Create, FileAccess.Write)
+                    End If
                     fs.Write(randomBytes, 0, randomBytes.Length)
                     totalBytesWritten += chunkSize
 
@@ -359,10 +371,14 @@ Public Class Form11
                     ' and lets a Cancel click or form close set cancelFlag before the next pass.
                     Application.DoEvents()
                 End While
-            End Using
+            Finally
+                fs.Dispose()
+            End Try
 
             ' Clean up
-            If File.Exists(tempFile) Then File.Delete(tempFile)
+            For Each fillFile In fillFiles
+                If File.Exists(fillFile) Then File.Delete(fillFile)
+            Next
 
             ' Final status update
             If Not cancelFlag Then
@@ -372,7 +388,9 @@ Public Class Form11
 
         Catch ex As Exception
             Try
-                If File.Exists($"{selectedDrive}\Calsarex_Cleaning.tmp") Then File.Delete($"{selectedDrive}\Calsarex_Cleaning.tmp")
+                For Each fillFile In fillFiles
+                    If File.Exists(fillFile) Then File.Delete(fillFile)
+                Next
             Catch
             End Try
             MessageBox.Show("Error Erasing Drive", "BriroVel", MessageBoxButtons.OK, MessageBoxIcon.Information)
