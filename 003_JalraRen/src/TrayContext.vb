@@ -341,7 +341,7 @@ Friend NotInheritable Class UpkeepMenu
     Friend ReadOnly Item As ToolStripMenuItem
 
     Private Shared ReadOnly Tasks As UpkeepStore.UpkeepTask() =
-    {New UpkeepStore.UpkeepTask("MSUD", "Windows Update", 8), New UpkeepStore.UpkeepTask("SOFTWAREUPGRADE", "Software Upgrades", 8), New UpkeepStore.UpkeepTask("CLEANER", "Disk Cleanup", 16), New UpkeepStore.UpkeepTask("MSSTORE", "Microsoft Store", 8), New UpkeepStore.UpkeepTask("DEFRAG", "Defrag", 16), New UpkeepStore.UpkeepTask("SECURITY", "Security Scan", 8)}
+    {New UpkeepStore.UpkeepTask("MSUD", "Windows Update", 8), New UpkeepStore.UpkeepTask("SOFTWAREUPGRADE", "Software Upgrades", 8), New UpkeepStore.UpkeepTask("CLEANER", "Disk Cleanup", 16), New UpkeepStore.UpkeepTask("MSSTORE", "Microsoft Store", 8), New UpkeepStore.UpkeepTask("DEFRAG", "Defrag", 16), New UpkeepStore.UpkeepTask("SECURITY", "Security Scan", 16)}
 
     Friend Sub New()
         Item = New ToolStripMenuItem("System Upkeep")
