@@ -200,6 +200,12 @@ Public Class ToolboxJobTests
                         Assert.Equal("Found in 1,000,000 known breaches — do not use this password.", check("letmein"))
                         Assert.Equal("GET /api.pwnedpasswords.com/range/B7A87", File.ReadAllLines(requests).Last())
                         Assert.Equal("Not found in any known breach.", check("Vq7!rPz2#Lm9wX"))
+                        ' A reply that comes after the password changed is not shown against the new one.
+                        form.TextPassword.Text = "letmein"
+                        form.ButtonBreachCheck.PerformClick()
+                        form.TextPassword.Text = "Vq7!rPz2#Lm9wX"
+                        Pump(Function() form.ButtonBreachCheck.Enabled)
+                        Assert.Equal("", form.LabelBreachResult.Text)
                         Dim asked = File.ReadAllLines(requests).Length
                         Assert.Equal("", check(""))
                         Assert.Equal(asked, File.ReadAllLines(requests).Length)

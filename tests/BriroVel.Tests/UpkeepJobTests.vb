@@ -99,7 +99,10 @@ Public Class UpkeepJobTests
     <Fact>
     Public Sub SecurityOpensTheChosenScanner()
         Config.WriteValue("MAIN", "AVL2", "")
+        AppSettings.SetUpkeepLastRun("SECURITY", Date.Today.AddDays(-10))
         InUpkeep(Sub(window, view)
+                     ' Recommended twice a month: red only from day 16.
+                     Assert.NotEqual(Color.Red, view.RowSecurity.BackColor)
                      Click(view.ButtonRunSecurity)
                      Assert.NotNull(Stand.WaitForCall("explorer windowsdefender:"))
                      Assert.Equal("Last Run: Today", view.LabelLastSecurity.Text)
@@ -370,6 +373,11 @@ Public Class UpkeepJobTests
                      RowMenu(table, 0, "Hide from updates")
                      Assert.Equal("Available updates: 1 — 1 hidden", count.Text)
                      Assert.Equal("Mozilla.Firefox", Config.ReadValue("WINGET", "HIDDEN", ""))
+                     ' Leaving the optional list keeps the hidden one out of the count.
+                     Dim optionalList = Stand.Find(Of CheckBox)(form, "Optional list")
+                     optionalList.Checked = True
+                     optionalList.Checked = False
+                     Assert.Equal("Available updates: 1 — 1 hidden", count.Text)
                      Stand.Find(Of CheckBox)(form, "Show hidden").Checked = True
                      RowMenu(table, 0, "Show in updates again")
                      Assert.Equal("Available updates: 2", count.Text)
@@ -391,7 +399,7 @@ Public Class UpkeepJobTests
                      Assert.NotNull(Stand.WaitForCall("winget install --id 9NKSQGP7F2NH --source msstore --silent"))
 
                      search.Text = ""
-                     Stand.Find(Of CheckBox)(form, "Optional list").Checked = True
+                     optionalList.Checked = True
                      Assert.Equal(16, table.Rows.Count)
                      Raise(table, "OnCellDoubleClick", New DataGridViewCellEventArgs(1, 9))
                      Assert.NotNull(Stand.WaitForCall("winget install --id VideoLAN.VLC --source winget --silent"))

@@ -143,6 +143,10 @@ Public Class WindowJobTests
                 Directory.CreateDirectory(downloads)
                 window.WindowState = FormWindowState.Normal
                 window.Size = New Size(900, 640)
+                ' The cards keep their heights and the page scrolls to them.
+                Dim home = View(Of BriroVel.HomeView)(window)
+                Assert.True(Pump(Function() home.RootLayout.Height > home.ClientSize.Height))
+                Assert.True(home.VerticalScroll.Visible)
                 window.MenuFileExit.PerformClick()
                 Assert.True(window.IsDisposed OrElse Not window.Visible)
             End Sub)

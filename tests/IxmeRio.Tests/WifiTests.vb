@@ -17,6 +17,8 @@ Public Class WifiTests
 
                     Environment.SetEnvironmentVariable("CALSAREX_SERVER", server)
                     Stand.Find(Of Button)(wifi, "Check Again").PerformClick()
+                    ' Next waits while the check runs.
+                    Assert.False(Stand.Find(Of Button)(window, "Next").Enabled)
                     Assert.True(Pump(Function() Stand.AllText(wifi).Contains("Great news — your device is online!")))
                     Assert.False(Stand.Find(Of Button)(wifi, "Open Wi-Fi List").Visible)
                 End Sub)
