@@ -293,16 +293,16 @@ Friend Class ContactUsView
         Dim buttons() As Button = {ButtonContactForm, ButtonSendFile, ButtonGoogleReview}
         ' Stacked buttons are 34 Classic units tall and 180 wide; only the chosen width is scaled
         ' below, so both widths are Classic units.
-        Dim buttonHeight As Integer = Dp(If(stacked, BaseButtonHeight - 2, BaseButtonHeight))
+        Dim buttonHeight As Integer = Dp(If(stacked, StackedButtonHeight, BaseButtonHeight))
         Dim buttonGap As Integer = Dp(BaseButtonGap)
-        Dim buttonWidth As Integer = If(stacked, 180, BaseButtonWidth)
+        Dim buttonWidth As Integer = If(stacked, StackedButtonWidth, BaseButtonWidth)
         ' Buttons never exceed the cell, and Max(0) keeps them from starting left of the panel.
         Dim width As Integer = Math.Min(Dp(buttonWidth), cellWidth)
-        Dim leftButtn As Integer = Math.Max(0, (cellWidth - width) \ 2)
+        Dim buttonLeft As Integer = Math.Max(0, (cellWidth - width) \ 2)
 
         Dim y As Integer = 0
         For Each button In buttons
-            button.SetBounds(leftButtn, y, width, buttonHeight)
+            button.SetBounds(buttonLeft, y, width, buttonHeight)
             y += buttonHeight + buttonGap
         Next
 

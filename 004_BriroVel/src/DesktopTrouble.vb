@@ -93,11 +93,11 @@ Friend Module DesktopTrouble
         ' A full stop before a line break wins over one before a space. The not-installed message
         ' therefore keeps two sentences, since its first full stop before a line break follows
         ' "folder down.".
-        Dim stop1 As Integer = full.IndexOf("." & vbCrLf, StringComparison.Ordinal)
-        If stop1 < 0 Then stop1 = full.IndexOf(". ", StringComparison.Ordinal)
+        Dim fullStop As Integer = full.IndexOf("." & vbCrLf, StringComparison.Ordinal)
+        If fullStop < 0 Then fullStop = full.IndexOf(". ", StringComparison.Ordinal)
         ' The full stop is kept. A stop at position 0 counts as none, and the whole text is
         ' returned.
-        If stop1 > 0 Then Return full.Substring(0, stop1 + 1)
+        If fullStop > 0 Then Return full.Substring(0, fullStop + 1)
         Return full
     End Function
 

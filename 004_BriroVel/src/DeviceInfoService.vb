@@ -669,7 +669,7 @@ Friend Module DeviceInfoService
         ' Get-BitLockerVolume answers, otherwise "SHELL|" plus the shell's BitLocker
         ' protection value, otherwise an empty state. ParseEncryptionState depends on exactly
         ' this shape.
-        Dim picoshell = "$ErrorActionPreference='SilentlyContinue'; " &
+        Dim script = "$ErrorActionPreference='SilentlyContinue'; " &
             "$out=@(); " &
             "foreach($d in [System.IO.DriveInfo]::GetDrives()) { " &
             "if ($d.DriveType -ne 'Fixed') { continue }; " &
@@ -682,7 +682,7 @@ Friend Module DeviceInfoService
             "$out | ConvertTo-Json -Compress"
 
         Try
-            Dim result = Await ProcessRunner.RunPowerShellAsync(picoshell).ConfigureAwait(False)
+            Dim result = Await ProcessRunner.RunPowerShellAsync(script).ConfigureAwait(False)
             Dim json = result.StandardOutput.Trim()
             ' Blank output gives an empty map, so every drive keeps Unknown encryption.
             If json.Length = 0 Then Return states
@@ -1270,7 +1270,7 @@ Friend Module DeviceInfoService
                 status.Enabled = If(realTimeText.Length > 0, realTimeProtectionEnabled, antivirusEnabled)
                 ' A missing signature age counts as up to date. Otherwise age 7 is up to date
                 ' and age 8 is not.
-                status.UpToDate = Not hasSignatureAge OrElse signatureAge <= 7
+                status.UpToDate = Not hasSignatureAge OrElse signatureAge <= DefinitionStaleDays
             End Using
         Catch ex As Exception
         End Try

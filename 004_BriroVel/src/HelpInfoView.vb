@@ -722,13 +722,13 @@ Friend Partial Class HelpInfoView
 
         Dim folder = SystemToolsService.BetaDownloadFolder
         Dim installer = System.IO.Path.Combine(folder, "SetupIXRORIO.exe")
-        Dim oops As Exception = Nothing
+        Dim folderError As Exception = Nothing
         Try
             System.IO.Directory.CreateDirectory(folder)
         Catch ex As Exception
-            oops = ex
+            folderError = ex
         End Try
-        If oops IsNot Nothing Then
+        If folderError IsNot Nothing Then
             MessageBox.Show(Me, "The download folder could not be created on the desktop.", "Download Beta",
                             MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
@@ -766,14 +766,14 @@ Friend Partial Class HelpInfoView
             SystemToolsService.RemoveBetaDownloadFolder()
             Return
         End If
-        Dim oops2 As Exception = Nothing
+        Dim launchError As Exception = Nothing
         Try
             ' The installer runs silently and is asked to launch the app when done.
             ProcessRunner.LaunchTool(installer, "/silent", "/LAUNCH=1")
         Catch ex As Exception
-            oops2 = ex
+            launchError = ex
         End Try
-        If oops2 IsNot Nothing Then
+        If launchError IsNot Nothing Then
             MessageBox.Show(Me, "The beta installer could not be started.", "Install Beta", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return
         End If

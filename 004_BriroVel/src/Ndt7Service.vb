@@ -37,7 +37,7 @@ Module Ndt7Service
     ' from the measurement. Reports the running rate on `progress`.
     Friend Async Function MeasureDownloadAsync(
         target As Ndt7Target,
-        progress As IProgress(Of (Text As String, NiusPerSec As Double)),
+        progress As IProgress(Of (Text As String, BytesPerSecond As Double)),
         token As Threading.CancellationToken) As Task(Of Double)
 
         ' -1 means no measurement, the same as when no data arrives.
@@ -114,7 +114,7 @@ Module Ndt7Service
     ' until the leg elapses.
     Friend Async Function MeasureUploadAsync(
         target As Ndt7Target,
-        progress As IProgress(Of (Text As String, NiusPerSec As Double)),
+        progress As IProgress(Of (Text As String, BytesPerSecond As Double)),
         token As Threading.CancellationToken) As Task(Of Double)
 
         If target Is Nothing OrElse target.UploadUrl.Length = 0 Then Return -1

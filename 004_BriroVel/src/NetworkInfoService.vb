@@ -157,7 +157,7 @@ Module NetworkInfoService
         Dim snapshot = New TrafficCounters With {.Taken = Date.UtcNow}
         Try
             Dim chosen As NetworkInterface = Nothing
-            Dim chosenGrabsTheInternet As Boolean = False
+            Dim chosenHasGateway As Boolean = False
             For Each ni In NetworkInterface.GetAllNetworkInterfaces()
                 If ni.OperationalStatus <> OperationalStatus.Up Then Continue For
                 If ni.NetworkInterfaceType = NetworkInterfaceType.Loopback _
@@ -168,18 +168,18 @@ Module NetworkInfoService
                     If addrEntry.Address.AddressFamily = AddressFamily.InterNetwork Then hasIpAddress = True : Exit For
                 Next
                 If Not hasIpAddress Then Continue For
-                Dim hasTheKey As Boolean = False
+                Dim hasGateway As Boolean = False
                 For Each gw In props.GatewayAddresses
                     If gw.Address.AddressFamily = AddressFamily.InterNetwork _
-                    AndAlso Not gw.Address.Equals(IPAddress.Any) Then hasTheKey = True : Exit For
+                    AndAlso Not gw.Address.Equals(IPAddress.Any) Then hasGateway = True : Exit For
                 Next
                 ' take the first eligible interface, replacing it only by the first one that has a
                 ' gateway when the current choice has none
                 If chosen Is Nothing OrElse
-                   (hasTheKey AndAlso Not chosenGrabsTheInternet) Then
+                   (hasGateway AndAlso Not chosenHasGateway) Then
                     ' Once the chosen interface has a gateway it is never replaced, so the first
                     ' interface with a gateway wins.
-                    chosen = ni : chosenGrabsTheInternet = hasTheKey
+                    chosen = ni : chosenHasGateway = hasGateway
                 End If
             Next
             If chosen Is Nothing Then Return snapshot ' no connection (yet): found = False
@@ -498,8 +498,7 @@ Module NetworkInfoService
                 sent += CLng(entry.BytesSent)
                 received += CLng(entry.BytesReceived)
             Next
-            Dim usage As New DataUsage With {.Found = True, .BytesSent = sent, .BytesReceived = received}
-            Return usage
+            Return New DataUsage With {.Found = True, .BytesSent = sent, .BytesReceived = received}
         Catch ex As Exception
             Return New DataUsage()
         End Try

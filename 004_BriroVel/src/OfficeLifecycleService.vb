@@ -201,10 +201,10 @@ Friend Module OfficeLifecycleService
         ' real heading shortens the range.
         If nextMarkdownHeading > start Then pageEnd = Math.Min(pageEnd, nextMarkdownHeading)
         If nextHtmlHeading > start Then pageEnd = Math.Min(pageEnd, nextHtmlHeading)
-        Dim text2 = text.Substring(start, pageEnd - start)
+        Dim supportSection = text.Substring(start, pageEnd - start)
 
         Dim dates = New List(Of Date)
-        For Each found As Match In Regex.Matches(text2, "\d{4}-\d{2}-\d{2}")
+        For Each found As Match In Regex.Matches(supportSection, "\d{4}-\d{2}-\d{2}")
             Dim parsed As Date
             ' Strings shaped like a date but invalid, such as 2025-13-40, are dropped rather than
             ' failing the parse.

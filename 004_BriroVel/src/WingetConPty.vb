@@ -198,7 +198,7 @@ Private Sub ReadLoop(hRead As IntPtr, onProgress As Action(Of Integer), onPhase 
                     If onLog IsNot Nothing Then
                         ' Posts the pending line only if it is non-blank and differs from the
                         ' last line posted.
-                        Dim ondLine As Action = Sub()
+                        Dim postLine As Action = Sub()
                                                     Dim lineText As String = lineBuf.ToString().Trim()
                                                     lineBuf.Clear()
                                                     If lineText.Length > 0 AndAlso lineText <> lastAnchored Then
@@ -214,7 +214,7 @@ Private Sub ReadLoop(hRead As IntPtr, onProgress As Action(Of Integer), onPhase 
                             If prevCr Then
                                 prevCr = False
                                 If ch = ChrW(10) Then
-                                    ondLine()
+                                    postLine()
                                     Continue For
                                 Else
                                     lineBuf.Clear()
@@ -223,7 +223,7 @@ Private Sub ReadLoop(hRead As IntPtr, onProgress As Action(Of Integer), onPhase 
                             If ch = ChrW(13) Then
                                 prevCr = True
                             ElseIf ch = ChrW(10) Then
-                                ondLine()
+                                postLine()
                             Else
                                 lineBuf.Append(ch)
                             End If
