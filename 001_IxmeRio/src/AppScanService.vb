@@ -167,13 +167,13 @@ Friend Module AppScanService
                            ' used instead.
                            Dim cleaners = FindExecutables(CleanupExecutables, progress)
                            Report(progress, ScanField.DiskUtility,
-                                  If(cleaners.Count = 0, "ms-settings:storagesense", cleaners(0)), cleaners)
+                                  If(cleaners.Count = 0, SetupSettings.DefaultDiskUtility, cleaners(0)), cleaners)
 
                            Dim defragTool = FindExecutable(DefragExecutables, progress)
-                           Report(progress, ScanField.Defrag, If(String.IsNullOrEmpty(defragTool), "dfrgui.exe", defragTool))
+                           Report(progress, ScanField.Defrag, If(String.IsNullOrEmpty(defragTool), SetupSettings.DefaultDefrag, defragTool))
 
                            Dim securityCenter = FindExecutable(SecurityExecutables, progress)
-                           Report(progress, ScanField.Security, If(String.IsNullOrEmpty(securityCenter), "windowsdefender:", securityCenter))
+                           Report(progress, ScanField.Security, If(String.IsNullOrEmpty(securityCenter), SetupSettings.DefaultSecurity, securityCenter))
                        End Sub).ConfigureAwait(False)
         ' The reports go to the caller's thread as posts. When the scan is over before the caller
         ' comes to its Await, that Await would go on at once, ahead of them; yielding queues the

@@ -11,7 +11,7 @@ Friend Module AppSettings
     ' Warranty expiration is stored under WDATE.
     Friend Property WarrantyExpiration As Date?
         Get
-            Dim raw As String = SetupSettings.Read("WDATE", "")
+            Dim raw As String = SetupSettings.Read(SetupSettings.WarrantyDateKey, "")
             If raw.Length = 0 Then Return Nothing
             Dim parsed As Date
             ' Parsing follows the current culture; an unparsable value reads as no date, and the
@@ -24,7 +24,7 @@ Friend Module AppSettings
                 SetupSettings.WriteWarrantyDate(value.Value.Date)
             Else
                 ' Clearing stores an empty string, which the getter reads back as no date.
-                SetupSettings.Write("WDATE", "")
+                SetupSettings.Write(SetupSettings.WarrantyDateKey, "")
             End If
         End Set
     End Property

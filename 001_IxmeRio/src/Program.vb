@@ -52,8 +52,8 @@ Friend Module Program
                     If other.Id = current.Id Then Continue For
                     ' A process still starting, with no main window yet, is skipped.
                     If other.MainWindowHandle = IntPtr.Zero Then Continue For
-                    ' 9 restores the window if minimized before it is brought to the front.
-                    NativeMethods.ShowWindow(other.MainWindowHandle, 9)
+                    ' RestoreWindow restores the window if minimized before it is brought to the front.
+                    NativeMethods.ShowWindow(other.MainWindowHandle, NativeMethods.RestoreWindow)
                     NativeMethods.SetForegroundWindow(other.MainWindowHandle)
                     Return
                 Finally

@@ -119,9 +119,9 @@ Friend Class UpkeepStep
         ' so edits survive moving back and forth, but all three are then replaced from
         ' settings. Each Read's second argument matches the Set Defaults value.
         If _diskBox.Text.Length = 0 Then
-            _diskBox.Text = SetupSettings.Read("DUL2", "ms-settings:storagesense")
-            _defragBox.Text = SetupSettings.Read("DSL2", "dfrgui.exe")
-            _securityBox.Text = SetupSettings.Read("AVL2", "windowsdefender:")
+            _diskBox.Text = SetupSettings.Read(SetupSettings.DiskUtilityKey, SetupSettings.DefaultDiskUtility)
+            _defragBox.Text = SetupSettings.Read(SetupSettings.DefragKey, SetupSettings.DefaultDefrag)
+            _securityBox.Text = SetupSettings.Read(SetupSettings.SecurityKey, SetupSettings.DefaultSecurity)
         End If
     End Sub
 
@@ -195,9 +195,9 @@ Friend Class UpkeepStep
     End Sub
 
     Private Sub ApplyDefaults()
-        If AskDefault("Set Disk Utility Default Location?") Then _diskBox.Text = "ms-settings:storagesense"
-        If AskDefault("Set Disk Defragment Default Location?") Then _defragBox.Text = "dfrgui.exe"
-        If AskDefault("Set Security Location Default Location?") Then _securityBox.Text = "windowsdefender:"
+        If AskDefault("Set Disk Utility Default Location?") Then _diskBox.Text = SetupSettings.DefaultDiskUtility
+        If AskDefault("Set Disk Defragment Default Location?") Then _defragBox.Text = SetupSettings.DefaultDefrag
+        If AskDefault("Set Security Location Default Location?") Then _securityBox.Text = SetupSettings.DefaultSecurity
     End Sub
 
     Private Function AskDefault(prompt As String) As Boolean
@@ -213,7 +213,7 @@ Friend Class UpkeepStep
         ' empty string, replacing any earlier list.
         _extraCleaners = If(found, New List(Of String)).Skip(1).
             Where(Function(entry) Not String.IsNullOrWhiteSpace(entry)).ToList()
-        SetupSettings.Write("DUL2ALT", String.Join("|", _extraCleaners))
+        SetupSettings.Write(SetupSettings.DiskUtilityAlternatesKey, String.Join("|", _extraCleaners))
     End Sub
 
     ''' <summary>Explains what the other disk cleaners are for.</summary>
@@ -227,9 +227,9 @@ Friend Class UpkeepStep
     Friend Overrides Function OnStepLeaving() As Boolean
         ' Values are stored trimmed but unchecked, so an empty field is stored as empty and
         ' leaving is never refused.
-        SetupSettings.Write("DUL2", _diskBox.Text.Trim())
-        SetupSettings.Write("DSL2", _defragBox.Text.Trim())
-        SetupSettings.Write("AVL2", _securityBox.Text.Trim())
+        SetupSettings.Write(SetupSettings.DiskUtilityKey, _diskBox.Text.Trim())
+        SetupSettings.Write(SetupSettings.DefragKey, _defragBox.Text.Trim())
+        SetupSettings.Write(SetupSettings.SecurityKey, _securityBox.Text.Trim())
         Return True
     End Function
 

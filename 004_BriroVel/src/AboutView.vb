@@ -302,7 +302,7 @@ Partial Friend Class AboutView
         _values(0).Text = "BriroVel"
         _values(1).Text = VersionDisplay()
         _values(2).Text = InstalledOn()
-        _values(3).Text = RuntimeRequirement
+        _values(RuntimeRow).Text = RuntimeRequirement
     End Sub
 
     Private Shared Function VersionDisplay() As String

@@ -129,7 +129,7 @@ Partial Friend Class CloudflareDnsForm
         }
         AddHandler readMore.Click, Sub()
                                        Try
-                                           ProcessRunner.OpenUrl("https://developers.cloudflare.com/1.1.1.1/setting-up-1.1.1.1/windows")
+                                           ProcessRunner.OpenUrl(DnsService.SetupHelpUrl)
                                        Catch ex As Exception
                                            _status.Text = "That page could not be opened."
                                        End Try

@@ -163,19 +163,19 @@ Partial Class NetworkInfoForm
 
         ' The count only appears past five rows, formatted with separators, e.g. "View all 1,204
         ' apps".
-        Me.LinkUsageAllApps.Text = If(rows.Count > 5, "View all " & rows.Count.ToString("N0") & " apps", "View all apps")
+        Me.LinkUsageAllApps.Text = If(rows.Count > UsageRowCount, "View all " & rows.Count.ToString("N0") & " apps", "View all apps")
         Me.LinkUsageAllApps.Visible = rows.Count > 0
 
         ' The first row sets MaxBytes here, so rows are taken as arriving largest first. The live
         ' list uses the sum of all rows instead.
         usages.MaxBytes = If(rows.Count > 0, rows(0).TotalBytes, 0L)
-        Me.ListUsagePast.SetRows(rows.Take(5).Select(AddressOf usages.ToRow))
+        Me.ListUsagePast.SetRows(rows.Take(UsageRowCount).Select(AddressOf usages.ToRow))
         Me.LoadUsageIcons(Me.ListUsagePast, rows)
     End Sub
 
     ' Load the icons of the five visible rows, one at a time.
     Private Async Sub LoadUsageIcons(panel As UsageListPanel, rows As List(Of NetworkInfoService.AppUsage))
-        Dim visible = rows.Take(5).ToList()
+        Dim visible = rows.Take(UsageRowCount).ToList()
         ' Index i matches the panel row because both lists take the same first five rows in the
         ' same order.
         For i = 0 To visible.Count - 1
@@ -206,7 +206,7 @@ Partial Class NetworkInfoForm
             Me.LabelUsageLiveUpdated.Text = Date.Now.ToString("h:mm:ss tt")
             Me.PositionLiveUpdatedCaption()
             live.MaxBytes = rows.Sum(Function(r) r.TotalBytes)
-            Me.ListUsageLive.SetRows(rows.Take(5).Select(AddressOf live.ToRow))
+            Me.ListUsageLive.SetRows(rows.Take(UsageRowCount).Select(AddressOf live.ToRow))
             Me.LoadUsageIcons(Me.ListUsageLive, rows)
         Finally
             Me._usageBusy = False

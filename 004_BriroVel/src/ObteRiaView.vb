@@ -133,14 +133,14 @@ Partial Friend Class ObteRiaView
         ' margin of (400 - 180) \ 2 = 110.
         Dim makeWide = Me.FlowRemoteButtons.Width < 760
         Dim makeStacked = Me.FlowRemoteButtons.Width < 504
-        Dim stretchedWidth = Math.Min(180, Math.Max(60, Me.FlowRemoteButtons.Width - 20))
+        Dim stretchedWidth = Math.Min(StackedButtonWidth, Math.Max(60, Me.FlowRemoteButtons.Width - 20))
         Dim firstVisibleButton = True
         For Each button As Control In Me.FlowRemoteButtons.Controls
             ' All four designer buttons are in this list, so the ElseIf branches below only affect
             ' other controls in the flow.
             If Array.IndexOf(RestoreSizedButtons, button.Name) >= 0 Then
                 If makeWide AndAlso makeStacked Then
-                    button.Size = New Size(stretchedWidth, 34)
+                    button.Size = New Size(stretchedWidth, StackedButtonHeight)
                     button.Margin = New Padding(Math.Max(0, (Me.FlowRemoteButtons.Width - stretchedWidth) \ 2), 3, 0, 3)
                 ElseIf makeWide Then
                     button.Size = New Size(146, 35)

@@ -82,7 +82,7 @@ Friend Class SearchBox
         Dim fieldTop As Integer = (Height - _input.Height) \ 2
         ' Leave room on the trailing edge for the clear button.
         Dim reserve As Integer = CornerRadius + IconSize + 4
-        _input.SetBounds(TextInset, Math.Max(0, fieldTop - 1),
+        _input.SetBounds(TextInset, Math.Max(0, fieldTop - TextRise),
             Math.Max(20, Width - TextInset - reserve), _input.Height)
     End Sub
 

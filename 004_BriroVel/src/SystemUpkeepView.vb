@@ -456,9 +456,9 @@ Friend Class SystemUpkeepView
         ApplyNoticeStyle()
 
         Dim actionH As Integer = buttonH
-        Dim minButtonW As Integer = Math.Min(180, Math.Max(60, rowW - 20))
+        Dim minButtonW As Integer = Math.Min(StackedButtonWidth, Math.Max(60, rowW - 20))
         Dim btnW As Integer = If(stacked, minButtonW, 146)
-        Dim btnH As Integer = If(stacked, 34, actionH)
+        Dim btnH As Integer = If(stacked, StackedButtonHeight, actionH)
         For Each actionBtn As Control In FlowActions.Controls
             actionBtn.Size = New Size(btnW, btnH)
             actionBtn.Margin = New Padding(3)

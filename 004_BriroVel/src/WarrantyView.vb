@@ -442,10 +442,10 @@ Friend Class WarrantyView
                 x += chipW + ChipGap
             Next
             chipIndex += count
-            y += ChipHeight + 8
+            y += ChipHeight + ChipGap
         End While
 
-        ' The row step above adds 8, the same as ChipGap, so this removes the trailing gap.
+        ' The row step above adds ChipGap, so this removes the trailing gap.
         Return y - ChipGap
     End Function
 
