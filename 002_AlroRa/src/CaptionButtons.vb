@@ -66,8 +66,7 @@ Friend NotInheritable Class CaptionButtons
     End Function
 
     Private Function BoxOf(index As Integer) As Rectangle
-        Dim box As New Rectangle(index * ButtonWidth, 0, ButtonWidth, ButtonHeight)
-        Return box
+        Return New Rectangle(index * ButtonWidth, 0, ButtonWidth, ButtonHeight)
     End Function
 
     Private Function IndexAt(spot As Point) As Integer

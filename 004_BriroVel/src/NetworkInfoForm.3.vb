@@ -23,7 +23,7 @@ Partial Friend Class NetworkInfoForm
 
         ' The list is sized for five rows. The card's height ends pad below the list, or below the
         ' footer when there is one.
-        list.SetBounds(pad, listTop, contentWidth, list.HeightFor(5))
+        list.SetBounds(pad, listTop, contentWidth, list.HeightFor(UsageRowCount))
         Dim bottom = list.Bottom
         If footer IsNot Nothing Then
             footer.Location = New Point(pad, list.Bottom + LogicalToDeviceUnits(8))
@@ -187,10 +187,7 @@ Partial Friend Class NetworkInfoForm
                                       icon As ServiceIcon,
                                       Optional trailing As Control = Nothing) As Integer
         ' A button takes precedence over a trailing control when both are given.
-        Dim tail As Control = If(action IsNot Nothing, DirectCast(action, Control), trailing)
-        If tail Is Nothing Then
-            Return LayoutPromptCardCore(card, title, text, Nothing, width, pad, icon)
-        End If
+        Dim tail As Control = If(action IsNot Nothing, action, trailing)
         Return LayoutPromptCardCore(card, title, text, tail, width, pad, icon)
     End Function
 

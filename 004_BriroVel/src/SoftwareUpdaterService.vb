@@ -270,7 +270,7 @@ Friend Module SoftwareUpdaterService
             handler.AutomaticDecompression = System.Net.DecompressionMethods.GZip Or System.Net.DecompressionMethods.Deflate
         Catch
         End Try
-        Return New HttpClient(CType(handler, HttpMessageHandler)) With {.Timeout = TimeSpan.FromMinutes(30)}
+        Return New HttpClient(handler) With {.Timeout = TimeSpan.FromMinutes(30)}
     End Function
 
     Friend ReadOnly Property DownloadFolder As String

@@ -1173,9 +1173,8 @@ Partial Friend Class SoftwareUpgradesForm
     ''' </summary>
     Private Function ButtonSize(target As Button, logicalWidth As Integer) As Size
         Dim textSize As Size = TextRenderer.MeasureText(target.Text, target.Font)
-        Dim deviceSize As New Size(Math.Max(LogicalToDeviceUnits(logicalWidth), textSize.Width + LogicalToDeviceUnits(24)),
+        Return New Size(Math.Max(LogicalToDeviceUnits(logicalWidth), textSize.Width + LogicalToDeviceUnits(24)),
                        Math.Max(LogicalToDeviceUnits(30), textSize.Height + LogicalToDeviceUnits(12)))
-        Return deviceSize
     End Function
 
     Private Shared Function MeasuredTextHeight(label As Control, width As Integer, minHeight As Integer) As Integer
