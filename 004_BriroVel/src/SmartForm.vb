@@ -59,10 +59,10 @@ Friend Class SmartForm
         Close()
     End Sub
 
-    'A pooled drive reads clean on its own (#210), so the form needs a way to
+    'A pooled drive reads clean on its own, so the form needs a way to
     'get at the drive it is actually asked about. The drives in the same pool
     'sit in a list; leaving the greyed, unclickable "answered for this drive"
-    'row in charge (#249) led to a window that never said which disk it showed.
+    'row in charge led to a window that never said which disk it showed.
     Private Sub BuildPoolSection()
         _poolHeading = New Label() With {.Text = "DRIVES IN THIS POOL",
                                          .Visible = False,
@@ -99,7 +99,7 @@ Friend Class SmartForm
 
     'Fill the window with what the drive reports; one with nothing to report
     'says why instead, and a drive that asked for elevation is said so it can
-    'take another reading once the app has it (#231).
+    'take another reading once the app has it.
     Private Sub ShowReport(ByVal report As SmartService.SmartReport)
         If Not report.HasData Then
             Dim why = report.Unavailable
@@ -146,7 +146,7 @@ Friend Class SmartForm
 
     'Hand the window's width to the content, stack it from the top, and grow
     'the drive list down to show every attribute at once. The whole appraisal
-    'then scrolls as one page, with the buttons kept clear at the foot (#248).
+    'then scrolls as one page, with the buttons kept clear at the foot.
     Private Sub SizeContent()
         ' Moving children and setting AutoScrollMinSize can resize PanelScroll, which raises
         ' SizeChanged and calls back in here; the flag stops that re-entry.
@@ -214,8 +214,8 @@ Friend Class SmartForm
     End Sub
 
     'Draws a section's heading label with a rule running out of it to the right,
-    'so the text leads into the line instead of floating above it. The label
-    '(#248) and the pool's own heading (#249) are each painted by the label
+    'so the text leads into the line instead of floating above it. The table's
+    'heading and the pool's own heading are each painted by the label
     'they ride on.
     Private Sub SectionHeading_Paint(sender As Object, e As PaintEventArgs)
         Dim label = TryCast(sender, Label)
@@ -423,7 +423,7 @@ Friend Class SmartForm
     End Sub
 
     'Read the selected drive; choosing another drive in the pool reads that
-    'one in the same shape (#210).
+    'one in the same shape.
     Private Async Sub LoadReport()
         ' Refresh and a change of pool selection both start a read; a second call while one is
         ' running is held and made once that read ends.
@@ -444,7 +444,7 @@ Friend Class SmartForm
             If IsDisposed Then Return
 
             'A drive that reports nothing, and didn't ask for elevation, may be
-            'a Storage Spaces pool (#210); its members settle the list, and the
+            'a Storage Spaces pool; its members settle the list, and the
             'drive selected in it is read in its place.
             If Not report.HasData AndAlso Not report.NeedsElevation AndAlso Not _membersChecked Then
                 _membersChecked = True
