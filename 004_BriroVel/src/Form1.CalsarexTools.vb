@@ -660,11 +660,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Autoruns_DownloadCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer38.Enabled = False
-            Button21.Text = "Autoruns"
-            MessageBox.Show("An error occured while downloading Autoruns, Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer38, Button21, "Autoruns", "An error occured while downloading Autoruns, Please try again.")
     End Sub
 
 
@@ -697,11 +693,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ProcessExplorer_DownloadCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer40.Enabled = False
-            Button106.Text = "Process Explorer"
-            MessageBox.Show("An error occured while downloading Process Explorer, Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer40, Button106, "Process Explorer", "An error occured while downloading Process Explorer, Please try again.")
     End Sub
 
     Private Sub CheckBox5_Click(sender As Object, e As EventArgs) Handles CheckBox5.Click

@@ -330,11 +330,7 @@ Partial Public Class Form1
         Timer60.Enabled = True
     End Sub
     Private Sub DotNetDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer60.Enabled = False
-            Button141.Text = "Download Microsoft .NET 10.0"
-            MessageBox.Show("An error occured trying to download .NET Setup, Please try again.", "Contoso Support")
-        End If
+        EndFailedDownload(e, Timer60, Button141, "Download Microsoft .NET 10.0", "An error occured trying to download .NET Setup, Please try again.", "Contoso Support")
     End Sub
     Private Sub Timer60_Tick(sender As Object, e As EventArgs) Handles Timer60.Tick
         If ProgressBar15.Value = 100 Then

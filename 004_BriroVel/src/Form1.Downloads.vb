@@ -149,16 +149,21 @@ Partial Public Class Form1
             Button46.Text = "Download IXRORIO Release"
         End If
     End Sub
+    ''' <summary>When a download failed or was cancelled, stops the timer that polls its progress,
+    ''' gives its button the caption back and, when one is given, shows the message.</summary>
+    Private Sub EndFailedDownload(e As AsyncCompletedEventArgs, poller As Timer, button As Button, caption As String,
+                                  Optional message As String = Nothing, Optional title As String = "BriroVel")
+        If e.Error Is Nothing AndAlso Not e.Cancelled Then Return
+        poller.Enabled = False
+        button.Text = caption
+        If message IsNot Nothing Then MessageBox.Show(message, title)
+    End Sub
     Private Sub BetaDownload_Completed(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer14.Enabled = False
-            Button47.Text = "Download IXRORIO Beta"
-        End If
+        EndFailedDownload(e, Timer14, Button47, "Download IXRORIO Beta")
     End Sub
     Private Sub MediaToolDownload_Completed(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
+        EndFailedDownload(e, Timer17, Button24, "Windows® Media Creation Tool")
         If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer17.Enabled = False
-            Button24.Text = "Windows® Media Creation Tool"
             CheckBox5.Enabled = True
             CheckBox6.Enabled = True
         End If

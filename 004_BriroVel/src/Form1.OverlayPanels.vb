@@ -418,11 +418,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub DesktopRestoreDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing Then
-            Timer24.Enabled = False
-            Button78.Text = "Desktop Restore Software"
-            MessageBox.Show("An error occured trying to download Desktop Restore Software, Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer24, Button78, "Desktop Restore Software", "An error occured trying to download Desktop Restore Software, Please try again.")
     End Sub
     Private Sub Timer24_Tick(sender As Object, e As EventArgs) Handles Timer24.Tick
         If ProgressBar7.Value = 100 Then
@@ -473,11 +469,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub RufusDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing Then
-            Timer26.Enabled = False
-            Button77.Text = "Rufus Software"
-            MessageBox.Show("An error occured trying to download Rufus Software, Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer26, Button77, "Rufus Software", "An error occured trying to download Rufus Software, Please try again.")
     End Sub
     Private Sub Timer26_Tick(sender As Object, e As EventArgs) Handles Timer26.Tick
         If ProgressBar6.Value = 100 Then
@@ -669,11 +661,7 @@ Partial Public Class Form1
         End If
     End Sub
     Private Sub HealthCheckDownload_Completed(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing Then
-            Timer29.Enabled = False
-            Button80.Text = "Windows® 11 Sytem requirements"
-            MessageBox.Show("An error occured trying to download Windows® 11 Sytem requirements, Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer29, Button80, "Windows® 11 Sytem requirements", "An error occured trying to download Windows® 11 Sytem requirements, Please try again.")
     End Sub
 
 

@@ -53,11 +53,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub ShowHideDownload_Completed(sender As Object, e As AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer46.Enabled = False
-            Button116.Text = "Show | Hide Updates"
-            MessageBox.Show("The download did not complete. Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer46, Button116, "Show | Hide Updates", "The download did not complete. Please try again.")
     End Sub
 
     Private Sub Button118_Click(sender As Object, e As EventArgs) Handles Button118.Click
@@ -99,11 +95,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub NetworkShareDownload_Completed(sender As Object, e As AsyncCompletedEventArgs)
-        If e.Error IsNot Nothing OrElse e.Cancelled Then
-            Timer48.Enabled = False
-            Button118.Text = "Network Share"
-            MessageBox.Show("The download did not complete. Please try again.", "BriroVel")
-        End If
+        EndFailedDownload(e, Timer48, Button118, "Network Share", "The download did not complete. Please try again.")
     End Sub
 
     Private Sub Button119_Click(sender As Object, e As EventArgs) Handles Button119.Click
