@@ -856,12 +856,9 @@ Friend Partial Class HelpInfoView
         End If
     End Function
 
-    ' True when the last desktop repair and its retried shortcut made a shortcut.
-    Private _repairMade As Boolean
-
-    ' Applies the suggested desktop repair and then retries the shortcut.
-    Private Async Function RepairDesktopThenRetry(displayName As String, target As String, description As String) As Threading.Tasks.Task
-        _repairMade = False
+    ' Applies the suggested desktop repair and then retries the shortcut. Returns True when
+    ' that made a shortcut.
+    Private Async Function RepairDesktopThenRetry(displayName As String, target As String, description As String) As Threading.Tasks.Task(Of Boolean)
         Dim suggested = DesktopRepair.Suggestion()
         Dim problem = DesktopRepair.Apply(suggested)
         If problem.Length > 0 Then
@@ -870,13 +867,12 @@ Friend Partial Class HelpInfoView
                             ControlChars.NewLine & ControlChars.NewLine &
                             "It can be done by hand: right-click Desktop in File Explorer, choose Properties, then the Location tab, then Restore Default.",
                             "Create Icon", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Return
+            Return False
         End If
 
         Dim resulting = Await ShortcutService.CreateDesktopShortcutAsync(displayName, target, "", description)
-        _repairMade = resulting.Length > 0
 
-        If IsDisposed Then Return
+        If IsDisposed Then Return resulting.Length > 0
 
         If resulting.Length = 0 Then
             MessageBox.Show(Me, DesktopRepair.Aftermath(suggested) & ControlChars.NewLine & ControlChars.NewLine &
@@ -887,6 +883,7 @@ Friend Partial Class HelpInfoView
                             "The """ & displayName & """ shortcut has been placed there.",
                             "Create Icon", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
+        Return resulting.Length > 0
     End Function
 
     ' Creates, or replaces, a desktop shortcut and reports the outcome. Returns False
@@ -911,8 +908,7 @@ Friend Partial Class HelpInfoView
                                           "Would you like this fixed now?" & ControlChars.NewLine & ControlChars.NewLine &
                                           DesktopRepair.Describe(DesktopRepair.Suggestion()), "Create Icon", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                 If ask <> DialogResult.Yes Then Return False
-                Await RepairDesktopThenRetry(displayName, target, description)
-                Return _repairMade
+                Return Await RepairDesktopThenRetry(displayName, target, description)
             End If
 
             Dim result = Await ShortcutService.CreateDesktopShortcutAsync(displayName, target, "", description)
