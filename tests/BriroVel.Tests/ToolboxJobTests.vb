@@ -321,7 +321,9 @@ Public Class ToolboxJobTests
                       For Each pair In {({"Autoruns", "autoruns.exe", "/live.sysinternals.com/autoruns.exe"}), ({"Process Explorer", "procexp.exe", "/live.sysinternals.com/procexp.exe"}),
                                         ({"Show | Hide Updates", "wushowhide.diagcab", "/files.example/s/wushowhide.diagcab?raw=1"})}
                           File.Delete(Path.Combine(folder, pair(1)))
-                          Dim seen = TapAnswering(view, pair(0), Function(text) "OK")
+                          ' The progress window is left to close itself when the download is done.
+                          Dim seen = TapAnswering(view, pair(0), Function(text) If(text.StartsWith("IXRORIO | Downloading") AndAlso
+                              Pump(Function() Not Application.OpenForms.OfType(Of DownloadProgressForm)().Any(Function(f) f.Visible)), "", "OK"))
                           Assert.DoesNotContain(seen, Function(t) t.Contains("could not be downloaded"))
                           Assert.True(New FileInfo(Path.Combine(folder, pair(1))).Length > 0)
                           Assert.Equal("GET " & pair(2), File.ReadAllLines(Path.Combine(Stand.DataFolder, "requests.log")).Last())
