@@ -350,10 +350,13 @@ Public Class BackupHelpJobTests
     <Fact>
     Public Sub SettingsFilesOpenInNotepadOrAreNotCreatedYet()
         Dim data = AppPaths.ServerDataFile, kept = data & ".kept"
-        File.Copy(data, kept, True)
+        File.Delete(data)
         InAbout(Sub(view)
                     view.ButtonOpenConfig.PerformClick()
                     Assert.Equal("notepad " & AppPaths.ConfigFile, Stand.WaitForCall("notepad"))
+                    ' The copy that the start fetches from the server is set aside once it is written.
+                    Assert.True(Pump(Function() File.Exists(data)))
+                    File.Copy(data, kept, True)
                     File.Delete(data)
                     Dim seen = Stand.Answering(Sub() view.ButtonOpenData.PerformClick(), Function(t) "OK")
                     Assert.Contains(seen, Function(t) t.Contains("IXRORIOData.ini has not been created on this PC yet."))

@@ -16,10 +16,12 @@ Public Class WifiTests
                     Assert.Equal("explorer ms-availablenetworks:", Stand.WaitForCall("explorer"))
 
                     Environment.SetEnvironmentVariable("CALSAREX_SERVER", server)
+                    ' Next waits while the check runs, however short the check.
+                    Dim nextButton = Stand.Find(Of Button)(window, "Next"), held = False
+                    AddHandler nextButton.EnabledChanged, Sub() held = held OrElse Not nextButton.Enabled
                     Stand.Find(Of Button)(wifi, "Check Again").PerformClick()
-                    ' Next waits while the check runs.
-                    Assert.False(Stand.Find(Of Button)(window, "Next").Enabled)
                     Assert.True(Pump(Function() Stand.AllText(wifi).Contains("Great news — your device is online!")))
+                    Assert.True(held)
                     Assert.False(Stand.Find(Of Button)(wifi, "Open Wi-Fi List").Visible)
                 End Sub)
         Finally
