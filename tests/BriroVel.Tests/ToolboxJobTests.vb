@@ -125,7 +125,7 @@ Public Class ToolboxJobTests
     <Fact>
     Public Sub StoreRepairSaysHowItWent()
         InToolbox(Sub(view)
-                      Dim seen = TapAnswering(view, "Repair Microsoft Store", Function(text) "OK", Function() Stand.Calls().Any(Function(c) c.StartsWith("WSReset")) AndAlso Pump(Function() False, 500) = False)
+                      Dim seen = TapAnswering(view, "Repair Microsoft Store", Function(text) "OK", Function(shown) shown.Any(Function(t) t.Contains("Microsoft Store repaired successfully.")))
                       Assert.Contains(seen, Function(t) t.Contains("Microsoft Store repaired successfully."))
                   End Sub)
     End Sub
@@ -139,7 +139,7 @@ Public Class ToolboxJobTests
             File.WriteAllText(cache, "")
         Next
         InToolbox(Sub(view)
-                      Dim seen = TapAnswering(view, "Rebuild Icon Cache", Function(text) If(text.Contains("Rebuild the icon cache?"), "Yes", "OK"), Function() Not File.Exists(caches(1)) AndAlso Pump(Function() False, 1000) = False)
+                      Dim seen = TapAnswering(view, "Rebuild Icon Cache", Function(text) If(text.Contains("Rebuild the icon cache?"), "Yes", "OK"), Function(shown) shown.Any(Function(t) t.Contains("2 cache files removed.")))
                       Assert.Contains(seen, Function(t) t.Contains("2 cache files removed."))
                       Assert.DoesNotContain(seen, Function(t) t.Contains("did not restart"))
                       Assert.NotNull(Stand.WaitForCall("taskkill /f /im explorer.exe"))
@@ -304,7 +304,7 @@ Public Class ToolboxJobTests
         Dim cache = Path.Combine(Environment.CurrentDirectory, "SoftwareDistribution", "Download")
         Directory.CreateDirectory(cache)
         InToolbox(Sub(view)
-                      Dim seen = TapAnswering(view, "Repair Windows Update", Function(text) If(text.Contains("Continue?"), "Yes", "OK"), Function() Stand.Calls().Any(Function(c) c.StartsWith("net start msiserver")) AndAlso Pump(Function() False, 1500) = False)
+                      Dim seen = TapAnswering(view, "Repair Windows Update", Function(text) If(text.Contains("Continue?"), "Yes", "OK"), Function(shown) shown.Any(Function(t) t.Contains("Windows Update has been reset.")))
                       Assert.Contains(seen, Function(t) t.Contains("Windows Update has been reset."))
                   End Sub)
         Assert.Equal({"net stop wuauserv /y", "net stop bits /y", "net stop cryptsvc /y", "net stop msiserver /y", "net start wuauserv", "net start bits", "net start cryptsvc", "net start msiserver"},
@@ -455,12 +455,13 @@ Public Class ToolboxJobTests
         Invoke(row, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
     End Sub
 
-    ''' <summary>Clicks a row while answering its message boxes, until the condition holds; returns the texts seen.</summary>
-    Private Shared Function TapAnswering(view As Control, title As String, answer As Func(Of String, String), Optional until As Func(Of Boolean) = Nothing) As List(Of String)
+    ''' <summary>Clicks a row while answering its message boxes, until the condition on the texts seen so far holds; returns them.</summary>
+    Private Shared Function TapAnswering(view As Control, title As String, answer As Func(Of String, String), Optional until As Func(Of List(Of String), Boolean) = Nothing) As List(Of String)
+        Dim seen As New List(Of String)
         Return Stand.Answering(Sub()
                                    Tap(view, title)
-                                   If until IsNot Nothing Then Pump(until)
-                               End Sub, answer)
+                                   If until IsNot Nothing Then Pump(Function() until(seen))
+                               End Sub, answer, seen)
     End Function
 
     Private Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
