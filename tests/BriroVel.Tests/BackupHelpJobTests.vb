@@ -350,7 +350,6 @@ Public Class BackupHelpJobTests
     <Fact>
     Public Sub SettingsFilesOpenInNotepadOrAreNotCreatedYet()
         Dim data = AppPaths.ServerDataFile, kept = data & ".kept"
-        File.Delete(data)
         InAbout(Sub(view)
                     view.ButtonOpenConfig.PerformClick()
                     Assert.Equal("notepad " & AppPaths.ConfigFile, Stand.WaitForCall("notepad"))
@@ -361,7 +360,9 @@ Public Class BackupHelpJobTests
                     Dim seen = Stand.Answering(Sub() view.ButtonOpenData.PerformClick(), Function(t) "OK")
                     Assert.Contains(seen, Function(t) t.Contains("IXRORIOData.ini has not been created on this PC yet."))
                 End Sub)
-        File.Move(kept, data)
+        ' A fetch still running (the server watcher's, an earlier start's) may have written it again since.
+        File.Copy(kept, data, True)
+        File.Delete(kept)
     End Sub
 
     <Fact>
