@@ -60,7 +60,8 @@ Public Class HomeNetworkJobTests
                 Assert.True(Pump(Function() view.LabelDriveEncryption.Text = "Encryption: BitLocker On"))
                 Dim seen = Stand.Answering(Sub() MenuItem(view, "_driveMenu", "Suspend BitLocker…").PerformClick(), Function(text) "Yes")
                 Assert.Contains(seen, Function(t) t.Contains("Suspend BitLocker now?"))
-                Assert.Contains("Suspend-BitLocker -MountPoint 'C:' -RebootCount 0", Stand.WaitForCall("powershell "))
+                ' The Home view's own state reads go through PowerShell as well, and may come first.
+                Assert.True(Pump(Function() Stand.Calls().Any(Function(c) c.Contains("Suspend-BitLocker -MountPoint 'C:' -RebootCount 0"))))
                 Assert.True(Pump(Function() view.LabelDriveEncryption.Text = "Encryption: Suspended", 15000))
 
                 MenuItem(view, "_driveMenu", "Enable BitLocker").PerformClick()

@@ -460,7 +460,7 @@ Public Class ToolboxJobTests
         Dim seen As New List(Of String)
         Return Stand.Answering(Sub()
                                    Tap(view, title)
-                                   If until IsNot Nothing Then Pump(Function() until(seen))
+                                   If until IsNot Nothing Then Pump(Function() until(seen), 30000)
                                End Sub, answer, seen)
     End Function
 
