@@ -879,6 +879,7 @@ Friend Class WinGetUpdatesForm
                     Try
                         Dim removedCount As Integer = 0
                         Dim stillInstalledCount As Integer = 0
+                        Dim failedCount As Integer = 0
                         Dim verb As String = If(removing, "Removing", If(searchMode OrElse optionalMode, "Installing", "Updating"))
 
                         AppendLog("──────────────────────────────")
@@ -965,8 +966,9 @@ Friend Class WinGetUpdatesForm
                             ' callbacks. Progress, phase and log lines therefore arrive the same
                             ' way whichever runner does the work.
                             Dim conPtyResult = Await WingetConPty.TryRunAsync(GetPackageCommand(pkg, removing), onPercent, onPhase, onLine)
+                            Dim exitCode As Integer = conPtyResult.Item2
                             If Not conPtyResult.Item1 Then
-                                Await WinGetService.RunStreamingAsync(GetPackageCommand(pkg, removing), onPercent, onPhase, onLine)
+                                exitCode = (Await WinGetService.RunStreamingAsync(GetPackageCommand(pkg, removing), onPercent, onPhase, onLine)).Item1
                             End If
                             If theForm.IsDisposed Then Return
 
@@ -982,7 +984,11 @@ Friend Class WinGetUpdatesForm
                                 If theForm.IsDisposed Then Return
                             End If
 
-                            AppendLog("   ✓ " & pkg.Name & If(removing, " removed", " done"))
+                            ' An install or update that exits with an error, and printed no line that it
+                            ' finished, failed. A removal is checked by IsInstalledAsync below.
+                            Dim failed As Boolean = Not removing AndAlso exitCode <> 0 AndAlso Not sawComplete
+                            If failed Then failedCount += 1
+                            AppendLog(If(failed, "   ✗ " & pkg.Name & " failed (winget exit code " & exitCode & ")", "   ✓ " & pkg.Name & If(removing, " removed", " done")))
 
                             If removing Then
                                 activeStep = "verify"
@@ -1004,9 +1010,9 @@ Friend Class WinGetUpdatesForm
                                 End If
                             End If
 
-                            ' Any package run without an exception is marked Updated. Its Status
-                            ' cell then reads Updated or Installed.
-                            If Not removing Then pkg.Updated = True
+                            ' A package that did not fail is marked Updated. Its Status cell then reads
+                            ' Updated or Installed.
+                            If Not removing AndAlso Not failed Then pkg.Updated = True
                             activePkgId = Nothing
                             activeStep = ""
                             activeDeterminate = False
@@ -1038,8 +1044,8 @@ Friend Class WinGetUpdatesForm
                             End If
                         Else
                             ' The updates list is not re-queried here; the rows stay until Reload.
-                            countInfoLabel.Text = If(searchMode OrElse optionalMode, "Installed ", "Updated ") & pkgs.Count & " package(s) — click Reload to refresh the list."
-                            countInfoLabel.ForeColor = WinGetTheme.SubtleText
+                            countInfoLabel.Text = If(searchMode OrElse optionalMode, "Installed ", "Updated ") & (pkgs.Count - failedCount) & " package(s) — " & If(failedCount > 0, failedCount & " failed, see Show Log. ", "") & "click Reload to refresh the list."
+                            countInfoLabel.ForeColor = If(failedCount > 0, Color.DarkOrange, WinGetTheme.SubtleText)
                         End If
 
                     Catch ex As Exception

@@ -362,6 +362,12 @@ Public Class UpkeepJobTests
                      Assert.NotNull(Stand.WaitForCall("winget upgrade --id 7zip.7zip --silent --disable-interactivity"))
                      GridButton(form, "Reload").PerformClick()
                      Assert.True(Pump(Function() count.Text = "Available updates: 1"))
+                     ' Gone from winget's catalogue since the list was read: winget fails, and it isn't counted as updated.
+                     Dim store = Path.Combine(Stand.DataFolder, "winget-packages.txt")
+                     File.WriteAllLines(store, File.ReadAllLines(store).Where(Function(l) Not l.Contains("Mozilla.Firefox")))
+                     table.Rows(0).Cells("Sel").Value = True
+                     GridButton(form, "Update selected").PerformClick()
+                     Assert.True(Pump(Function() count.Text.StartsWith("Updated 0 package(s) — 1 failed") AndAlso GridButton(form, "Reload").Enabled, 20000), count.Text)
                  End Sub)
     End Sub
 
