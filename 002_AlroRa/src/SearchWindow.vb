@@ -1514,12 +1514,21 @@ Friend Class SearchWindow
         ' found. With a name part, the current list is trimmed.
         Dim wholeScope As Boolean = NameQuery().Length = 0
         Dim candidates As New List(Of String)()
+        ' Stored so a newer search or Esc can cancel this pass, and so it can tell below whether
+        ' it is still the current one.
+        Dim source As New System.Threading.CancellationTokenSource()
+        _contentCancel = source
+        Dim token As System.Threading.CancellationToken = source.Token
 
         If wholeScope Then
-            For Each folder As String In DefaultScope()
-                AddFilesUnder(folder, candidates)
-                If candidates.Count >= ContentCeiling Then Exit For
-            Next
+            ' Walking the folders can take long, so it runs off the window's thread.
+            Await Task.Run(Sub()
+                               For Each folder As String In DefaultScope()
+                                   AddFilesUnder(folder, candidates)
+                                   If candidates.Count >= ContentCeiling Then Exit For
+                               Next
+                           End Sub)
+            If token.IsCancellationRequested Then Return
             ' A folder can lie inside another (see DefaultScope): each file is looked inside once.
             candidates = candidates.Distinct(StringComparer.OrdinalIgnoreCase).ToList()
         Else
@@ -1538,17 +1547,13 @@ Friend Class SearchWindow
         End If
 
         If candidates.Count = 0 Then
+            _contentCancel = Nothing
             _status.Text = "Nothing here can be searched inside. Word, Excel, PowerPoint, Visio, OpenDocument, PDF and text files can."
             Return
         End If
 
         ' Reaching the ceiling is reported at the end, so the user knows files went unsearched.
         Dim capped As Boolean = candidates.Count >= ContentCeiling
-        Dim source As New System.Threading.CancellationTokenSource()
-        ' Stored so a newer search or Esc can cancel this pass, and so it can tell below whether
-        ' it is still the current one.
-        _contentCancel = source
-        Dim token As System.Threading.CancellationToken = source.Token
         Dim total As Integer = candidates.Count
         Dim lookedAt As Integer = 0
         Dim lastReport As Integer = Environment.TickCount
@@ -2293,6 +2298,9 @@ Friend Class SearchWindow
             _status.Text = ex.Message
         Catch ex As Exception
             _status.Text = "Indexing failed: " & ex.Message
+        Finally
+            ' The progress line stops on every way out, so it cannot write over a failure.
+            EndIndexProgress()
         End Try
     End Function
     Private Async Sub OnQueryKey(sender As Object, e As KeyEventArgs)
