@@ -24,7 +24,7 @@ Partial Friend Class FolderHealthForm
         MinimizeBox = False
         ShowInTaskbar = False
         StartPosition = FormStartPosition.CenterParent
-        ClientSize = New System.Drawing.Size(860, 556)
+        ClientSize = New System.Drawing.Size(860, 588)
         Font = New System.Drawing.Font("Segoe UI", 9.75!)
 
         Try

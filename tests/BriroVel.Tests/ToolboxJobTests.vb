@@ -352,6 +352,8 @@ Public Class ToolboxJobTests
             Sub(form)
                 Assert.Contains("The folders could not be checked: ", Stand.AllText(form))
                 Assert.DoesNotContain("Every folder is where Windows puts it", Stand.AllText(form))
+                ' The button row fits inside the window.
+                Assert.All(form.Controls.OfType(Of Button)(), Sub(b) Assert.InRange(b.Bottom, 0, form.ClientSize.Height))
             End Sub))
     End Sub
 
