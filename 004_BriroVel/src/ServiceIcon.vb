@@ -48,7 +48,7 @@ Friend Class ServiceIcon
     ''' The designer writes the chosen glyph into the form's generated code.
     ''' </summary>
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)>
-    Friend Property Glyph As ServiceGlyph
+    Public Property Glyph As ServiceGlyph
         Get
             Return _glyph
         End Get

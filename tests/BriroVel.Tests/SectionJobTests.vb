@@ -305,6 +305,8 @@ Public Class SectionJobTests
                     Assert.Contains(heading, text)
                 Next
                 Assert.Equal(6, Stand.AllControls(view).OfType(Of CardPanel)().Count(Function(c) c.Visible AndAlso c.Height > 0 AndAlso c.Controls.OfType(Of BulletLabel)().Any()))
+                ' A card's glyph is one of the properties the forms designer lists and writes.
+                Assert.NotNull(ComponentModel.TypeDescriptor.GetProperties(GetType(ServiceIcon))("Glyph"))
             End Sub)
     End Sub
 
