@@ -262,7 +262,7 @@ Partial Public Class Form1
     End Sub
     Private Sub Button141_MouseDown(sender As Object, e As MouseEventArgs) Handles Button141.MouseDown
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
-            Dim link1 As String = "https://dotnet.microsoft.com/en-us/download/dotnet/8.0"
+            Dim link1 As String = "https://dotnet.microsoft.com/en-us/download/dotnet/10.0"
             Process.Start(link1)
             Timer58.Enabled = True
         End If

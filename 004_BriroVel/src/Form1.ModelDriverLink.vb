@@ -375,6 +375,12 @@ Partial Public Class Form1
                 Diagnostics.Process.Start(Label331.Text)
             End If
 
+            Label332.Text = (ReadINI("MAIN", "COMPUTER048.TXT", TextBox1.Text))
+            If Label141.Text = Label332.Text Then
+                Label331.Text = (ReadINI("MAIN", "COMPUTER048.URL", TextBox1.Text))
+                Diagnostics.Process.Start(Label331.Text)
+            End If
+
             Label332.Text = (ReadINI("MAIN", "COMPUTER049.TXT", TextBox1.Text))
             If Label141.Text = Label332.Text Then
                 Label331.Text = (ReadINI("MAIN", "COMPUTER049.URL", TextBox1.Text))

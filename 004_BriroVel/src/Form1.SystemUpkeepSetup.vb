@@ -452,6 +452,8 @@ Partial Public Class Form1
                                 ' always used.
                                 TextBox34.Text = ("dfrgui.exe")
                                 TextBox35.Text = SecP
+                                ' With the results in, the boxes and buttons are the user's again.
+                                For Each c As Control In {TextBox33, TextBox34, TextBox35, Button65, Button66, Button67, Button70, Button68, Button71, Button69, Button73} : c.Enabled = True : Next
                             End Sub)
                  End Sub)
 
