@@ -80,6 +80,19 @@ Public Class Form1Tests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub DotNetDownloadThatFailsFreesItsButton()
+        WithForm1(
+            Sub(form)
+                ' The download's address can't be reached from here: the download fails.
+                form.TextBox8.Text = "online"
+                Raise(form.Button141, "OnClick", EventArgs.Empty)
+                Assert.Equal("Downloading", form.Button141.Text)
+                Assert.True(Pump(Function() form.Button141.Text = "Download Microsoft .NET 10.0", 60000))
+                Assert.False(form.Timer60.Enabled)
+            End Sub)
+    End Sub
+
     ''' <summary>Creates and shows Form1, answers its start-up messages, runs the check and closes it.</summary>
     Private Sub WithForm1(check As Action(Of BriroVel.Form1))
         Dim form As BriroVel.Form1 = Nothing
