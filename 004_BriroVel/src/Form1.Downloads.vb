@@ -142,12 +142,8 @@ Partial Public Class Form1
         Timer15.Enabled = True
     End Sub
     Private Sub Download_Completed1(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
-        If e.Error Is Nothing AndAlso Not e.Cancelled Then
-            ProgressBar2.Value = 100
-        Else
-            Timer13.Enabled = False
-            Button46.Text = "Download IXRORIO Release"
-        End If
+        If e.Error Is Nothing AndAlso Not e.Cancelled Then ProgressBar2.Value = 100
+        EndFailedDownload(e, Timer13, Button46, "Download IXRORIO Release")
     End Sub
     ''' <summary>When a download failed or was cancelled, stops the timer that polls its progress,
     ''' gives its button the caption back and, when one is given, shows the message.</summary>
@@ -170,15 +166,11 @@ Partial Public Class Form1
     End Sub
     Private Sub Download_Completed2(ByVal sender As Object, ByVal e As AsyncCompletedEventArgs)
         Try
-            If e.Error Is Nothing AndAlso Not e.Cancelled Then
-                My.Computer.FileSystem.MoveFile(TextBox16.Text & "\IXRORIOData.ini.tmp", TextBox16.Text & "\IXRORIOData.ini", True)
-            Else
-                Timer15.Enabled = False
-                Button45.Text = "Update Database"
-            End If
+            If e.Error Is Nothing AndAlso Not e.Cancelled Then My.Computer.FileSystem.MoveFile(TextBox16.Text & "\IXRORIOData.ini.tmp", TextBox16.Text & "\IXRORIOData.ini", True)
         Catch ex As Exception
             Debug.Print(ex.ToString())
         End Try
+        EndFailedDownload(e, Timer15, Button45, "Update Database")
     End Sub
     Sub Download_ProgressChanged(ByVal sender As Object, ByVal e As DownloadProgressChangedEventArgs)
         Try
